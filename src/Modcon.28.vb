@@ -399,9 +399,9 @@ Partial Module Modcon
         Dim ipeigrpstr As String = ""
         Dim ipripstr As String = ""
         Dim ipospfstr As String = ""
-        ipeigrpstr = functoret_ipeigrpprotdet()
-        ipripstr = functoret_ipripprotdet()
-        ipospfstr = functoret_ipospfprotdet()
+        ipeigrpstr = ipeigrpprotdet()
+        ipripstr = ipripprotdet()
+        ipospfstr = ipospfprotdet()
 
         ' The output order is EIGRP, then RIP, then OSPF, one block per protocol.
         tmpstrs = ipeigrpstr & vbCrLf & ipripstr & vbCrLf & ipospfstr

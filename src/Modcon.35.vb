@@ -1,6 +1,5 @@
 Imports System.Data.OleDb
-Module Modcon
-    Public con As OleDbConnection
+Partial Module Modcon
     Public rvblestble As String
     Public rdevtble As String
     Public osdevtble As String

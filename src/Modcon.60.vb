@@ -1,16 +1,10 @@
 Imports System.Data.OleDb
 
-Module Modcon
+Partial Module Modcon
 
-  Public con As OleDbConnection
-  Public rvblestble As String
-  Public rdevtble As String
   Public riptbl As String
-  Public deviceused As String
-  Public dev_used_ind As Integer
   Public device_cat As String
   Public query_rec As String
-  Public response As String
 
   Private des_ip As String
   Private source_dev_int() As String
@@ -20,7 +14,6 @@ Module Modcon
   Private all_paths_ind() As String
   Private leaset_path_end As Integer
   Private path() As String
-  Public scmds() As String
 
   ''' <summary>
   ''' Follows the next hop of src1_ip one step. It returns k, the top index of the IpAddress stack,

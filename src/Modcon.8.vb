@@ -1,4 +1,4 @@
-Module Modcon
+Partial Module Modcon
     Public con As System.Data.OleDb.OleDbConnection
     Public prompt As String
     Public dev_used_ind As Integer
@@ -13,19 +13,8 @@ Module Modcon
     Private cmd As String
     Private cmdval As Object
     Private rvbles() As String
-    Public scmds() As String
     Public cmdstatus As Boolean
     Public response As String
-    ''' <summary>
-    ''' tbl_index of the row matched at each level, with slot 0 for the top table. Every end_cmd
-    ''' query chains through all slots up to the current level, so a slot must be set before the
-    ''' next level is checked.
-    ''' </summary>
-    Private tblind() As Integer
-    ''' <summary>
-    ''' The resets in these checks cover slots 1 to 12 only.
-    ''' </summary>
-    Public ifacetype_range() As String
 
     ''' <summary>
     ''' Columns read from strsql rows: 0 is the tbl_index kept in tblind, 1 is the word matched by

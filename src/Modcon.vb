@@ -33,6 +33,11 @@ Partial Module Modcon
     Public expfilepath As String
 
     Public device As String
+    ''' <summary>
+    ''' tbl_index of the row matched at each level, with slot 0 for the top table. Every end_cmd
+    ''' query chains through all slots up to the current level, so a slot must be set before the
+    ''' next level is checked.
+    ''' </summary>
     Dim tblind(10) As Integer
     Public prompt1 As String
     Public startpmt As Boolean
@@ -43,6 +48,9 @@ Partial Module Modcon
     Public rcommand As String
 
 
+    ''' <summary>
+    ''' The resets in these checks cover slots 1 to 12 only.
+    ''' </summary>
     Public ifacetype_range(15) As String    'choose the type of interfce to be configured
     Public ping_success As Boolean
     Public conf_Rev As Integer

@@ -1,0 +1,16 @@
+''' <summary>
+''' The main window that clsccnasecurity.callingmainform opens: it holds the ccnasecurity control,
+''' and the commands for the correct answer and the flash card.
+''' </summary>
+Public Class frmciscoasdm
+
+    Private Sub frmciscoasdm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ctlccnasecurity.initialize_controls()
+    End Sub
+
+    Private Sub frmciscoasdm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' The host reads fetch_curwindowstate back as the window's state when it closed.
+        gintwindstate = Me.WindowState
+    End Sub
+
+End Class
