@@ -226,7 +226,7 @@ Public Class ccnasecurity
         delcolumn()
         openfile(fpath)
         fetch_netdesfromfile(fpath)
-        subint_fromfile(expfilepath)
+        subint_fromfile(fpath)
 
         spanningtreeswmacaddr_fromfile(fpath)
         devcoordinates_fromfile(fpath)
@@ -493,6 +493,11 @@ Public Class ccnasecurity
 
 #Region "willbemadetogenericcode"
 
+    ''The device chosen here is the one that the forms opened from the tree configure.
+    Private Sub cbocomumember_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbocomumember.SelectedIndexChanged
+        device = cbocomumember.SelectedItem
+    End Sub
+
     Private Sub butconfigure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butconfigure.Click
         trdevconf.Enabled = True
     End Sub
@@ -548,6 +553,30 @@ Public Class ccnasecurity
             butconfigure.Enabled = False
             Dim objanclpro As frmremotevpnconf = New frmremotevpnconf("anyclprof")
             objanclpro.Show()
+
+        ElseIf strtxt = "AAA Server Groups" Then
+
+            blnisfrunning = True
+            trdevconf.Enabled = False
+            butconfigure.Enabled = False
+            Dim objaaasg As frmremotevpnconf = New frmremotevpnconf("aaasg")
+            objaaasg.Show()
+
+        ElseIf strtxt = "Interfaces" Then
+
+            blnisfrunning = True
+            trdevconf.Enabled = False
+            butconfigure.Enabled = False
+            Dim objintcon As frminterfaceandconnections = New frminterfaceandconnections
+            objintcon.Show()
+
+        ElseIf strtxt = "IPSec Connection Profiles" Then
+
+            blnisfrunning = True
+            trdevconf.Enabled = False
+            butconfigure.Enabled = False
+            Dim objs2scp As frmsitetisiteconnectionprofile = New frmsitetisiteconnectionprofile
+            objs2scp.Show()
 
         End If
     End Sub

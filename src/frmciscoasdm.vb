@@ -8,6 +8,13 @@ Public Class frmciscoasdm
         ctlccnasecurity.initialize_controls()
     End Sub
 
+    Private Sub frmciscoasdm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+        ' A form opened from the tree disables the tree and "Configuration" until it closes.
+        If blnisfrunning = False Then
+            ctlccnasecurity.butconfigure.Enabled = True
+        End If
+    End Sub
+
     Private Sub frmciscoasdm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' The host reads fetch_curwindowstate back as the window's state when it closed.
         gintwindstate = Me.WindowState

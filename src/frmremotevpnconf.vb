@@ -15,12 +15,19 @@ Public Class frmremotevpnconf
     End Sub
     ''' <summary>
     ''' Activated fires after Load and again each time this form regains focus, such as when an add
-    ''' or edit dialog closes, so the address pool list is reloaded here rather than in Load.
+    ''' or edit dialog closes, so each list is reloaded here rather than in Load.
     ''' </summary>
     Private Sub frmremotevpnconf_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         If strtemptext = "ap" Then
             display_addresspooldet()
-
+        ElseIf strtemptext = "gp" Then
+            display_grouppolicydet()
+        ElseIf strtemptext = "cp" Then
+            display_clientlessconnprofile()
+        ElseIf strtemptext = "ancp" Then
+            display_anyconnectconnectionprofile()
+        ElseIf strtemptext = "anyclprof" Then
+            display_anyconnectclientprofile()
         End If
         ' blnbutendis is False only while no add or edit dialog is open. This then enables Add and
         ' Edit in every mode, overriding what Load set, and always leaves Delete disabled.
