@@ -32,6 +32,18 @@ Module LabSession
         Return mainform
     End Function
 
+    ''' <summary>Runs a query on the lab's database file, beside the library's own connection.</summary>
+    Function QueryLab(ByVal sql As String) As DataTable
+        Dim table As New DataTable
+        Using db As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(gstrpath, "ccnasecurity-quatetro.mdb") & ";Journal Mode=WAL")
+            db.Open()
+            Using adapter As New Mono.Data.Sqlite.SqliteDataAdapter(sql, db)
+                adapter.Fill(table)
+            End Using
+        End Using
+        Return table
+    End Function
+
     ''' <summary>Runs the action and closes the message box it shows; returns the box's texts, or "".</summary>
     Function AnswerMessageBox(ByVal action As Action) As String
         Dim shown As String = ""

@@ -43,7 +43,8 @@ Namespace Global.System.Data.OleDb
             Dim b As New SqliteConnectionStringBuilder()
             b.DataSource = path
             b.FailIfMissing = True
-            Inner = New SqliteConnection(b.ToString())
+            ' Readers left open on an earlier connection must not lock out this one's writes, as in Jet.
+            Inner = New SqliteConnection(b.ToString() & ";Journal Mode=WAL")
             Inner.Open()
         End Sub
 
