@@ -20,4 +20,23 @@ Public Class frmciscoasdm
         gintwindstate = Me.WindowState
     End Sub
 
+    ''' <summary>
+    ''' Each command opens its form once: the form clears its flag when it closes.
+    ''' </summary>
+    Private Sub mnucorans_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnucorans.Click
+        If blnrevcoransopen = False Then
+            blnrevcoransopen = True
+            Dim fcorans As New frmshowcorans
+            fcorans.Show()
+        End If
+    End Sub
+
+    Private Sub mnuflashcard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuflashcard.Click
+        If blnflashcardopen = False Then
+            blnflashcardopen = True
+            Dim fflashcard As New frmhtmlflashcard
+            fflashcard.Show()
+        End If
+    End Sub
+
 End Class

@@ -52,7 +52,8 @@ Public Class frmshowcorans
             'show correct ans image 
             'purpose of picfilename is for path which is dynamica 
             'path is define under module file
-            Me.piccorans.Image = Image.FromFile(gstrpath1 & "\" & picfilename)
+            ' Path.Combine, as Image.FromFile does not go through MONO_IOMAP.
+            Me.piccorans.Image = Image.FromFile(IO.Path.Combine(gstrpath1, picfilename))
 
         End If
 
