@@ -502,6 +502,15 @@ Public Class ccnasecurity
         trdevconf.Enabled = True
     End Sub
 
+    ''Opens the dashboard of the device chosen in "Select Device", over the pane below the toolbar.
+    Private Sub buthome_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buthome.Click
+        fetchhostnameforthe_device()
+        fetchdeviceindexfromtable()
+        Dim objdash As frmdashboardinfo = New frmdashboardinfo
+        objdash.Location = TableLayoutPanel3.PointToScreen(Point.Empty)
+        objdash.ShowDialog()
+    End Sub
+
     Private Sub trdevconf_NodeMouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles trdevconf.NodeMouseClick
         Dim strtxt As String
         Dim devtype As String = ""

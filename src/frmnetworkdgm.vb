@@ -70,7 +70,16 @@ Public Class frmnetworkdgm
         End If
 
     End Sub
+    ''' <summary>
+    ''' Fills the grid, the picture from ndgmpath and the description from net_des ("text#label").
+    ''' Image.FromFile does not map backslashes as MONO_IOMAP does, so they become the system's
+    ''' separator. Mono draws a copy as a Bitmap on screen, but not a 24-bit JPEG as loaded.
+    ''' </summary>
     Private Sub frmnetworkdgm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        fetchdevice_detailsincommunity()
+        picnetdgm.Image = New Bitmap(Image.FromFile(Replace(ndgmpath, "\", Path.DirectorySeparatorChar)))
+        checkfornetdes(net_des)
+        txtNetDesc.Text = strnetdes
     End Sub
     ''' <summary>
     ''' Fills the grid with one row per riptbl interface row, for devices whose index in the device

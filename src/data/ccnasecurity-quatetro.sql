@@ -9,6 +9,9 @@
 CREATE TABLE config_template (Config_Variable TEXT COLLATE NOCASE);
 INSERT INTO config_template VALUES ('hostname');
 INSERT INTO config_template VALUES ('default_gateway');
+-- Shown by the dashboard ("Home").
+INSERT INTO config_template VALUES ('hardware_version'), ('serial_number'), ('firmware_version'), ('software_version'),
+  ('mac_address_range');
 
 -- Dropped and made again from config_template at every start; one text column per device.
 CREATE TABLE routervariables (Config_Variable TEXT COLLATE NOCASE);
@@ -159,12 +162,16 @@ CREATE TABLE rout_map_tbl (routmap_name TEXT COLLATE NOCASE, nexthop_ipadd TEXT 
 CREATE TABLE bgp_negtbl (neg_ip TEXT COLLATE NOCASE DEFAULT 'UA', neg_pass TEXT COLLATE NOCASE DEFAULT 'UA',
   neg_asnum INT DEFAULT 0, neg_conn BOOLEAN NOT NULL DEFAULT 0, weight INT DEFAULT 0,
   peer_grpname TEXT COLLATE NOCASE DEFAULT 'UA', shutdown BOOLEAN NOT NULL DEFAULT 0, ref INT);
--- aaaservtbl: 0 dev_no, 1 aaa new-model, 2-7 text (may be empty), 8 privilege level.
+-- aaaservtbl: 0 dev_no, 1 aaa new-model, 2-7 text (may be empty), 8 privilege level. The columns from
+-- servgroup on hold the quiz answers of the AAA server group dialogs: a group row, or a server row (servip set).
 CREATE TABLE aaaservtbl (dev_no INT, aaanewmodel BOOLEAN NOT NULL DEFAULT 0, aaaauthen TEXT COLLATE NOCASE,
   aaaauthor TEXT COLLATE NOCASE, tacacshost TEXT COLLATE NOCASE, tacacskey TEXT COLLATE NOCASE,
   user_name TEXT COLLATE NOCASE, user_pass TEXT COLLATE NOCASE, previlege INT,
   httpserv BOOLEAN NOT NULL DEFAULT 0, httpsecserv BOOLEAN NOT NULL DEFAULT 0, httpauthen BOOLEAN NOT NULL DEFAULT 0,
-  telnetinput BOOLEAN NOT NULL DEFAULT 0, telnetinputssh BOOLEAN NOT NULL DEFAULT 0);
+  telnetinput BOOLEAN NOT NULL DEFAULT 0, telnetinputssh BOOLEAN NOT NULL DEFAULT 0,
+  servgroup TEXT COLLATE NOCASE, protocol TEXT COLLATE NOCASE, accmode TEXT COLLATE NOCASE, reactmode TEXT COLLATE NOCASE,
+  deadtime INT, maxfailatt INT, servip TEXT COLLATE NOCASE, intname TEXT COLLATE NOCASE, timeout TEXT COLLATE NOCASE,
+  qid INT, userstatus BOOLEAN NOT NULL DEFAULT 0, AnsCor BOOLEAN NOT NULL DEFAULT 0);
 CREATE TABLE ntpservtbl (dev_no INT);
 -- pcipv4prop: read by position 1-7 and 9, and by hostname, interfacetype and defgateway.
 CREATE TABLE pcipv4prop (hostname TEXT COLLATE NOCASE, dnssuffix TEXT COLLATE NOCASE DEFAULT 'UA',
@@ -180,6 +187,26 @@ CREATE TABLE Add_Addresspools (poolname TEXT COLLATE NOCASE, staddress TEXT COLL
 CREATE TABLE sitetositevpnconf (peeripaddress TEXT COLLATE NOCASE, vpnaccinterface TEXT COLLATE NOCASE,
   localnetwork TEXT COLLATE NOCASE, remotenetwork TEXT COLLATE NOCASE, natexempt BOOLEAN NOT NULL DEFAULT 0,
   qid INT, userstatus BOOLEAN NOT NULL DEFAULT 0, AnsCor BOOLEAN NOT NULL DEFAULT 0);
-CREATE TABLE group_policy (qid INT, userstatus BOOLEAN NOT NULL DEFAULT 0, AnsCor BOOLEAN NOT NULL DEFAULT 0);
-CREATE TABLE Accprofile (qid INT, userstatus BOOLEAN NOT NULL DEFAULT 0, AnsCor BOOLEAN NOT NULL DEFAULT 0);
-CREATE TABLE clientprofile (qid INT, userstatus BOOLEAN NOT NULL DEFAULT 0, AnsCor BOOLEAN NOT NULL DEFAULT 0);
+CREATE TABLE group_policy (gpname TEXT COLLATE NOCASE, gptype TEXT COLLATE NOCASE,
+  tunnelprot TEXT COLLATE NOCASE, dnsservers TEXT COLLATE NOCASE, winsservers TEXT COLLATE NOCASE,
+  domainname TEXT COLLATE NOCASE, qid INT, userstatus BOOLEAN NOT NULL DEFAULT 0,
+  AnsCor BOOLEAN NOT NULL DEFAULT 0);
+CREATE TABLE Accprofile (profilename TEXT COLLATE NOCASE, authmethod TEXT COLLATE NOCASE,
+  servergroup TEXT COLLATE NOCASE, alias TEXT COLLATE NOCASE, sslvpn BOOLEAN NOT NULL DEFAULT 0,
+  grouppolicy TEXT COLLATE NOCASE, uselocal BOOLEAN NOT NULL DEFAULT 0, dnsgroup TEXT COLLATE NOCASE,
+  dnsservers TEXT COLLATE NOCASE, domainname TEXT COLLATE NOCASE, dhcpservers TEXT COLLATE NOCASE,
+  dhcpmode TEXT COLLATE NOCASE, addrpools TEXT COLLATE NOCASE, ipsec BOOLEAN NOT NULL DEFAULT 0,
+  winsservers TEXT COLLATE NOCASE, proftype TEXT COLLATE NOCASE, qid INT,
+  userstatus BOOLEAN NOT NULL DEFAULT 0, AnsCor BOOLEAN NOT NULL DEFAULT 0);
+CREATE TABLE clientprofile (profname TEXT COLLATE NOCASE, profusage TEXT COLLATE NOCASE,
+  gpname TEXT COLLATE NOCASE, proflocation TEXT COLLATE NOCASE, qid INT,
+  userstatus BOOLEAN NOT NULL DEFAULT 0, AnsCor BOOLEAN NOT NULL DEFAULT 0);
+
+-- The host quiz program's questions. ccnasec_sim1ques is read by position: column 4 names the
+-- correct-answer picture in the files folder. tblhtmlfilepath holds the flash card page the user saved.
+CREATE TABLE ccnasec_sim1ques (qid INT, question TEXT COLLATE NOCASE, lab TEXT COLLATE NOCASE,
+  answer TEXT COLLATE NOCASE, picture TEXT COLLATE NOCASE);
+INSERT INTO ccnasec_sim1ques (qid, picture) VALUES (1, 'corans1.png');
+CREATE TABLE Questions (QId INT, Expln TEXT COLLATE NOCASE);
+INSERT INTO Questions VALUES (1, 'Explanation of question 1: the answer and why it is correct.');
+CREATE TABLE tblhtmlfilepath (id INTEGER PRIMARY KEY, Qid INT, expln TEXT COLLATE NOCASE);
