@@ -1,5 +1,8 @@
+Imports System.Data.OleDb
+
 ''' <summary>
-''' Dialog for one AnyConnect client profile of the current exercise ("a" adds, "e" edits).
+''' Dialog for one AnyConnect client profile of the current exercise ("a" adds, "e" edits). The
+''' row of clientprofile is profname, profusage, gpname, proflocation, qid, userstatus, AnsCor.
 ''' </summary>
 Public Class frmaddanyconnectclientprofile
 
@@ -10,9 +13,62 @@ Public Class frmaddanyconnectclientprofile
         strtemptext = strtmptext
     End Sub
 
+    Private Sub butok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butok.Click
+        Dim cmd As OleDbCommand
+        ' When gblnuserres is True nothing is checked or saved, and the form just closes.
+        If gblnuserres = False Then
+            ' 1 to 40 ASCII letters or digits, as condfor_groupname of the sibling forms.
+            If Len(txtname.Text) > 40 Or Not txtname.Text Like "[A-Za-z0-9]*" Or txtname.Text Like "*[!A-Za-z0-9]*" Then
+                MsgBox("Enter valid profile name,up to 40 characters", , "GUI")
+                txtname.Focus()
+                Exit Sub
+            End If
+            ' One learner row per qid: the old one is replaced.
+            cmd = New OleDbCommand("delete * from clientprofile where qid=? and userstatus=yes and AnsCor=No", con)
+            cmd.Parameters.AddWithValue("@qid", gcurqid)
+            cmd.ExecuteNonQuery()
+            cmd = New OleDbCommand("insert into clientprofile values(?,?,?,?,?,yes,no)", con)
+            cmd.Parameters.AddWithValue("@profname", txtname.Text)
+            cmd.Parameters.AddWithValue("@profusage", cbousage.Text)
+            cmd.Parameters.AddWithValue("@gpname", cbogrouppolicy.Text)
+            cmd.Parameters.AddWithValue("@proflocation", txtlocation.Text)
+            cmd.Parameters.AddWithValue("@qid", gcurqid)
+            cmd.ExecuteNonQuery()
+        End If
+        Me.Close()
+    End Sub
+
+    Private Sub butcancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butcancel.Click
+        Me.Close()
+    End Sub
+
     Private Sub frmaddanyconnectclientprofile_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If e.CloseReason = CloseReason.UserClosing Then
             blnbutendis = False
+        End If
+    End Sub
+
+    Private Sub frmaddanyconnectclientprofile_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' The Group Policy choice lists the saved group policies (column 0 is the name).
+        Dim cmd As OleDbCommand = New OleDbCommand("select * from group_policy where qid=? and userstatus=yes and AnsCor=No", con)
+        cmd.Parameters.AddWithValue("@qid", gcurqid)
+        Dim rdr As OleDbDataReader = cmd.ExecuteReader
+        Do While rdr.Read()
+            cbogrouppolicy.Items.Add(rdr(0))
+        Loop
+        rdr.Close()
+        If strtemptext = "e" Then
+            cmd = New OleDbCommand("select * from clientprofile where qid=? and userstatus=yes and AnsCor=No", con)
+            cmd.Parameters.AddWithValue("@qid", gcurqid)
+            rdr = cmd.ExecuteReader
+            ' Only the first matching row is shown.
+            If rdr.Read() Then
+                txtname.Text = rdr(0)
+                cbousage.Text = rdr(1)
+                cbogrouppolicy.Text = rdr(2)
+                txtlocation.Text = rdr(3)
+            End If
+            rdr.Close()
         End If
     End Sub
 
