@@ -15,7 +15,39 @@ Public Class frmclientlessvpn
     End Sub
 
     Private Sub butok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butok.Click
-
+        Dim cmd As OleDbCommand
+        ' When gblnuserres is True nothing is checked or saved, and the form just closes.
+        If gblnuserres = False Then
+            If condfor_groupname(txtname.Text) = False Then
+                MsgBox("Enter valid name,up to 40 characters", , "GUI")
+                txtname.Focus()
+                Exit Sub
+            End If
+            ' A learner row of this kind for this qid decides between update and insert. Both take
+            ' the values in the same order, qid last.
+            cmd = New OleDbCommand("select * from Accprofile where qid=? and userstatus=yes and AnsCor=No and proftype='cp'", con)
+            cmd.Parameters.AddWithValue("@qid", gcurqid)
+            Dim rdr As OleDbDataReader = cmd.ExecuteReader
+            If rdr.HasRows Then
+                cmd = New OleDbCommand("update Accprofile set profilename=?,authmethod=?,servergroup=?,alias=?,sslvpn=?,grouppolicy=?,uselocal=?,dnsgroup=?,dnsservers=?,domainname=? where qid=? and userstatus=yes and AnsCor=No and proftype='cp'", con)
+            Else
+                cmd = New OleDbCommand("insert into Accprofile(profilename,authmethod,servergroup,alias,sslvpn,grouppolicy,uselocal,dnsgroup,dnsservers,domainname,qid,proftype,userstatus,AnsCor) values(?,?,?,?,?,?,?,?,?,?,?,'cp',yes,no)", con)
+            End If
+            rdr.Close()
+            cmd.Parameters.AddWithValue("@profilename", txtname.Text)
+            cmd.Parameters.AddWithValue("@authmethod", If(rdoaaa.Checked, "AAA", If(rdocertificate.Checked, "Certificate", If(rdoboth.Checked, "Both", ""))))
+            cmd.Parameters.AddWithValue("@servergroup", cboservergroup.Text)
+            cmd.Parameters.AddWithValue("@alias", txtaliasname.Text)
+            cmd.Parameters.AddWithValue("@sslvpn", chkenclsslvpn.Checked)
+            cmd.Parameters.AddWithValue("@grouppolicy", cbogrouppolicy.Text)
+            cmd.Parameters.AddWithValue("@uselocal", chkuselocalservgroup.Checked)
+            cmd.Parameters.AddWithValue("@dnsgroup", cbodnservgroup.Text)
+            cmd.Parameters.AddWithValue("@dnsservers", txtdnsservadd.Text)
+            cmd.Parameters.AddWithValue("@domainname", txtdnsdomname.Text)
+            cmd.Parameters.AddWithValue("@qid", gcurqid)
+            cmd.ExecuteNonQuery()
+        End If
+        Me.Close()
     End Sub
     ''' <summary>
     ''' Accepts only ASCII letters and digits, up to 40 characters. An empty name returns False
@@ -57,6 +89,34 @@ Public Class frmclientlessvpn
     End Sub
 
     Private Sub frmclientlessvpn_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' The Group Policy combo lists the names (column 0) of the group policies saved for this qid.
+        Dim cmd As OleDbCommand = New OleDbCommand("select * from group_policy where qid=? and userstatus=yes and AnsCor=No", con)
+        cmd.Parameters.AddWithValue("@qid", gcurqid)
+        Dim rdr As OleDbDataReader = cmd.ExecuteReader
+        Do While rdr.Read()
+            cbogrouppolicy.Items.Add(rdr(0))
+        Loop
+        rdr.Close()
+        If strtemptext = "e" Then
+            cmd = New OleDbCommand("select * from Accprofile where qid=? and userstatus=yes and AnsCor=No and proftype='cp'", con)
+            cmd.Parameters.AddWithValue("@qid", gcurqid)
+            rdr = cmd.ExecuteReader
+            If rdr.Read() Then
+                txtname.Text = rdr(0)
+                rdoaaa.Checked = rdr(1) = "AAA"
+                rdocertificate.Checked = rdr(1) = "Certificate"
+                rdoboth.Checked = rdr(1) = "Both"
+                cboservergroup.Text = rdr(2)
+                txtaliasname.Text = rdr(3)
+                chkenclsslvpn.Checked = rdr(4)
+                cbogrouppolicy.Text = rdr(5)
+                chkuselocalservgroup.Checked = rdr(6)
+                cbodnservgroup.Text = rdr(7)
+                txtdnsservadd.Text = rdr(8)
+                txtdnsdomname.Text = rdr(9)
+            End If
+            rdr.Close()
+        End If
     End Sub
     ''' <summary>
     ''' Returns the first column of the first row whose dev_name matches, or 0 when no row matches.

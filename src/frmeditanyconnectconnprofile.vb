@@ -23,7 +23,43 @@ Public Class frmeditanyconnectconnprofile
     End Sub
 
     Private Sub butok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butok.Click
-
+        Dim cmd As OleDbCommand
+        ' When gblnuserres is True nothing is checked or saved, and the form just closes.
+        If gblnuserres = False Then
+            If condfor_groupname(txtname.Text) = False Then
+                MsgBox("Enter valid name,up to 40 characters", , "GUI")
+                txtname.Focus()
+                Exit Sub
+            End If
+            ' A learner row of this kind for this qid decides between update and insert. Both take
+            ' the values in the same order, qid last.
+            cmd = New OleDbCommand("select * from Accprofile where qid=? and userstatus=yes and AnsCor=No and proftype='ancp'", con)
+            cmd.Parameters.AddWithValue("@qid", gcurqid)
+            Dim rdr As OleDbDataReader = cmd.ExecuteReader
+            If rdr.HasRows Then
+                cmd = New OleDbCommand("update Accprofile set profilename=?,authmethod=?,servergroup=?,alias=?,sslvpn=?,grouppolicy=?,uselocal=?,dnsservers=?,domainname=?,dhcpservers=?,dhcpmode=?,addrpools=?,ipsec=?,winsservers=? where qid=? and userstatus=yes and AnsCor=No and proftype='ancp'", con)
+            Else
+                cmd = New OleDbCommand("insert into Accprofile(profilename,authmethod,servergroup,alias,sslvpn,grouppolicy,uselocal,dnsservers,domainname,dhcpservers,dhcpmode,addrpools,ipsec,winsservers,qid,proftype,userstatus,AnsCor) values(?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,'ancp',yes,no)", con)
+            End If
+            rdr.Close()
+            cmd.Parameters.AddWithValue("@profilename", txtname.Text)
+            cmd.Parameters.AddWithValue("@authmethod", If(rdoaaa.Checked, "AAA", If(rdocertificate.Checked, "Certificate", If(rdoboth.Checked, "Both", ""))))
+            cmd.Parameters.AddWithValue("@servergroup", cboservergroup.Text)
+            cmd.Parameters.AddWithValue("@alias", txtalias.Text)
+            cmd.Parameters.AddWithValue("@sslvpn", chksslvpnclient.Checked)
+            cmd.Parameters.AddWithValue("@grouppolicy", cbogrouppolicy.Text)
+            cmd.Parameters.AddWithValue("@uselocal", chklocalservgroup.Checked)
+            cmd.Parameters.AddWithValue("@dnsservers", txtdnsservers.Text)
+            cmd.Parameters.AddWithValue("@domainname", txtdomainname.Text)
+            cmd.Parameters.AddWithValue("@dhcpservers", txtdhcpservers.Text)
+            cmd.Parameters.AddWithValue("@dhcpmode", If(rdonone.Checked, "None", If(rdodhcplink.Checked, "DHCP Link", If(rdodhcpsubnet.Checked, "DHCP Subnet", ""))))
+            cmd.Parameters.AddWithValue("@addrpools", txtclientaddrpools.Text)
+            cmd.Parameters.AddWithValue("@ipsec", chkipsecclientprot.Checked)
+            cmd.Parameters.AddWithValue("@winsservers", txtwinservers.Text)
+            cmd.Parameters.AddWithValue("@qid", gcurqid)
+            cmd.ExecuteNonQuery()
+        End If
+        Me.Close()
     End Sub
     ''' <summary>
     ''' True only when every character is an ASCII digit or letter and the length is at most 40. An
@@ -59,7 +95,40 @@ Public Class frmeditanyconnectconnprofile
 
 
     Private Sub frmeditanyconnectconnprofile_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-
+        ' The Group Policy combo lists the names (column 0) of the group policies saved for this qid.
+        Dim cmd As OleDbCommand = New OleDbCommand("select * from group_policy where qid=? and userstatus=yes and AnsCor=No", con)
+        cmd.Parameters.AddWithValue("@qid", gcurqid)
+        Dim rdr As OleDbDataReader = cmd.ExecuteReader
+        Do While rdr.Read()
+            cbogrouppolicy.Items.Add(rdr(0))
+        Loop
+        rdr.Close()
+        If strtemptext = "e" Then
+            cmd = New OleDbCommand("select * from Accprofile where qid=? and userstatus=yes and AnsCor=No and proftype='ancp'", con)
+            cmd.Parameters.AddWithValue("@qid", gcurqid)
+            rdr = cmd.ExecuteReader
+            If rdr.Read() Then
+                txtname.Text = rdr(0)
+                rdoaaa.Checked = rdr(1) = "AAA"
+                rdocertificate.Checked = rdr(1) = "Certificate"
+                rdoboth.Checked = rdr(1) = "Both"
+                cboservergroup.Text = rdr(2)
+                txtalias.Text = rdr(3)
+                chksslvpnclient.Checked = rdr(4)
+                cbogrouppolicy.Text = rdr(5)
+                chklocalservgroup.Checked = rdr(6)
+                txtdnsservers.Text = rdr(8)
+                txtdomainname.Text = rdr(9)
+                txtdhcpservers.Text = rdr(10)
+                rdonone.Checked = rdr(11) = "None"
+                rdodhcplink.Checked = rdr(11) = "DHCP Link"
+                rdodhcpsubnet.Checked = rdr(11) = "DHCP Subnet"
+                txtclientaddrpools.Text = rdr(12)
+                chkipsecclientprot.Checked = rdr(13)
+                txtwinservers.Text = rdr(14)
+            End If
+            rdr.Close()
+        End If
     End Sub
 
     Private Function functoret_devnumfrom_routdevtable(ByVal rout_dev As String) As Integer
