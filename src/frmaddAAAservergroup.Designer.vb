@@ -40,6 +40,10 @@ Partial Class frmaddAAAservergroup
         Me.txtdeadtime = New System.Windows.Forms.TextBox
         Me.Label7 = New System.Windows.Forms.Label
         Me.txtmaxfailedatt = New System.Windows.Forms.TextBox
+        Me.pnlaccmode = New System.Windows.Forms.Panel
+        Me.pnlreactmode = New System.Windows.Forms.Panel
+        Me.pnlaccmode.SuspendLayout()
+        Me.pnlreactmode.SuspendLayout()
         Me.SuspendLayout()
         '
         'lblaaaservgroup
@@ -123,7 +127,9 @@ Partial Class frmaddAAAservergroup
         '
         'cboprotocol
         '
+        Me.cboprotocol.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboprotocol.FormattingEnabled = True
+        Me.cboprotocol.Items.AddRange(New Object() {"RADIUS", "TACACS+", "SDI", "NT", "Kerberos", "LDAP", "HTTP Form"})
         Me.cboprotocol.Location = New System.Drawing.Point(125, 36)
         Me.cboprotocol.Name = "cboprotocol"
         Me.cboprotocol.Size = New System.Drawing.Size(181, 21)
@@ -132,7 +138,7 @@ Partial Class frmaddAAAservergroup
         'rdosimultaneous
         '
         Me.rdosimultaneous.AutoSize = True
-        Me.rdosimultaneous.Location = New System.Drawing.Point(128, 70)
+        Me.rdosimultaneous.Location = New System.Drawing.Point(3, 3)
         Me.rdosimultaneous.Name = "rdosimultaneous"
         Me.rdosimultaneous.Size = New System.Drawing.Size(88, 17)
         Me.rdosimultaneous.TabIndex = 10
@@ -143,7 +149,8 @@ Partial Class frmaddAAAservergroup
         'rdosingle
         '
         Me.rdosingle.AutoSize = True
-        Me.rdosingle.Location = New System.Drawing.Point(234, 70)
+        Me.rdosingle.Checked = True
+        Me.rdosingle.Location = New System.Drawing.Point(109, 3)
         Me.rdosingle.Name = "rdosingle"
         Me.rdosingle.Size = New System.Drawing.Size(54, 17)
         Me.rdosingle.TabIndex = 11
@@ -154,7 +161,8 @@ Partial Class frmaddAAAservergroup
         'rdodepletion
         '
         Me.rdodepletion.AutoSize = True
-        Me.rdodepletion.Location = New System.Drawing.Point(128, 104)
+        Me.rdodepletion.Checked = True
+        Me.rdodepletion.Location = New System.Drawing.Point(3, 3)
         Me.rdodepletion.Name = "rdodepletion"
         Me.rdodepletion.Size = New System.Drawing.Size(70, 17)
         Me.rdodepletion.TabIndex = 12
@@ -165,7 +173,7 @@ Partial Class frmaddAAAservergroup
         'rdotimed
         '
         Me.rdotimed.AutoSize = True
-        Me.rdotimed.Location = New System.Drawing.Point(234, 101)
+        Me.rdotimed.Location = New System.Drawing.Point(109, 3)
         Me.rdotimed.Name = "rdotimed"
         Me.rdotimed.Size = New System.Drawing.Size(54, 17)
         Me.rdotimed.TabIndex = 13
@@ -196,6 +204,24 @@ Partial Class frmaddAAAservergroup
         Me.txtmaxfailedatt.Size = New System.Drawing.Size(45, 20)
         Me.txtmaxfailedatt.TabIndex = 16
         '
+        'pnlaccmode
+        '
+        Me.pnlaccmode.Controls.Add(Me.rdosimultaneous)
+        Me.pnlaccmode.Controls.Add(Me.rdosingle)
+        Me.pnlaccmode.Location = New System.Drawing.Point(125, 67)
+        Me.pnlaccmode.Name = "pnlaccmode"
+        Me.pnlaccmode.Size = New System.Drawing.Size(200, 23)
+        Me.pnlaccmode.TabIndex = 10
+        '
+        'pnlreactmode
+        '
+        Me.pnlreactmode.Controls.Add(Me.rdodepletion)
+        Me.pnlreactmode.Controls.Add(Me.rdotimed)
+        Me.pnlreactmode.Location = New System.Drawing.Point(125, 101)
+        Me.pnlreactmode.Name = "pnlreactmode"
+        Me.pnlreactmode.Size = New System.Drawing.Size(200, 23)
+        Me.pnlreactmode.TabIndex = 12
+        '
         'frmaddAAAservergroup
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
@@ -205,10 +231,8 @@ Partial Class frmaddAAAservergroup
         Me.Controls.Add(Me.txtmaxfailedatt)
         Me.Controls.Add(Me.Label7)
         Me.Controls.Add(Me.txtdeadtime)
-        Me.Controls.Add(Me.rdotimed)
-        Me.Controls.Add(Me.rdodepletion)
-        Me.Controls.Add(Me.rdosingle)
-        Me.Controls.Add(Me.rdosimultaneous)
+        Me.Controls.Add(Me.pnlreactmode)
+        Me.Controls.Add(Me.pnlaccmode)
         Me.Controls.Add(Me.cboprotocol)
         Me.Controls.Add(Me.txtaaaservgroup)
         Me.Controls.Add(Me.butcancel)
@@ -226,6 +250,10 @@ Partial Class frmaddAAAservergroup
         Me.Name = "frmaddAAAservergroup"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Add AAA Server Group"
+        Me.pnlaccmode.ResumeLayout(False)
+        Me.pnlaccmode.PerformLayout()
+        Me.pnlreactmode.ResumeLayout(False)
+        Me.pnlreactmode.PerformLayout()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -247,4 +275,6 @@ Partial Class frmaddAAAservergroup
     Friend WithEvents txtdeadtime As System.Windows.Forms.TextBox
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents txtmaxfailedatt As System.Windows.Forms.TextBox
+    Friend WithEvents pnlaccmode As System.Windows.Forms.Panel
+    Friend WithEvents pnlreactmode As System.Windows.Forms.Panel
 End Class

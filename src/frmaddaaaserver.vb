@@ -10,7 +10,7 @@ Public Class frmaddaaaserver
         End Select
     End Sub
     Private Sub frmaddaaaserver_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-
+        fill_interfacetypecombo()
     End Sub
 
     Private Sub fill_interfacetypecombo()
@@ -41,7 +41,28 @@ Public Class frmaddaaaserver
         dr.Close()
     End Sub
 
+    ''' <summary>
+    ''' Saves a server row of the group in lblservergroup, which the servers list sets.
+    ''' </summary>
     Private Sub butok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butok.Click
+        ' When gblnuserres is True nothing is checked or saved, and the form just closes.
+        If gblnuserres = False Then
+            ' A failed address check clears the box so the learner retypes it.
+            If CheckValidate(txtserveripadd.Text) = False Then
+                MsgBox("Enter valid server IP address")
+                txtserveripadd.Text = ""
+                txtserveripadd.Focus()
+                Exit Sub
+            End If
+            Dim cmd As OleDb.OleDbCommand = New OleDb.OleDbCommand("insert into aaaservtbl(servgroup,servip,intname,timeout,qid,userstatus,AnsCor) values(?,?,?,?,?,True,False)", con)
+            cmd.Parameters.AddWithValue("@servgroup", lblservergroup.Text)
+            cmd.Parameters.AddWithValue("@servip", txtserveripadd.Text)
+            cmd.Parameters.AddWithValue("@intname", cbointerfacename.Text)
+            cmd.Parameters.AddWithValue("@timeout", txttimeout.Text)
+            cmd.Parameters.AddWithValue("@qid", gcurqid)
+            cmd.ExecuteNonQuery()
+        End If
+        Me.Close()
     End Sub
 
     Private Sub butcancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butcancel.Click

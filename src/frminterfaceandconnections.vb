@@ -6,12 +6,21 @@ Public Class frminterfaceandconnections
 
 
     Private Sub butedit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butedit.Click
-
-
+        ' Edit and Summary stay disabled until Activated sees blnbutendis False again.
+        blnbutendis = True
+        butedit.Enabled = False
+        butsummary.Enabled = False
+        Dim fedit As frminterfacefeatureedit = New frminterfacefeatureedit(dginterfacecon.CurrentRow.Cells(0).Value, functoret_devindex())
+        fedit.Show()
     End Sub
 
     Private Sub butsummary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butsummary.Click
-
+        Dim strip As String = dginterfacecon.CurrentRow.Cells(1).Value
+        lblinterfacename.Text = dginterfacecon.CurrentRow.Cells(0).Value
+        lblipaddsubnetmaskvalue.Text = strip & "/" & fetchmaskaddfor_givenip(strip)
+        lblencapvalue.Text = fetchencapfor_interface(lblinterfacename.Text)
+        lblintup.Visible = dginterfacecon.CurrentRow.Cells(4).Value = "Up"
+        lblintdown.Visible = Not lblintup.Visible
     End Sub
 
     Private Function fetchmaskaddfor_givenip(ByVal devipadd As String) As String
@@ -88,7 +97,8 @@ Public Class frminterfaceandconnections
     End Function
 
     Private Sub frminterfaceandconnections_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Activated
-        ' This runs on every activation and only ever enables the buttons.
+        ' This runs on every activation, so the list shows what the edit dialog saved.
+        display_interfacedetails()
         If Modcon.blnbutendis = False Then
 
             butedit.Enabled = True
@@ -124,7 +134,7 @@ Public Class frminterfaceandconnections
     End Sub
 
     Private Sub frminterfaceandconnections_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-
+        display_interfacedetails()
     End Sub
 
     Private Sub display_interfacedetails()

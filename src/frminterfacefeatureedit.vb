@@ -1,7 +1,59 @@
 Public Class frminterfacefeatureedit
 
-    Private Sub butok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butok.Click
+    Private strintname As String
+    Private intref As Integer
 
+    ''' <summary>
+    ''' Edits the interface strtmpint of the device whose route_ip ref is iref.
+    ''' </summary>
+    Sub New(ByVal strtmpint As String, ByVal iref As Integer)
+        InitializeComponent()
+        strintname = strtmpint
+        intref = iref
+    End Sub
+
+    Private Sub frminterfacefeatureedit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim cmd As New OleDb.OleDbCommand("select ip,mask,int_status from " & riptbl & " where ref=? and int_name=?", con)
+        cmd.Parameters.AddWithValue("?", intref)
+        cmd.Parameters.AddWithValue("?", strintname)
+        Dim rd As OleDb.OleDbDataReader = cmd.ExecuteReader
+        rd.Read()
+        ' Address and mask give the eight boxes; one not set yet ("UA") leaves its four empty.
+        Dim ipparts() As String = Split(Replace(rd(0) & "." & rd(1), "UA", "..."), ".")
+        For i As Integer = 0 To 3
+            Controls.Find("txtipadd" & i + 1, True)(0).Text = ipparts(i)
+            Controls.Find("txtsubnetmask" & i + 1, True)(0).Text = ipparts(i + 4)
+        Next
+        cbointstatus.Text = If(rd(2), "Enable", "Disable")
+        rd.Close()
+    End Sub
+
+    Private Sub butok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butok.Click
+        Dim ipadd As String = txtipadd1.Text & "." & txtipadd2.Text & "." & txtipadd3.Text & "." & txtipadd4.Text
+        Dim ipmask As String = txtsubnetmask1.Text & "." & txtsubnetmask2.Text & "." & txtsubnetmask3.Text & "." & txtsubnetmask4.Text
+        If validateipaddandmask(ipadd) = False Or validateipaddandmask(ipmask) = False Then
+            MsgBox("Enter valid IP address and subnet mask", , "CYDEVEX")
+            Exit Sub
+        ElseIf check_iprepeatfuncfor_loopbackaddress(ipadd) = True Then
+            MsgBox("This address is already assigned.Please choose another Address", , "CYDEVEX")
+            Exit Sub
+        ElseIf validateipmaskdefgateway() = False Then
+            Exit Sub
+        End If
+        ' route_ip keeps the status as yes/no, int_det as up/down; a device without int_det rows
+        ' updates none there.
+        Dim objstatus() As Object = {cbointstatus.Text = "Enable", If(cbointstatus.Text = "Enable", "up", "down")}
+        Dim strupdate() As String = {riptbl & " set ip=?,mask=?,int_status=?", "int_det set ip_address=?,mask_address=?,shutdown=?"}
+        For i As Integer = 0 To 1
+            Dim cmd As New OleDb.OleDbCommand("update " & strupdate(i) & " where ref=? and int_name=?", con)
+            cmd.Parameters.AddWithValue("?", ipadd)
+            cmd.Parameters.AddWithValue("?", ipmask)
+            cmd.Parameters.AddWithValue("?", objstatus(i))
+            cmd.Parameters.AddWithValue("?", intref)
+            cmd.Parameters.AddWithValue("?", strintname)
+            cmd.ExecuteNonQuery()
+        Next
+        Me.Close()
     End Sub
     Private Function validateipaddandmask(ByVal cmdval As String) As Boolean
         Dim i As Integer
@@ -134,7 +186,7 @@ Public Class frminterfacefeatureedit
             If condtocheck_numeric(txtbandwidth.Text) = True Then
                 If Val(txtbandwidth.Text) < 0 Or Val(txtbandwidth.Text) > 44736 Then
                     validateipmaskdefgateway = False
-                    MsgBox("Bandwidth value must be between 0 to 44376", , "CYDEVEX")
+                    MsgBox("Bandwidth value must be between 0 to 44736", , "CYDEVEX")
                     txtbandwidth.Text = ""
                     txtbandwidth.Focus()
                     Exit Function

@@ -28,6 +28,8 @@ Public Class frmremotevpnconf
             display_anyconnectconnectionprofile()
         ElseIf strtemptext = "anyclprof" Then
             display_anyconnectclientprofile()
+        ElseIf strtemptext = "aaasg" Or strtemptext = "aaasa" Then
+            display_aaaservers()
         End If
         ' blnbutendis is False only while no add or edit dialog is open. This then enables Add and
         ' Edit in every mode, overriding what Load set, and always leaves Delete disabled.
@@ -81,16 +83,49 @@ Public Class frmremotevpnconf
         rdrremvpn.Close()
     End Sub
     Private Sub display_grouppolicydet()
-
+        dgremotevpnconf.Rows.Clear()
+        Dim rsremvpn As OleDbCommand = New OleDbCommand("select * from group_policy where qid=? and userstatus=yes and AnsCor=No", con)
+        rsremvpn.Parameters.AddWithValue("@qid", gcurqid)
+        Dim rdrremvpn As OleDbDataReader = rsremvpn.ExecuteReader
+        ' Name, type and tunneling protocols; nothing records the profiles/users assigned to it.
+        Do While rdrremvpn.Read()
+            dgremotevpnconf.Rows.Add(rdrremvpn(0), rdrremvpn(1), rdrremvpn(2))
+        Loop
+        rdrremvpn.Close()
     End Sub
+    ''' <summary>
+    ''' Fills the profile columns from the Accprofile rows of this list's kind (proftype is "cp" or
+    ''' "ancp", the list mode); the table's first columns are in the grid's order.
+    ''' </summary>
     Private Sub display_clientlessconnprofile()
-
+        Dim x As Integer = 0
+        dgremotevpnconf.Rows.Clear()
+        Dim rsremvpn As OleDbCommand = New OleDbCommand("select * from Accprofile where qid=? and userstatus=yes and AnsCor=No and proftype=?", con)
+        rsremvpn.Parameters.AddWithValue("@qid", gcurqid)
+        rsremvpn.Parameters.AddWithValue("@proftype", strtemptext)
+        Dim rdrremvpn As OleDbDataReader
+        rdrremvpn = rsremvpn.ExecuteReader
+        Do While rdrremvpn.Read()
+            dgremotevpnconf.Rows.Add()
+            For c As Integer = 0 To dgremotevpnconf.Columns.Count - 1
+                dgremotevpnconf.Rows(x).Cells(c).Value = rdrremvpn(c)
+            Next
+            x += 1
+        Loop
+        rdrremvpn.Close()
     End Sub
     Private Sub display_anyconnectconnectionprofile()
-
+        display_clientlessconnprofile()
     End Sub
     Private Sub display_anyconnectclientprofile()
-
+        dgremotevpnconf.Rows.Clear()
+        Dim rsremvpn As OleDbCommand = New OleDbCommand("select * from clientprofile where qid=? and userstatus=yes and AnsCor=No", con)
+        rsremvpn.Parameters.AddWithValue("@qid", gcurqid)
+        Dim rdrremvpn As OleDbDataReader = rsremvpn.ExecuteReader
+        Do While rdrremvpn.Read()
+            dgremotevpnconf.Rows.Add(rdrremvpn(0), rdrremvpn(1), rdrremvpn(2), rdrremvpn(3))
+        Loop
+        rdrremvpn.Close()
     End Sub
 
     Private Sub frmremotevpnconf_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
@@ -309,9 +344,6 @@ Public Class frmremotevpnconf
         dgremotevpnconf.Columns.Add(dgc5)
         dgremotevpnconf.Columns.Item(5).Width = 125
     End Sub
-    ''' <summary>
-    ''' "aaasg" and "aaasa" have no branch here, so Add does nothing in those modes.
-    ''' </summary>
     Private Sub butadd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butadd.Click
         If strtemptext = "ap" Then
             ' Add and Edit are disabled and blnbutendis is set before Show. The dialog is
@@ -347,7 +379,42 @@ Public Class frmremotevpnconf
             blnbutendis = True
             Dim anyprof As frmaddanyconnectclientprofile = New frmaddanyconnectclientprofile("a")
             anyprof.Show()
+        ElseIf strtemptext = "aaasg" Then
+            butadd.Enabled = False
+            butedit.Enabled = False
+            blnbutendis = True
+            Dim faaasg As frmaddAAAservergroup = New frmaddAAAservergroup
+            faaasg.Show()
+        ElseIf strtemptext = "aaasa" Then
+            butadd.Enabled = False
+            butedit.Enabled = False
+            blnbutendis = True
+            ' The servers list names its group in its caption (see butedit).
+            Dim faaasa As frmaddaaaserver = New frmaddaaaserver
+            faaasa.lblservergroup.Text = lbltemptext.Text
+            faaasa.Show()
         End If
+    End Sub
+    ''' <summary>
+    ''' Fills the group list ("aaasg") or the list of the servers of the group named in lbltemptext
+    ''' ("aaasa") from the user rows of aaaservtbl. A server row is one with a server address.
+    ''' </summary>
+    Private Sub display_aaaservers()
+        dgremotevpnconf.Rows.Clear()
+        Dim rsremvpn As OleDbCommand = New OleDbCommand("select servgroup,protocol,accmode,reactmode,deadtime,maxfailatt from aaaservtbl where servip is null and qid=? and userstatus=yes and AnsCor=No", con)
+        If strtemptext = "aaasa" Then
+            rsremvpn = New OleDbCommand("select servip,intname,timeout from aaaservtbl where servgroup=? and servip is not null and qid=? and userstatus=yes and AnsCor=No", con)
+            rsremvpn.Parameters.AddWithValue("@servgroup", lbltemptext.Text)
+        End If
+        rsremvpn.Parameters.AddWithValue("@qid", gcurqid)
+        Dim rdrremvpn As OleDbDataReader = rsremvpn.ExecuteReader
+        Do While rdrremvpn.Read()
+            Dim x As Integer = dgremotevpnconf.Rows.Add()
+            For c As Integer = 0 To rdrremvpn.FieldCount - 1
+                dgremotevpnconf.Rows(x).Cells(c).Value = rdrremvpn(c)
+            Next
+        Loop
+        rdrremvpn.Close()
     End Sub
 
     Private Sub butclose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butclose.Click
@@ -406,6 +473,12 @@ Public Class frmremotevpnconf
             butedit.Enabled = False
             Dim anyprof As frmaddanyconnectclientprofile = New frmaddanyconnectclientprofile("e")
             anyprof.Show()
+        ElseIf strtemptext = "aaasg" Then
+            ' Edit on a group opens the list of its servers, a list and not a dialog, so there is
+            ' no lock-out; the group name becomes that list's caption.
+            Dim fservers As frmremotevpnconf = New frmremotevpnconf("aaasa")
+            fservers.lbltemptext.Text = dgremotevpnconf.Rows(seldg).Cells(0).Value
+            fservers.Show()
         End If
     End Sub
 End Class
