@@ -136,9 +136,9 @@ Public Class frmremotevpnconf
             Case Windows.Forms.CloseReason.UserClosing
                 ' Closing by the user is refused while a child dialog is open, which keeps the
                 ' dialog from outliving this list. Otherwise blnisfrunning is cleared so the form
-                ' can be opened again.
+                ' can be opened again; a servers list leaves it to its group list, still open.
                 If blnbutendis = False Then
-                    blnisfrunning = False
+                    If strtemptext <> "aaasa" Then blnisfrunning = False
                     blnclse = False
                 Else
                     blnclse = True

@@ -1,10 +1,8 @@
-Imports System.Reflection
-
 Public Class AaaServerGroupTests
 
-    ''' <summary>Raises Activated as the list sees it on coming to the front (Xvfb has no window manager), and returns its grid.</summary>
+    ''' <summary>Raises Activated as the list sees it on coming to the front, and returns its grid.</summary>
     Private Function Refresh(ByVal list As frmremotevpnconf) As DataGridView
-        GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(list, {EventArgs.Empty})
+        RaiseActivated(list)
         Return list.dgremotevpnconf
     End Function
 

@@ -2,17 +2,12 @@ Imports System.Reflection
 
 Public Class AddressPoolTests
 
-    ''' <summary>Raises Activated as the program sees it when the form comes to the front (Xvfb has no window manager to do it).</summary>
-    Friend Shared Sub Activate(ByVal f As Form)
-        GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {EventArgs.Empty})
-    End Sub
-
     <Fact>
     Public Sub AddingAndEditingAPoolThroughTheList()
         Dim mainform As frmciscoasdm = StartMainWindow()
         Dim list As New frmremotevpnconf("ap")
         list.Show()
-        Activate(list)
+        RaiseActivated(list)
         Assert.Contains("No rows", AnswerMessageBox(Sub() list.butedit.PerformClick()))
         list.butadd.PerformClick()
         Dim pool As frmaddippool = Application.OpenForms.OfType(Of frmaddippool).Single()
@@ -21,7 +16,7 @@ Public Class AddressPoolTests
         pool.txtendingaddress.Text = "192.168.1.20"
         pool.txtsubnetmask.Text = "255.255.255.0"
         pool.butok.PerformClick()
-        Activate(list)
+        RaiseActivated(list)
         Assert.Equal({"Pool1", "192.168.1.10", "192.168.1.20", "255.255.255.0"}, list.dgremotevpnconf.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)).ToArray())
         list.dgremotevpnconf.Rows(0).Selected = True
         list.butedit.PerformClick()
@@ -29,7 +24,7 @@ Public Class AddressPoolTests
         Assert.Equal("192.168.1.20", pool.txtendingaddress.Text)
         pool.txtendingaddress.Text = "192.168.1.30"
         pool.butok.PerformClick()
-        Activate(list)
+        RaiseActivated(list)
         Assert.Equal(1, list.dgremotevpnconf.Rows.Count)
         Assert.Equal("192.168.1.30", list.dgremotevpnconf.Rows(0).Cells(2).Value)
         list.Close()
@@ -46,7 +41,7 @@ Public Class AddressPoolTests
         Assert.Equal("PC1", deviceused)
         Assert.False(ctl.trdevconf.Enabled Or ctl.butconfigure.Enabled)
         Application.OpenForms.OfType(Of frmremotevpnconf).Single().Close()
-        Activate(mainform)
+        RaiseActivated(mainform)
         Assert.True(ctl.butconfigure.Enabled)
         mainform.Close()
     End Sub

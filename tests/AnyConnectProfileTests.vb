@@ -20,7 +20,7 @@ Public Class AnyConnectProfileTests
         dlg.cbogrouppolicy.SelectedItem = "GP1"
         dlg.chksslvpnclient.Checked = True
         dlg.butok.PerformClick()
-        AddressPoolTests.Activate(list)
+        RaiseActivated(list)
         Dim cells = list.dgremotevpnconf.Rows(0).Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value))
         Assert.Equal({"Remote", "AAA", "Local", "remote1", "True", "GP1"}, cells.ToArray())
         list.dgremotevpnconf.Rows(0).Selected = True
@@ -30,7 +30,7 @@ Public Class AnyConnectProfileTests
         Assert.Equal("Pool1", dlg.txtclientaddrpools.Text)
         dlg.txtalias.Text = "remote2"
         dlg.butok.PerformClick()
-        AddressPoolTests.Activate(list)
+        RaiseActivated(list)
         Assert.Equal("remote2", list.dgremotevpnconf.Rows.Cast(Of DataGridViewRow)().Single().Cells(3).Value)
         list.Close()
         mainform.Close()

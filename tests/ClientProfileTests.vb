@@ -16,7 +16,7 @@ Public Class ClientProfileTests
         dlg.cbogrouppolicy.SelectedIndex = 0
         dlg.txtlocation.Text = "disk0:/Prof1.xml"
         dlg.butok.PerformClick()
-        AddressPoolTests.Activate(list)
+        RaiseActivated(list)
         Dim row As DataGridViewRow = list.dgremotevpnconf.Rows.Cast(Of DataGridViewRow).Single()
         Assert.Equal({"Prof1", "AnyConnect VPN Profile", "GP1", "disk0:/Prof1.xml"}, row.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)).ToArray())
         row.Selected = True

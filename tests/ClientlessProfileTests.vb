@@ -18,7 +18,7 @@ Public Class ClientlessProfileTests
         dlg.cbogrouppolicy.SelectedItem = "GP1"
         dlg.chkenclsslvpn.Checked = True
         dlg.butok.PerformClick()
-        AddressPoolTests.Activate(list)
+        RaiseActivated(list)
         Dim cells = list.dgremotevpnconf.Rows(0).Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value))
         Assert.Equal({"Sales", "Both", "Local", "sales1", "True"}, cells.ToArray())
         list.dgremotevpnconf.Rows(0).Selected = True
@@ -28,7 +28,7 @@ Public Class ClientlessProfileTests
         Assert.Equal("GP1", dlg.cbogrouppolicy.Text)
         dlg.txtaliasname.Text = "sales2"
         dlg.butok.PerformClick()
-        AddressPoolTests.Activate(list)
+        RaiseActivated(list)
         Assert.Equal("sales2", list.dgremotevpnconf.Rows.Cast(Of DataGridViewRow)().Single().Cells(3).Value)
         list.Close()
         mainform.Close()

@@ -11,7 +11,7 @@ Public Class GroupPolicyTests
         dlg.chkclientless.Checked = True
         dlg.chkipsecikev2.Checked = True
         dlg.butok.PerformClick()
-        AddressPoolTests.Activate(list)
+        RaiseActivated(list)
         Dim row As DataGridViewRow = list.dgremotevpnconf.Rows.Cast(Of DataGridViewRow).Single()
         Assert.Equal({"GP1", "Internal", "Clientless SSL VPN, IPsec IKEv2", Nothing}, row.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)).ToArray())
         row.Selected = True
@@ -22,7 +22,7 @@ Public Class GroupPolicyTests
         Assert.False(dlg.chksslvpnclient.Checked)
         dlg.cbotype.Text = "External"
         dlg.butok.PerformClick()
-        AddressPoolTests.Activate(list)
+        RaiseActivated(list)
         Assert.Equal("External", list.dgremotevpnconf.Rows.Cast(Of DataGridViewRow).Single().Cells(1).Value)
         Assert.True(list.butadd.Enabled)
         list.Close()

@@ -36,7 +36,7 @@ Public Class InterfaceTests
         edit.txtsubnetmask1.Text = "255" : edit.txtsubnetmask2.Text = "0" : edit.txtsubnetmask3.Text = "0" : edit.txtsubnetmask4.Text = "0"
         edit.cbointstatus.Text = "Enable"
         edit.butok.PerformClick()
-        AddressPoolTests.Activate(list)
+        RaiseActivated(list)
         Assert.Equal("10.0.0.1|Up", list.dginterfacecon.Rows(2).Cells(1).Value & "|" & list.dginterfacecon.Rows(2).Cells(4).Value)
         Assert.Equal("10.0.0.1|255.0.0.0|up", String.Join("|", QueryLab("select ip_address, mask_address, shutdown from int_det where int_name='Ethernet0/2'").Rows(0).ItemArray))
         list.Close()

@@ -1,8 +1,8 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Test helpers: a fresh copy of the built data folder opened as the host opens it, and the
-''' answer to a message box that a form shows.
+''' Test helpers: a fresh copy of the built data folder opened as the host opens it, a form's
+''' activation, and the answer to a message box that a form shows.
 ''' </summary>
 Module LabSession
 
@@ -43,6 +43,11 @@ Module LabSession
         End Using
         Return table
     End Function
+
+    ''' <summary>Raises Activated as the program sees it when the form comes to the front (Xvfb has no window manager to do it).</summary>
+    Sub RaiseActivated(ByVal f As Form)
+        GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {EventArgs.Empty})
+    End Sub
 
     ''' <summary>Runs the action and closes the message box it shows; returns the box's texts, or "".</summary>
     Function AnswerMessageBox(ByVal action As Action) As String

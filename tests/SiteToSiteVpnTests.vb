@@ -44,7 +44,7 @@ Public Class SiteToSiteVpnTests
         Assert.Equal({"209.165.201.1", "Outside", "10.2.2.0"}, {w6.lblpeeripaddress.Text, w6.lblvpnaccessinterface.Text, w6.lblprottraffic.Text})
         w6.butnext.PerformClick()
         Assert.Equal(1, QueryLab("select * from sitetositevpnconf").Rows.Count)
-        AddressPoolTests.Activate(list)
+        RaiseActivated(list)
         Assert.Equal({"209.165.201.1", "Outside", "192.168.1.0", "10.2.2.0", "True", "True", "True"}, list.DataGridView1.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)).ToArray())
         list.Button1.PerformClick()
         Page(Of frmvpnwizard1)().Close()
