@@ -8,11 +8,9 @@ Public Class clsccnasecurity
     '--Set database connectivity path from framework
     Public Property getdatabase_path() As String
         Get
-            Return strpath
+            Return gstrpath
         End Get
         Set(ByVal value As String)
-            ' strpath is shared with getfiles_path, so each getter returns whichever path was set
-            ' last. gstrpath and gstrpath1 still hold both paths.
             strpath = value
             gstrpath = strpath
         End Set
@@ -81,7 +79,7 @@ Public Class clsccnasecurity
     '---use to store the the path of files
     Public Property getfiles_path() As String
         Get
-            Return strpath
+            Return gstrpath1
         End Get
         Set(ByVal value As String)
             strpath = value
