@@ -14,7 +14,6 @@ Namespace Global.System.Data.OleDb
     End Enum
 
     Public Class OleDbConnection
-        Implements IDisposable
 
         Private ReadOnly _connStr As String
         Friend Inner As SqliteConnection
@@ -23,12 +22,6 @@ Namespace Global.System.Data.OleDb
         Public Sub New(connectionString As String)
             _connStr = connectionString
         End Sub
-
-        Public ReadOnly Property ConnectionString As String
-            Get
-                Return _connStr
-            End Get
-        End Property
 
         ' "provider=…;Data Source=dir\file.mdb;…" -> the file dir/file.mdb (which must exist, as for Jet)
         Public Sub Open()
@@ -48,23 +41,12 @@ Namespace Global.System.Data.OleDb
             Inner.Open()
         End Sub
 
-        Public Sub Close()
-            CloseReaders()
-            If Inner IsNot Nothing Then Inner.Close()
-        End Sub
-
         ' SQLite refuses DROP TABLE while any statement of the connection is still active.
         Friend Sub CloseReaders()
             For Each r In OpenReaders.ToArray()
                 r.Close()
             Next
             OpenReaders.Clear()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
-            If Inner IsNot Nothing Then Inner.Dispose()
-            Inner = Nothing
         End Sub
     End Class
 
@@ -94,12 +76,6 @@ Namespace Global.System.Data.OleDb
             _items.Add(p)
             Return p
         End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _items.Count
-            End Get
-        End Property
 
         Friend ReadOnly Property Items As List(Of OleDbParameter)
             Get
@@ -160,7 +136,6 @@ Namespace Global.System.Data.OleDb
     End Class
 
     Public Class OleDbDataReader
-        Implements IDisposable
 
         Private ReadOnly _cmd As SqliteCommand
         Private ReadOnly _rdr As SqliteDataReader
@@ -212,20 +187,10 @@ Namespace Global.System.Data.OleDb
             Return _rdr.GetFieldType(ordinal)
         End Function
 
-        Public ReadOnly Property IsClosed As Boolean
-            Get
-                Return _rdr.IsClosed
-            End Get
-        End Property
-
         Public Sub Close()
             If Not _rdr.IsClosed Then _rdr.Close()
             _cmd.Dispose()
             _con.OpenReaders.Remove(Me)
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
         End Sub
     End Class
 
