@@ -82,50 +82,40 @@ Public Class frmremotevpnconf
         Loop
         rdrremvpn.Close()
     End Sub
-    Private Sub display_grouppolicydet()
+    ''' <summary>
+    ''' Fills the grid with the rows of the query, by position: as many cells as the query has
+    ''' columns, up to the grid's own. The query's last parameter is the current qid.
+    ''' </summary>
+    Private Sub fill_listrows(ByVal rsremvpn As OleDbCommand)
         dgremotevpnconf.Rows.Clear()
-        Dim rsremvpn As OleDbCommand = New OleDbCommand("select * from group_policy where qid=? and userstatus=yes and AnsCor=No", con)
         rsremvpn.Parameters.AddWithValue("@qid", gcurqid)
         Dim rdrremvpn As OleDbDataReader = rsremvpn.ExecuteReader
-        ' Name, type and tunneling protocols; nothing records the profiles/users assigned to it.
         Do While rdrremvpn.Read()
-            dgremotevpnconf.Rows.Add(rdrremvpn(0), rdrremvpn(1), rdrremvpn(2))
+            Dim x As Integer = dgremotevpnconf.Rows.Add()
+            For c As Integer = 0 To Math.Min(rdrremvpn.FieldCount, dgremotevpnconf.Columns.Count) - 1
+                dgremotevpnconf.Rows(x).Cells(c).Value = rdrremvpn(c)
+            Next
         Loop
         rdrremvpn.Close()
+    End Sub
+    Private Sub display_grouppolicydet()
+        ' Name, type and tunneling protocols; nothing records the profiles/users assigned to it.
+        fill_listrows(New OleDbCommand("select gpname,gptype,tunnelprot from group_policy where userstatus=yes and AnsCor=No and qid=?", con))
     End Sub
     ''' <summary>
     ''' Fills the profile columns from the Accprofile rows of this list's kind (proftype is "cp" or
     ''' "ancp", the list mode); the table's first columns are in the grid's order.
     ''' </summary>
     Private Sub display_clientlessconnprofile()
-        Dim x As Integer = 0
-        dgremotevpnconf.Rows.Clear()
-        Dim rsremvpn As OleDbCommand = New OleDbCommand("select * from Accprofile where qid=? and userstatus=yes and AnsCor=No and proftype=?", con)
-        rsremvpn.Parameters.AddWithValue("@qid", gcurqid)
+        Dim rsremvpn As OleDbCommand = New OleDbCommand("select * from Accprofile where userstatus=yes and AnsCor=No and proftype=? and qid=?", con)
         rsremvpn.Parameters.AddWithValue("@proftype", strtemptext)
-        Dim rdrremvpn As OleDbDataReader
-        rdrremvpn = rsremvpn.ExecuteReader
-        Do While rdrremvpn.Read()
-            dgremotevpnconf.Rows.Add()
-            For c As Integer = 0 To dgremotevpnconf.Columns.Count - 1
-                dgremotevpnconf.Rows(x).Cells(c).Value = rdrremvpn(c)
-            Next
-            x += 1
-        Loop
-        rdrremvpn.Close()
+        fill_listrows(rsremvpn)
     End Sub
     Private Sub display_anyconnectconnectionprofile()
         display_clientlessconnprofile()
     End Sub
     Private Sub display_anyconnectclientprofile()
-        dgremotevpnconf.Rows.Clear()
-        Dim rsremvpn As OleDbCommand = New OleDbCommand("select * from clientprofile where qid=? and userstatus=yes and AnsCor=No", con)
-        rsremvpn.Parameters.AddWithValue("@qid", gcurqid)
-        Dim rdrremvpn As OleDbDataReader = rsremvpn.ExecuteReader
-        Do While rdrremvpn.Read()
-            dgremotevpnconf.Rows.Add(rdrremvpn(0), rdrremvpn(1), rdrremvpn(2), rdrremvpn(3))
-        Loop
-        rdrremvpn.Close()
+        fill_listrows(New OleDbCommand("select * from clientprofile where userstatus=yes and AnsCor=No and qid=?", con))
     End Sub
 
     Private Sub frmremotevpnconf_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
@@ -400,21 +390,12 @@ Public Class frmremotevpnconf
     ''' ("aaasa") from the user rows of aaaservtbl. A server row is one with a server address.
     ''' </summary>
     Private Sub display_aaaservers()
-        dgremotevpnconf.Rows.Clear()
-        Dim rsremvpn As OleDbCommand = New OleDbCommand("select servgroup,protocol,accmode,reactmode,deadtime,maxfailatt from aaaservtbl where servip is null and qid=? and userstatus=yes and AnsCor=No", con)
+        Dim rsremvpn As OleDbCommand = New OleDbCommand("select servgroup,protocol,accmode,reactmode,deadtime,maxfailatt from aaaservtbl where servip is null and userstatus=yes and AnsCor=No and qid=?", con)
         If strtemptext = "aaasa" Then
-            rsremvpn = New OleDbCommand("select servip,intname,timeout from aaaservtbl where servgroup=? and servip is not null and qid=? and userstatus=yes and AnsCor=No", con)
+            rsremvpn = New OleDbCommand("select servip,intname,timeout from aaaservtbl where servgroup=? and servip is not null and userstatus=yes and AnsCor=No and qid=?", con)
             rsremvpn.Parameters.AddWithValue("@servgroup", lbltemptext.Text)
         End If
-        rsremvpn.Parameters.AddWithValue("@qid", gcurqid)
-        Dim rdrremvpn As OleDbDataReader = rsremvpn.ExecuteReader
-        Do While rdrremvpn.Read()
-            Dim x As Integer = dgremotevpnconf.Rows.Add()
-            For c As Integer = 0 To rdrremvpn.FieldCount - 1
-                dgremotevpnconf.Rows(x).Cells(c).Value = rdrremvpn(c)
-            Next
-        Loop
-        rdrremvpn.Close()
+        fill_listrows(rsremvpn)
     End Sub
 
     Private Sub butclose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butclose.Click
