@@ -49,18 +49,11 @@ Public Class frmaddanyconnectclientprofile
     End Sub
 
     Private Sub frmaddanyconnectclientprofile_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' The Group Policy choice lists the saved group policies (column 0 is the name).
-        Dim cmd As OleDbCommand = New OleDbCommand("select * from group_policy where qid=? and userstatus=yes and AnsCor=No", con)
-        cmd.Parameters.AddWithValue("@qid", gcurqid)
-        Dim rdr As OleDbDataReader = cmd.ExecuteReader
-        Do While rdr.Read()
-            cbogrouppolicy.Items.Add(rdr(0))
-        Loop
-        rdr.Close()
+        frmaddgrouppolicy.fill_grouppolicycombo(cbogrouppolicy)
         If strtemptext = "e" Then
-            cmd = New OleDbCommand("select * from clientprofile where qid=? and userstatus=yes and AnsCor=No", con)
+            Dim cmd As OleDbCommand = New OleDbCommand("select * from clientprofile where qid=? and userstatus=yes and AnsCor=No", con)
             cmd.Parameters.AddWithValue("@qid", gcurqid)
-            rdr = cmd.ExecuteReader
+            Dim rdr As OleDbDataReader = cmd.ExecuteReader
             ' Only the first matching row is shown.
             If rdr.Read() Then
                 txtname.Text = rdr(0)

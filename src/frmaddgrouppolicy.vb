@@ -43,6 +43,20 @@ Public Class frmaddgrouppolicy
         Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' Lists the names (column 0) of the group policies saved for this qid in a profile form's
+    ''' "Group Policy" combo.
+    ''' </summary>
+    Friend Shared Sub fill_grouppolicycombo(ByVal cbogrouppolicy As ComboBox)
+        Dim cmd As OleDbCommand = New OleDbCommand("select * from group_policy where qid=? and userstatus=yes and AnsCor=No", con)
+        cmd.Parameters.AddWithValue("@qid", gcurqid)
+        Dim rdr As OleDbDataReader = cmd.ExecuteReader
+        Do While rdr.Read()
+            cbogrouppolicy.Items.Add(rdr(0))
+        Loop
+        rdr.Close()
+    End Sub
+
     Private Sub butcancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butcancel.Click
         Me.Close()
     End Sub

@@ -95,18 +95,11 @@ Public Class frmeditanyconnectconnprofile
 
 
     Private Sub frmeditanyconnectconnprofile_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' The Group Policy combo lists the names (column 0) of the group policies saved for this qid.
-        Dim cmd As OleDbCommand = New OleDbCommand("select * from group_policy where qid=? and userstatus=yes and AnsCor=No", con)
-        cmd.Parameters.AddWithValue("@qid", gcurqid)
-        Dim rdr As OleDbDataReader = cmd.ExecuteReader
-        Do While rdr.Read()
-            cbogrouppolicy.Items.Add(rdr(0))
-        Loop
-        rdr.Close()
+        frmaddgrouppolicy.fill_grouppolicycombo(cbogrouppolicy)
         If strtemptext = "e" Then
-            cmd = New OleDbCommand("select * from Accprofile where qid=? and userstatus=yes and AnsCor=No and proftype='ancp'", con)
+            Dim cmd As OleDbCommand = New OleDbCommand("select * from Accprofile where qid=? and userstatus=yes and AnsCor=No and proftype='ancp'", con)
             cmd.Parameters.AddWithValue("@qid", gcurqid)
-            rdr = cmd.ExecuteReader
+            Dim rdr As OleDbDataReader = cmd.ExecuteReader
             If rdr.Read() Then
                 txtname.Text = rdr(0)
                 rdoaaa.Checked = rdr(1) = "AAA"
