@@ -13,7 +13,7 @@ Public Class frminterfacefeatureedit
     End Sub
 
     Private Sub frminterfacefeatureedit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim cmd As New OleDb.OleDbCommand("select ip,mask,int_status from " & riptbl & " where ref=? and int_name=?", con)
+        Dim cmd As New OleDb.OleDbCommand("select ip,mask,int_status,bandwidth,keepalive,clock_rate from " & riptbl & " left join int_det on (" & riptbl & ".ref=int_det.ref and " & riptbl & ".int_name=int_det.int_name) where " & riptbl & ".ref=? and " & riptbl & ".int_name=?", con)
         cmd.Parameters.AddWithValue("?", intref)
         cmd.Parameters.AddWithValue("?", strintname)
         Dim rd As OleDb.OleDbDataReader = cmd.ExecuteReader
@@ -25,6 +25,12 @@ Public Class frminterfacefeatureedit
             Controls.Find("txtsubnetmask" & i + 1, True)(0).Text = ipparts(i + 4)
         Next
         cbointstatus.Text = If(rd(2), "Enable", "Disable")
+        ' Bandwidth, keepalive and clock rate not set yet ("Not Set" or "UA") leave their boxes empty.
+        Dim boxes() As TextBox = {txtbandwidth, txtkeepalives, txtclockrate}
+        For i As Integer = 0 To 2
+            Dim strvalue As String = rd(i + 3) & ""
+            boxes(i).Text = If(strvalue = "Not Set" Or strvalue = "UA", "", strvalue)
+        Next
         rd.Close()
     End Sub
 
@@ -41,14 +47,18 @@ Public Class frminterfacefeatureedit
             Exit Sub
         End If
         ' route_ip keeps the status as yes/no, int_det as up/down; a device without int_det rows
-        ' updates none there.
+        ' updates none there. An empty bandwidth, keepalive or clock rate box leaves its column as it was.
         Dim objstatus() As Object = {cbointstatus.Text = "Enable", If(cbointstatus.Text = "Enable", "up", "down")}
-        Dim strupdate() As String = {riptbl & " set ip=?,mask=?,int_status=?", "int_det set ip_address=?,mask_address=?,shutdown=?"}
+        Dim strupdate() As String = {riptbl & " set ip=?,mask=?,int_status=?", "int_det set ip_address=?,mask_address=?,shutdown=?,bandwidth=iif(?='',bandwidth,?),keepalive=iif(?='',keepalive,?),clock_rate=iif(?='',clock_rate,?)"}
         For i As Integer = 0 To 1
             Dim cmd As New OleDb.OleDbCommand("update " & strupdate(i) & " where ref=? and int_name=?", con)
             cmd.Parameters.AddWithValue("?", ipadd)
             cmd.Parameters.AddWithValue("?", ipmask)
             cmd.Parameters.AddWithValue("?", objstatus(i))
+            For Each box As TextBox In If(i = 1, {txtbandwidth, txtkeepalives, txtclockrate}, New TextBox() {})
+                cmd.Parameters.AddWithValue("?", box.Text)
+                cmd.Parameters.AddWithValue("?", box.Text)
+            Next
             cmd.Parameters.AddWithValue("?", intref)
             cmd.Parameters.AddWithValue("?", strintname)
             cmd.ExecuteNonQuery()

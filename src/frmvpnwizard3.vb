@@ -41,7 +41,7 @@ Public Class frmvpnwizard3
     ' The chosen network of the device's interfaces comes back as the local network.
     Private Sub butbrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butbrowse.Click
         Dim fbrowse As New frmbrowsevpnsitetositelocalnetw
-        If fbrowse.ShowDialog() = DialogResult.OK Then txtlocalnetwork.Text = fbrowse.lstnetwork.Text
+        If fbrowse.ShowDialog() = DialogResult.OK And fbrowse.lstnetwork.SelectedIndex >= 0 Then txtlocalnetwork.Text = fbrowse.lstnetwork.Text
     End Sub
 
     Private Sub butcancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butcancel.Click

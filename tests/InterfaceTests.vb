@@ -35,10 +35,15 @@ Public Class InterfaceTests
         edit.txtipadd1.Text = "10" : edit.txtipadd2.Text = "0" : edit.txtipadd3.Text = "0" : edit.txtipadd4.Text = "1"
         edit.txtsubnetmask1.Text = "255" : edit.txtsubnetmask2.Text = "0" : edit.txtsubnetmask3.Text = "0" : edit.txtsubnetmask4.Text = "0"
         edit.cbointstatus.Text = "Enable"
+        edit.txtbandwidth.Text = "1544" : edit.txtkeepalives.Text = "30"
         edit.butok.PerformClick()
         RaiseActivated(list)
         Assert.Equal("10.0.0.1|Up", list.dginterfacecon.Rows(2).Cells(1).Value & "|" & list.dginterfacecon.Rows(2).Cells(4).Value)
-        Assert.Equal("10.0.0.1|255.0.0.0|up", String.Join("|", QueryLab("select ip_address, mask_address, shutdown from int_det where int_name='Ethernet0/2'").Rows(0).ItemArray))
+        Assert.Equal("10.0.0.1|255.0.0.0|up|1544|30|UA", String.Join("|", QueryLab("select ip_address, mask_address, shutdown, bandwidth, keepalive, clock_rate from int_det where int_name='Ethernet0/2'").Rows(0).ItemArray))
+        list.Close()
+        edit = EditEthernet02(list)
+        Assert.Equal("1544|30|", edit.txtbandwidth.Text & "|" & edit.txtkeepalives.Text & "|" & edit.txtclockrate.Text)
+        edit.Close()
         list.Close()
         mainform.Close()
     End Sub
