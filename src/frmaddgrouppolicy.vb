@@ -18,8 +18,7 @@ Public Class frmaddgrouppolicy
         Dim cmd As OleDbCommand
         ' When gblnuserres is True nothing is checked or saved, and the form just closes.
         If gblnuserres = False Then
-            ' 1 to 40 ASCII letters or digits, as condfor_groupname of the sibling forms.
-            If Len(txtname.Text) > 40 Or Not txtname.Text Like "[A-Za-z0-9]*" Or txtname.Text Like "*[!A-Za-z0-9]*" Then
+            If frmclientlessvpn.condfor_groupname(txtname.Text) = False Then
                 MsgBox("Enter valid group policy name,up to 40 characters", , "GUI")
                 txtname.Focus()
                 Exit Sub

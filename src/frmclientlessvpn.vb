@@ -53,7 +53,7 @@ Public Class frmclientlessvpn
     ''' Accepts only ASCII letters and digits, up to 40 characters. An empty name returns False
     ''' because the loop never sets blnvalid; "abc-1" stops at "-".
     ''' </summary>
-    Private Function condfor_groupname(ByVal strpoolname As String) As Boolean
+    Friend Shared Function condfor_groupname(ByVal strpoolname As String) As Boolean
         Dim ascii As Integer
         Dim strchar As String
         Dim blnokay As Boolean = True
