@@ -32,7 +32,7 @@ Public Class frmaddgrouppolicy
             cmd = New OleDbCommand("insert into group_policy values(?,?,?,?,?,?,?,yes,no)", con)
             cmd.Parameters.AddWithValue("@gpname", txtname.Text)
             cmd.Parameters.AddWithValue("@gptype", cbotype.Text)
-            cmd.Parameters.AddWithValue("@tunnelprot", strtunnel)
+            cmd.Parameters.AddWithValue("@tunnelprot", If(strtunnel, ""))
             cmd.Parameters.AddWithValue("@dnsservers", txtdnsservers.Text)
             cmd.Parameters.AddWithValue("@winsservers", txtwinservers.Text)
             cmd.Parameters.AddWithValue("@domainname", txtdomainname.Text)

@@ -21,9 +21,19 @@ Public Class GroupPolicyTests
         Assert.True(dlg.chkipsecikev2.Checked)
         Assert.False(dlg.chksslvpnclient.Checked)
         dlg.cbotype.Text = "External"
+        dlg.chkclientless.Checked = False
+        dlg.chkipsecikev2.Checked = False
         dlg.butok.PerformClick()
         RaiseActivated(list)
-        Assert.Equal("External", list.dgremotevpnconf.Rows.Cast(Of DataGridViewRow).Single().Cells(1).Value)
+        row = list.dgremotevpnconf.Rows.Cast(Of DataGridViewRow).Single()
+        Assert.Equal("External", row.Cells(1).Value)
+        row.Selected = True
+        list.butedit.PerformClick()
+        dlg = Application.OpenForms.OfType(Of frmaddgrouppolicy).Single()
+        Assert.Equal("GP1", dlg.txtname.Text)
+        Assert.False(dlg.chkclientless.Checked Or dlg.chksslvpnclient.Checked Or dlg.chkipsecikev2.Checked)
+        dlg.butok.PerformClick()
+        RaiseActivated(list)
         Assert.True(list.butadd.Enabled)
         list.Close()
         mainform.Close()
