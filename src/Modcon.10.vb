@@ -18,6 +18,7 @@ Partial Module Modcon
         Dim rtrntrueflag As Boolean
         ' ExecuteReader needs con to be open already. The reader is closed once the loop ends.
         rdder = accmndsyn.ExecuteReader
+        Try
         While rdder.Read
             ' Column 1 is compared with the token. Rows are read in table order, and for most arms
             ' the first matching row decides the result.
@@ -736,9 +737,11 @@ Partial Module Modcon
 
             End If
         End While
+        Finally
         ' The flag is returned after the reader is closed. When no arm ran, the flag keeps its
         ' default of False.
         rdder.Close()
+        End Try
         Return rtrntrueflag
     End Function
 End Module
