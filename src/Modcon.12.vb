@@ -49,6 +49,7 @@ Partial Module Modcon
         cmd = New OleDbCommand("SELECT [" & rdevtble & "].[dev_no]  FROM " & rdevtble & " where [" & rdevtble & "].[dev_name] = ? ", con)
         cmd.Parameters.AddWithValue("?", If(deviceused, ""))
         reader = cmd.ExecuteReader()
+        Try
         ' rdevtble is tried first; the device table is used only when rdevtble has no matching
         ' name.
         If reader.HasRows Then
@@ -57,6 +58,7 @@ Partial Module Modcon
         Else
             ' If neither table holds the name, dev_num stays 0 and the row is still inserted with
             ' that number.
+            reader.Close()
             cmd = New OleDbCommand("select * from device where Device_Name = ?", con)
             cmd.Parameters.AddWithValue("?", If(deviceused, ""))
             reader = cmd.ExecuteReader()
@@ -65,8 +67,10 @@ Partial Module Modcon
                 dev_num = reader.Item(0)
             End If
         End If
-        ' The reader is closed before the insert reuses con.
-        reader.Close()
+        Finally
+            ' The reader is closed before the insert reuses con.
+            reader.Close()
+        End Try
         cmd = New OleDbCommand("insert into stp_portinfo(devnum,devname,ports) values(?,?,?)", con)
         cmd.Parameters.AddWithValue("?", dev_num)
         cmd.Parameters.AddWithValue("?", If(deviceused, ""))
@@ -492,7 +496,7 @@ Partial Module Modcon
                             ' The first seven groups are each required to be 1-4 characters and
                             ' equal to zero. Group 7 is compared to 1 but is not length-checked by
                             ' this loop.
-                            If dataarr(i) = 0 And dataarr(7) = 1 Then
+                            If IsNumeric(dataarr(i)) AndAlso IsNumeric(dataarr(7)) AndAlso (dataarr(i) = 0 And dataarr(7) = 1) Then
                                 valid_ipv6add = True
                             ElseIf checkzero Like "[2-9 a-e A-E]" Then
                                 valid_ipv6add = checkforipv6_hexenry(straddr)
@@ -579,6 +583,7 @@ Partial Module Modcon
                                             v1 = Microsoft.VisualBasic.Right(v1, Len(v1) - 1)
                                         End If
                                     Next
+                                    If Not validIPv6Addr Then Exit For
                                 Else
                                     validIPv6Addr = False
                                     Exit For
