@@ -369,6 +369,8 @@ Partial Module Modcon
                                         Exit For
                                     End If
                                 Next x
+                            Else
+                                valaddressvalue = False
                             End If
                         Else
                             If UBound(strparts) = 0 Then
@@ -466,6 +468,8 @@ Partial Module Modcon
                             validateipaddandmask = False
                             Exit For
                         End If
+                    Else
+                        Exit For
                     End If
 
                 Next x
