@@ -134,9 +134,9 @@ Partial Module Modcon
 
         If showquery = "show clock" Then
             dateval = Date.Now()
-            ' The hour, minute and second fields are not zero-padded, so five minutes past prints
-            ' as "5", not "05". "h" is the 12-hour clock, and no AM/PM marker is printed.
-            buffer1 = dateval.ToString("h:m:s dddd, dd MMMM yyyy") & vbCrLf
+            ' The hour, minute and second fields are zero-padded, so five minutes past prints
+            ' as "05". "HH" is the 24-hour clock, so no AM/PM marker is needed.
+            buffer1 = dateval.ToString("HH:mm:ss dddd, dd MMMM yyyy") & vbCrLf
             Exit Sub
         End If
 
@@ -438,6 +438,7 @@ Partial Module Modcon
         Dim nexthopdev As String, nexthopip As String
         Dim addstr As String
         Dim cefstr As String = ""
+        Dim mplsfound As Boolean = False
         nexthopip = ""
         netmask = ""
         addstr = ""
@@ -455,15 +456,17 @@ Partial Module Modcon
         Do While datareader.Read()
             intname = CStr(datareader.Item(0))      '------storing the name of the interface in intname
             If checkmplsenabled(CStr(datareader.Item(0)), cnt, deviceused) = True Then
+                mplsfound = True
                 nexthopdev = CStr(datareader.Item(1))
                 nexthopip = CStr(datareader.Item(2))
                 cefstr = cefstr & fetch_negipnetworkaddrdet1(nexthopdev, nexthopip, intname)
-            Else
-                cefstr = "" '-----to reset the result to null string so that when there is no mpls enabled devices
-                '------on an interface then no result will be displayed
             End If
         Loop
         datareader.Close()
+        If Not mplsfound Then
+            cefstr = "" '-----to reset the result to null string so that when there is no mpls enabled devices
+            '------on any interface then no result will be displayed
+        End If
         ' Local prefixes are gathered only when at least one CEF row was produced.
         If cefstr <> "" Then
             ipcomd = New OleDbCommand("select ip,mask from " & riptbl & " where ref=" & _
@@ -507,10 +510,10 @@ Partial Module Modcon
                 tacacsstr = ""
             Else
                 ' The server name is padded to 18 columns before "primary". For example, an
-                ' 8-character server gets 10 spaces. A name longer than 18 characters makes Space
-                ' receive a negative count, which throws. Timeout and retransmit are fixed text,
+                ' 8-character server gets 10 spaces. A name of 18 characters or more gets a single
+                ' space. Timeout and retransmit are fixed text,
                 ' not read from the table.
-                tacacsstr = "TACACS Configuration:" & vbCrLf & "---------------------" & vbCrLf & "Key        = " & keyval & vbCrLf & "Timeout    = 5 seconds" & vbCrLf & "Retransmit = 2 times" & vbCrLf & "Server            (Status)" & vbCrLf & "--------------------------" & vbCrLf & dataval & Space(18 - Len(dataval)) & "primary"
+                tacacsstr = "TACACS Configuration:" & vbCrLf & "---------------------" & vbCrLf & "Key        = " & keyval & vbCrLf & "Timeout    = 5 seconds" & vbCrLf & "Retransmit = 2 times" & vbCrLf & "Server            (Status)" & vbCrLf & "--------------------------" & vbCrLf & dataval & Space(Math.Max(1, 18 - Len(dataval))) & "primary"
             End If
         Else
             tacacsstr = ""
@@ -534,9 +537,8 @@ Partial Module Modcon
             If (dataval = 0) Then
                 privstring = "privilege level is not set"
             Else
-                privstring = "privilege level is not set"
+                privstring = "Current privilege level is " & dataval
             End If
-            privstring = "Current privilege level is " & dataval
         Else
             ' A device with no aaaservtbl row reports that no privilege level is set.
             privstring = "privilege level is not set"
