@@ -188,6 +188,7 @@ Partial Module Modcon
 
         Else
             msg = "MPLS is not configured on the interface or MPLS protocol LDP is not configured"
+            dr.Close()
 
         End If
 
@@ -378,7 +379,8 @@ Partial Module Modcon
             ' setdevnameforloop grows one slot ahead of its data, so every loop over it stops at
             ' UBound - 1.
             setdevnameforloop(UBound(setdevnameforloop)) = devn
-            cmd1 = New OleDbCommand("insert into temppvst(rootswitch,devname,ports,desport,vlannum) values(" & True & ",'" & brdgdevname & "','" & dr(0) & "'," & True & "," & spvlannum & ")")
+            cmd1 = New OleDbCommand("insert into temppvst(rootswitch,devname,ports,desport,vlannum) values(" & True & ",'" & brdgdevname & "','" & dr(0) & "'," & True & "," & spvlannum & ")", con)
+            cmd1.ExecuteNonQuery()
 
             ReDim Preserve setdevnameforloop(UBound(setdevnameforloop) + 1)
 
@@ -421,6 +423,8 @@ Partial Module Modcon
                         End If
                     Next
 
+                    ReDim setbridgpriority(0)
+                    ReDim macaddressvalue(0)
                     setdevindex = functofnddevid(dr(1))
                     cmd1 = New OleDbCommand("select int_name,next_hop_devname,next_hop_intname from temptbl where ref=" & setdevindex & " and next_hop_devname<>'UA' order by next_hop_devname", con)
                     dr1 = cmd1.ExecuteReader
@@ -440,6 +444,7 @@ Partial Module Modcon
 
                                     macaddressvalue(UBound(macaddressvalue)) = functofndmacadd(dr1(1))
                                     ReDim Preserve macaddressvalue(UBound(macaddressvalue) + 1)
+                                    dr2.Close()
                                     Exit For
                                 End If
                                 dr2.Close()
@@ -503,10 +508,12 @@ Partial Module Modcon
                                     cmd.Parameters.AddWithValue("?", dr1(0))
                                     cmd.ExecuteNonQuery()
                                 End If
+                                dr1.Close()
 
 
                             End If
                         End If
+                        dr2.Close()
                     Else
 
                         ' With a non-default lowest priority, the device holding that priority is
@@ -530,6 +537,7 @@ Partial Module Modcon
                                 cmd.Parameters.AddWithValue("?", dr1(0))
                                 cmd.ExecuteNonQuery()
                             End If
+                            dr1.Close()
                         End If
                     End If
 
@@ -537,6 +545,7 @@ Partial Module Modcon
 
 
             Loop
+            dr.Close()
         Next
 
     End Sub
