@@ -39,10 +39,11 @@ Partial Module Modcon
                 ' Blocking is taken as the remainder of a fixed 16-port switch. For example, 5
                 ' counted ports gives 11 blocking.
                 intblocked = 16 - intton
-                strtemp = strtemp & vbCrLf & "VLAN1     " & intblocked & Space(11 - Len(intblocked)) & "0           0         " & intton & Space(13) & 16
+                strtemp = strtemp & vbCrLf & "VLAN1     " & intblocked & Space(11 - Len(CStr(intblocked))) & "0           0         " & intton & Space(13) & 16
                 strtemp = strtemp & vbCrLf & "------------------------------------------------------------------"
-                strtemp = strtemp & vbCrLf & "1 VLAN    " & intblocked & Space(11 - Len(intblocked)) & "0           0         " & intton & Space(13) & 16
+                strtemp = strtemp & vbCrLf & "1 VLAN    " & intblocked & Space(11 - Len(CStr(intblocked))) & "0           0         " & intton & Space(13) & 16
             End If
+            dr.Close()
         End If
         buffer1 = strtemp & vbCrLf
     End Sub
@@ -51,6 +52,7 @@ Partial Module Modcon
         Dim rowno, intrtrootvlan, spvlannum, intfwd, intton As Integer
         Dim strblocked As String = ""
         Dim strrootswitch As String = ""
+        Dim strvlanroot As String = ""
         Dim strvlanname, strroot, strswmode, roottemp As String
         Dim cmd As System.Data.OleDb.OleDbCommand
         Dim dr, rrdr As System.Data.OleDb.OleDbDataReader
@@ -80,12 +82,14 @@ Partial Module Modcon
             '''''''root switch'''''''''''''''''''''''''''''''''''''''''
             cmd = New OleDb.OleDbCommand("select devname from temppvst where vlannum=" & spvlannum & " and rootswitch=Yes", con)
             rrdr = cmd.ExecuteReader
+            strvlanroot = ""
             If rrdr.HasRows Then
                 rrdr.Read()
-                strrootswitch = rrdr(0)
+                strvlanroot = rrdr(0)
+                strrootswitch = strvlanroot
             End If
             rrdr.Close()
-            If strrootswitch = deviceused Then
+            If strvlanroot = deviceused Then
                 If strroot <> "none" Then
                     strroot = strroot & "," & strvlanname
                 Else
@@ -130,7 +134,6 @@ Partial Module Modcon
             str = "Switch is in " & swmode & " mode" & vbCrLf & "Root switch for vlans: " & strtemp & vbCrLf & "Portfast is " & portfast & " for bridge." & vbCrLf & "UplinkFast is " & uplinkfast & vbCrLf & "Backbonefast is " & backbfast & vbCrLf & vbCrLf & "Summary of connected spanning tree ports by vlan" & vbCrLf & "Name      Blocking   Listening   Learning  Forwarding   STP Active"
         End If
         buffer1 = str
-        buffer1 = buffer1 & vbCrLf & str
 
         strtemp2 = functoret_blkedandfwdport()
 
@@ -166,7 +169,10 @@ Partial Module Modcon
             If spdr.HasRows Then
                 spdr.Read()
                 ifNotfnd = spdr(0)
+            Else
+                ifNotfnd = False
             End If
+            spdr.Close()
             ' Only VLANs with spanning tree enabled on this device add a row and count toward
             ' rotherports.
             If ifNotfnd Then
@@ -201,6 +207,7 @@ Partial Module Modcon
                 buffer1 = buffer1 & vbCrLf & vlanstring
             End If
         End While
+        dr.Close()
 
         If rotherports = 0 Then
             intton = rtfwdandblked + totalfwdandblkingports
@@ -211,7 +218,6 @@ Partial Module Modcon
         Else
             intton = rtfwdandblked + totalfwdandblkingports
             rotherports = rotherports + 1
-            buffer1 = buffer1 & vbCrLf & vlanstring
             ' The label counts the enabled PVST VLANs plus one, because VLAN1 was printed
             ' separately by functoret_blkedandfwdport. Totals are sums over the enabled VLANs
             ' only.
@@ -255,8 +261,11 @@ Partial Module Modcon
                 Else
                     intblked = intblked + 1
                 End If
+                prdr.Close()
             End If
+            dr.Close()
         End While
+        pvstdr.Close()
 
         ' The result is forwarding and blocked counts, for example "3#1".
         Return intfwd & "#" & intblked
@@ -387,6 +396,7 @@ Partial Module Modcon
                 pfast = "disabled"
             End If
         End If
+        dr.Close()
 
         ' With no stp_info row all three parts stay empty and the result is "##". Split still
         ' yields three elements, so callers can index 0 to 2 safely.
@@ -410,6 +420,7 @@ Partial Module Modcon
                     Call proctosel_desport_forpvst1(vlannum)
                     Call display_spanningtree_pvstinfo(vlannum)
                 Else
+                    dr.Close()
                     Return
                 End If
             End If
@@ -480,6 +491,12 @@ Partial Module Modcon
         Dim ifp As Long
         Dim h1, h2 As String
         devind = functofnddevid(deviceused)
+        Dim rtname As String = Split(strpvstinfo, "#")(0)
+        Dim rttimers() As String = Split(functofindtimedelay(rtname, vlannum), "#")
+        ifp = func_tofindpriority(rtname, vlannum)
+        inthtm = rttimers(0)
+        intfwt = rttimers(1)
+        intmxa = rttimers(2)
         txt = "VLAN000" & vlannum & vbCrLf & "Spanning tree enabled protocol ieee" & vbCrLf & "Root ID Priority " & ifp & vbCrLf & "Address " & rtmacaddr & vbCrLf & "Cost 19" & vbCrLf & "Hello Time " & inthtm & " sec Max Age " & intmxa & " sec Forward Delay " & intfwt & " sec"
         buffer1 = buffer1 & vbCrLf & txt
         strval = functofndmacadd(deviceused)
@@ -531,7 +548,7 @@ Partial Module Modcon
             cnt = CStr(intpriority)
             ' cnt becomes the digit count of the priority, used to pad the Prio column to 10. For
             ' example, 128 gives 3 digits and 7 spaces.
-            cnt = Len(cnt)
+            cnt = Len(CStr(intpriority))
 
             cmd = New OleDb.OleDbCommand("select next_hop_devname from temptbl where int_name=? and ref=" & tmpdevind, con)
             cmd.Parameters.AddWithValue("@int_name", strdes)
@@ -553,7 +570,9 @@ Partial Module Modcon
                 End If
                 pvstdr.Close()
             End If
+            prdr.Close()
         End While
+        dr.Close()
         ' Lines for the remaining designated ports come from display_otherdesportdet and are
         ' appended after a line break.
         str = str & vbCrLf & display_otherdesportdet(tmpdevind, vlannum)

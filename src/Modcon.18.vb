@@ -32,9 +32,8 @@ Partial Module Modcon
             End If
             dr.Close()
             pidlen = CInt(CStr(rd_desportcost))
-            ' Len on an Integer returns its storage size, not its digit count, so pidlen is 4 for
-            ' any priority and the Space(10 - pidlen) gap after the priority is always six spaces.
-            pidlen = Len(pidlen)
+            ' pidlen is the digit count of the cost, which sets the Space(10 - pidlen) gap after it.
+            pidlen = Len(CStr(pidlen))
             com = New OleDbCommand("select ports from temppvst where devname=? and ports=? and vlannum=" & vlannum, con)
             com.Parameters.AddWithValue("@devname", If(deviceused, ""))
             com.Parameters.AddWithValue("@ports", If(tmpport(j), ""))
@@ -97,7 +96,7 @@ Partial Module Modcon
             End If
             dr1.Close()
             pidlen = CInt(CStr(rd_rootportcost))
-            pidlen = Len(pidlen)
+            pidlen = Len(CStr(pidlen))
             com = New OleDbCommand("select next_hop_devname from temptbl where int_name=? and ref=" & tmpdevind, con)
             com.Parameters.AddWithValue("@int_name", If(rd_pid, ""))
             dr1 = com.ExecuteReader
@@ -167,7 +166,7 @@ Partial Module Modcon
             End If
             dr.Close()
             pidlen = CInt(CStr(rd_portpriority))
-            pidlen = Len(pidlen)
+            pidlen = Len(CStr(pidlen))
             com = New OleDbCommand("select next_hop_devname from temptbl where int_name=? and ref=" & rtdevind, con)
             com.Parameters.AddWithValue("@int_name", If(rtswintnm, ""))
             dr = com.ExecuteReader
