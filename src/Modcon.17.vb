@@ -497,7 +497,7 @@ Partial Module Modcon
         inthtm = rttimers(0)
         intfwt = rttimers(1)
         intmxa = rttimers(2)
-        txt = "VLAN000" & vlannum & vbCrLf & "Spanning tree enabled protocol ieee" & vbCrLf & "Root ID Priority " & ifp & vbCrLf & "Address " & rtmacaddr & vbCrLf & "Cost 19" & vbCrLf & "Hello Time " & inthtm & " sec Max Age " & intmxa & " sec Forward Delay " & intfwt & " sec"
+        txt = "VLAN" & vlannum.ToString("0000") & vbCrLf & "Spanning tree enabled protocol ieee" & vbCrLf & "Root ID Priority " & ifp & vbCrLf & "Address " & rtmacaddr & vbCrLf & "Cost 19" & vbCrLf & "Hello Time " & inthtm & " sec Max Age " & intmxa & " sec Forward Delay " & intfwt & " sec"
         buffer1 = buffer1 & vbCrLf & txt
         strval = functofndmacadd(deviceused)
         longval = func_tofindpriority(deviceused, vlannum)

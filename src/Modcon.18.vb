@@ -65,6 +65,7 @@ Partial Module Modcon
                 End If
                 dr1.Close()
             End If
+            dr.Close()
         Next
     End Function
     ''' <summary>
@@ -114,7 +115,9 @@ Partial Module Modcon
                     rd_rootport = rd_pid & Space(2) & "Altn    " & "BLK   " & "19" & "    " & rd_rootportcost _
                      & Space(10 - pidlen) & "P2p"
                 End If
+                dr2.Close()
             End If
+            dr1.Close()
         Loop
         dr.Close()
         Return rd_rootport
@@ -143,7 +146,7 @@ Partial Module Modcon
         Dim str As String
 
         ' For vlannum 1 the heading reads VLAN0001.
-        rd_interface = "VLAN000" & vlannum & vbCrLf & "Spanning tree enabled protocol ieee" & vbCrLf & "Root ID Priority " & ridval & vbCrLf & "Address " & rtmacaddr & vbCrLf & "Cost 19" & vbCrLf & "Hello Time " & holdtime & " sec Max Age " & maxage & " sec Forward Delay " & fstimer & " sec"
+        rd_interface = "VLAN" & vlannum.ToString("0000") & vbCrLf & "Spanning tree enabled protocol ieee" & vbCrLf & "Root ID Priority " & ridval & vbCrLf & "Address " & rtmacaddr & vbCrLf & "Cost 19" & vbCrLf & "Hello Time " & holdtime & " sec Max Age " & maxage & " sec Forward Delay " & fstimer & " sec"
         ' This starts buffer1 afresh, so it must run before the other display routines append to
         ' it.
         buffer1 = rd_interface
@@ -394,10 +397,12 @@ Partial Module Modcon
                 com = New OleDbCommand("delete from temppvst where devname=? and ports=? and vlannum = " & vlannum, con)
                 com.Parameters.AddWithValue("@devname", If(tmpdevname1, ""))
                 com.Parameters.AddWithValue("@ports", If(tmpintname1, ""))
+                com.ExecuteNonQuery()
                 com = New OleDbCommand("insert into temppvst(devname,ports,desport,vlannum) values" & _
                                         "(?,?," & CStr(True) & "," & vlannum & ")", con)
                 com.Parameters.AddWithValue("@devname", If(tmpdevname1, ""))
                 com.Parameters.AddWithValue("@ports", If(tmpintname1, ""))
+                com.ExecuteNonQuery()
             Else
                 com = New OleDbCommand("delete from temppvst where devname=? and ports=? and vlannum=" & vlannum, con)
                 com.Parameters.AddWithValue("@devname", If(tmpdevname2, ""))
@@ -440,8 +445,10 @@ Partial Module Modcon
                         ReDim Preserve rtswprio(UBound(rtswprio) + 1)
                         macaddarr(UBound(macaddarr)) = functofndmacadd(dr(1))
                         ReDim Preserve macaddarr(UBound(macaddarr) + 1)
+                        dr1.Close()
                         Exit For
                     End If
+                    dr1.Close()
                 End If
             Next
             ' dr(2) is the interface on tmpdevname1 that faces tmpnxthopdev.
@@ -500,7 +507,7 @@ Partial Module Modcon
                 End If
                 dr2.Close()
             End If
-            dr.Close()
         End If
+        dr.Close()
     End Sub
 End Module
