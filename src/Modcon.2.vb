@@ -43,7 +43,7 @@ Partial Module Modcon
             ' exact match on the whole word is looked up instead, so "ip" can still resolve when
             ' longer commands also start with it.
             If cmdstofindout = "ip" Or cmdstofindout = "dial" Or cmdstofindout = "dialer" Then
-                Dim cmd_new As New OleDb.OleDbCommand("SELECT * From tblsublabcmds WHERE command = '" & cmdstofindout & "' and commandprompt = '" & Trim(prompt) & "' And ref = " & dev_used_ind, con)
+                Dim cmd_new As New OleDb.OleDbCommand("SELECT * From tblsublabcmds WHERE command = '" & cmdstofindout & "' and commandprompt = '" & IIf(strdocmd = "do" And (prompt <> "#" And prompt <> ">"), docmdpmt, Trim(prompt)) & "' And ref = " & dev_used_ind, con)
                 Dim cmdread As OleDb.OleDbDataReader = cmd_new.ExecuteReader
                 If cmdread.HasRows Then
                     cmdread.Read()
@@ -55,6 +55,8 @@ Partial Module Modcon
                     cmdread.Close()
 
                     checkthecommand_inseclevel(cmdtypedsplit(1), tblind(0), prompttemp, strdocmd, docmdpmt)
+                Else
+                    cmdread.Close()
                 End If
             Else
                 incompcmd = False
@@ -283,7 +285,7 @@ Partial Module Modcon
             ' sorted by command.
             checkthecondwhen_iiszero_forthirdlevel(str_option_sel, prompttemp)
 
-        ElseIf cmdnmbr >= 2 And Trim(cmdtypd_strcnt) = "vlan" Then
+        ElseIf cmdnmbr >= 2 And Trim(cmdtypd_strcnt) <> "vlan" Then
 
 
             incompcmd = False

@@ -287,7 +287,7 @@ Partial Module Modcon
             cmdfnd = False
             alwdcmds = "SELECT * From tblsublabcmds3 WHERE tblsublabcmds3.command like '" + questionmark + "' and ref in (SELECT tblsublabcmds2.tbl_index From tblsublabcmds2 WHERE tblsublabcmds2.tbl_index  like '" & tblind(2) & "' and ref in (SELECT tblsublabcmds1.tbl_index  From tblsublabcmds1 WHERE tblsublabcmds1.tbl_index like '" & tblind(1) & "' and ref in (select tblsublabcmds.tbl_index from tblsublabcmds where tblsublabcmds.tbl_index like '" & tblind(0) & "' and tblsublabcmds.ref = " & dev_used_ind & " )))" ' allowede commands from table
             checkthecondwhen_iiszero_forfourthlevel(alwdcmds, prompttemp)
-        ElseIf prms >= 2 And Trim(cmdtyp) = "vlan" Then
+        ElseIf prms >= 2 And Trim(cmdtyp) <> "vlan" Then
             incompcmd = False
             cmdfnd = True
             cmdstatus = True
