@@ -59,7 +59,7 @@ Partial Module Modcon
             End If
             dbread.Close()
         Else
-            ' Matches the lowest value against port_priority in stp_info. The result is Nothing
+            ' Matches the lowest value against switch_priority in stp_info. The result is Nothing
             ' when no row matches, and VB string equality treats that as "".
             tmpdevnam = functofinddevname(tmempp)
             If tmpdevnam = tmpdevname1 Then
@@ -84,7 +84,7 @@ Partial Module Modcon
     Private Function functofinddevname(ByVal priority As Long) As String
         Dim dbcmd As OleDbCommand
         Dim dbread As OleDbDataReader
-        dbcmd = New OleDbCommand("select devname from stp_info where port_priority=" + CStr(priority), con)
+        dbcmd = New OleDbCommand("select devname from stp_info where switch_priority=" + CStr(priority), con)
         dbread = dbcmd.ExecuteReader()
         If dbread.HasRows Then
             dbread.Read()
@@ -106,6 +106,7 @@ Partial Module Modcon
             ' Switches missing from stp_info count as the default 32768.
             findswitchpriority = 32768
         End If
+        dbread.Close()
     End Function
 
     ''' <summary>
@@ -143,6 +144,7 @@ Partial Module Modcon
             dbread.Read()
             switch_priority1 = dbread.Item(0)
         End If
+        dbread.Close()
         ' A device missing from stp_info leaves its priority at 0, which counts as lowest here.
         If switch_priority < switch_priority1 Then
             dbcmd = New OleDbCommand("delete from tempstp where devname=? and ports=?", con)
@@ -259,12 +261,13 @@ Partial Module Modcon
                             dbcmd.Parameters.AddWithValue("?", dbread.Item(0))
                             dbcmd.ExecuteNonQuery()
                             dbcmd = New OleDbCommand("insert into temptbl(int_name,next_hop_devname,next_hop_intname,ref) values(?,?,?,?)", con)
-                            ' retint is "first#second". The second part is written as int_name and
-                            ' the first as next_hop_intname. When the neighbour has the lower MAC,
-                            ' the first part is the neighbour's interface.
-                            dbcmd.Parameters.AddWithValue("?", tmpstr(1))
+                            ' retint is "first#second". When the neighbour has the lower MAC, the
+                            ' first part is the neighbour's interface, otherwise the local one. The
+                            ' local part is written as int_name and the other as next_hop_intname.
+                            Dim locpart As Integer = If(find_macaddressof_switch(CStr(dbread1.Item(1))) < find_macaddressof_switch(CStr(dbread.Item(1))), 1, 0)
+                            dbcmd.Parameters.AddWithValue("?", tmpstr(locpart))
                             dbcmd.Parameters.AddWithValue("?", dbread1.Item(1))
-                            dbcmd.Parameters.AddWithValue("?", tmpstr(0))
+                            dbcmd.Parameters.AddWithValue("?", tmpstr(1 - locpart))
                             dbcmd.Parameters.AddWithValue("?", dbread.Item(0))
                             dbcmd.ExecuteNonQuery()
                             duplicate = True
@@ -284,9 +287,10 @@ Partial Module Modcon
                 ReDim Preserve tmparr(UBound(tmparr) + 1)
 
             End While
-
+            dbread1.Close()
 
         End While
+        dbread.Close()
 
     End Sub
 
@@ -326,11 +330,10 @@ Partial Module Modcon
         ' With no matching link the array holds only its initial 0, so the loop does not run and
         ' priority 0 is passed on.
         int_prio = int_prio_arr(0)
-        For i = 0 To UBound(int_prio_arr) - 1
+        For i = 1 To UBound(int_prio_arr) - 1
             ' StrComp turns both Longs into text, so it matches only equal numbers. The flag ends
-            ' True when the first entry is the lowest or the lowest is matched again later. For
-            ' example, [128,128] and [64,128] both pick the lowest interface name, while [128,64]
-            ' picks the port with priority 64.
+            ' True only when the lowest value is matched again later. For example, [128,128] picks
+            ' the lowest interface name, while [64,128] and [128,64] pick the port with priority 64.
             If StrComp(int_prio, int_prio_arr(i), CompareMethod.Text) = 0 Then
                 int_prio = int_prio_arr(i)
                 prio_flag = True
@@ -377,7 +380,7 @@ Partial Module Modcon
         dbread.Close()
 
         int_prio = int_prio_arr(0)
-        For i = 0 To UBound(int_prio_arr) - 1
+        For i = 1 To UBound(int_prio_arr) - 1
             If StrComp(int_prio, int_prio_arr(i), CompareMethod.Text) = 0 Then
                 int_prio = int_prio_arr(i)
                 prio_flag = True
@@ -387,9 +390,9 @@ Partial Module Modcon
             End If
         Next
         If prio_flag = True Then
-            Return functoret_switchinterface(devname, devname1, tmpdevind)
+            Return functoret_switchinterface(devname1, devname, tmpdevind)
         Else
-            Return functoret_switchinterface1(devname, devname1, tmpdevind, int_prio)
+            Return functoret_switchinterface1(devname1, devname, tmpdevind, int_prio)
         End If
     End Function
     Private Function functoret_switchinterface1(ByVal devname As String, ByVal devname1 As String, ByVal tmpdevind As Integer, ByVal smallpriority As Long) As String
@@ -543,6 +546,7 @@ Partial Module Modcon
                     dbread1.Read()
                     flag1 = dbread1.Item(0)
                 End If
+                dbread1.Close()
                 If flag1 = True Then
                     tmpbuf = tmpbuf & vbNewLine & retpvst
                 End If
