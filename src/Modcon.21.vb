@@ -122,6 +122,7 @@ Partial Module Modcon
                         fwdtime = 15
                     End If
                 End If
+                drrootswitchforpvst.Close()
                 ' The detail string comes back as priority#hello#forward#maxage, for example
                 ' "32768#2#15#20". Its index 1 is hello, 3 is max age and 2 is forward delay,
                 ' which is why the output below reads them out of order.
@@ -187,6 +188,7 @@ Partial Module Modcon
 
         End If
 
+        drrootswitchdet.Close()
         retval = mytime & "#" & hellotime & "#" & fwdtime & "#" & maxage
         functofindrootswitchdetforpvst = retval
     End Function
@@ -227,7 +229,7 @@ Partial Module Modcon
             Dim strrootswitch As String
             Dim secondcondstr As String
             strrootswitch = "select devnum,devname,switch_priority from pvst_info where switch_priority=" & _
-                      "(select min(switch_priority) from pvst_info where vlan_num=" & vlnum & ")"
+                      "(select min(switch_priority) from pvst_info where vlan_num=" & vlnum & ") and vlan_num=" & vlnum
             'if the root switch is not mentioned explicitly then checking is done for the root switch on the basis of lowest
             'switch priority and mac address.
             cmdrootswitchforpvst = New OleDbCommand(strrootswitch, con)
@@ -264,7 +266,7 @@ Partial Module Modcon
                     'if the root switch is not identified on the basis of switch priority and more
                     'that 1 switch is there for a given switch priority then the root switch is identified 
                     'on the basis of lowest mac address.
-                    cmdrootswitchforpvst = New OleDbCommand("select devname from pvst_info where vlan_num=" & vlnum, con)
+                    cmdrootswitchforpvst = New OleDbCommand("select devname from pvst_info where vlan_num=" & vlnum & " and switch_priority=" & no_of_swhavingsameprority, con)
 
                     drrootswitchforpvst = cmdrootswitchforpvst.ExecuteReader()
                     ' After this loop cniarray always ends in one unused empty slot, so real
@@ -306,8 +308,8 @@ Partial Module Modcon
                             ' A slot is added for every device even when it has no MAC row, so
                             ' cimarray(i) stays aligned with cniarray(i).
                             ReDim Preserve cimarray(UBound(cimarray) + 1)
+                            drrootswitchforpvst.Close()
                         Next
-                        drrootswitchforpvst.Close()
 
                         'asper the mac address of the switch root switch is find out
                         rootportmacaddress = cimarray(0)
@@ -315,7 +317,7 @@ Partial Module Modcon
                             ' Addresses are compared as strings, so the result is only meaningful
                             ' when all MACs share one text format. For example, "0001.0000.0001"
                             ' sorts before "0002.0000.0000".
-                            If cimarray(i) < rootportmacaddress Then
+                            If cimarray(i) <> "" AndAlso (rootportmacaddress = "" OrElse cimarray(i) < rootportmacaddress) Then
                                 rootportmacaddress = cimarray(i)
                             End If
                         Next
@@ -518,6 +520,7 @@ Partial Module Modcon
 
 
             End If
+            drrootswitchdet.Close()
 
         End If
         retval = macaddrofrootsw & "#" & mytime & "#" & hellotime & "#" & fwdtime & "#" & maxage
@@ -675,8 +678,10 @@ Partial Module Modcon
                     'if the root switch is not identified on the basis of switch priority and more
                     'that 1 switch is there for a given switch priority then the root switch is identified 
                     'on the basis of lowest mac address.
-                    cmdrootswitch = New OleDbCommand("select dev_name,mac_addr from switch_macaddr where mac_addr=" & _
-                     "(select min(mac_addr) from switch_macaddr)", con)
+                    cmdrootswitch = New OleDbCommand("select dev_name,mac_addr from switch_macaddr where dev_name in " & _
+                     "(select devname from stp_info where switch_priority=" & no_of_swhavingsameprority & ") and mac_addr=" & _
+                     "(select min(mac_addr) from switch_macaddr where dev_name in " & _
+                     "(select devname from stp_info where switch_priority=" & no_of_swhavingsameprority & "))", con)
                     drrootswitch = cmdrootswitch.ExecuteReader()
                     If drrootswitch.HasRows Then
                         drrootswitch.Read()
@@ -684,6 +689,7 @@ Partial Module Modcon
                         rootportmacaddress = drrootswitch(1)
 
                     End If
+                    drrootswitch.Close()
                 Else
                     ' A unique lowest priority decides the root, so only its MAC is needed.
                     If cnn = 1 Then
