@@ -83,9 +83,9 @@ Partial Module Modcon
         ' A transparent neighbor does not apply the VTP domain, so the check moves one hop further
         ' to the neighbor's own links.
         If nxtvtpmode = "transparent" Then
-            dev_conmmand = New OleDbCommand("SELECT int_name,next_hop_devname,next_hop_intname,next_hopip FROM " & rvblestble & _
-                    " INNER JOIN " & riptbl & " ON [" & rvblestble & "].[dev_no]=[" & riptbl & "].[ref] where [" & _
-                    rvblestble & "].[dev_name] = ? and next_hop_devname <>'UA'", con)
+            dev_conmmand = New OleDbCommand("SELECT int_name,next_hop_devname,next_hop_intname,next_hopip FROM " & rdevtble & _
+                    " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & _
+                    rdevtble & "].[dev_name] = ? and next_hop_devname <>'UA'", con)
             dev_conmmand.Parameters.AddWithValue("@dev_name", If(rnexthopdevname, ""))
 
             rdev_read = dev_conmmand.ExecuteReader
@@ -103,11 +103,12 @@ Partial Module Modcon
                 If dev_id = 2 Then
                     forvtpmode = fetch_vtpmode(rnexthopdevname)
                     forvtpdom = fetch_vtpdomainname(thirddevname)
-                    forvtppass = fetch_vtppass(rnexthopdevname)
-                    thirdtrunkmode = fetch_trunkmode(thirddevname, trunkin1strdev)
+                    forvtppass = fetch_vtppass(thirddevname)
+                    thirdtrunkmode = fetch_trunkmode(thirddevname, thirddev)
                 End If
 
             End While
+            rdev_read.Close()
 
 
         End If
@@ -276,6 +277,7 @@ Partial Module Modcon
                 vlanread = vlan_dev.ExecuteReader
                 vlanread.Read()
                 totalvlan = vlanread(0)
+                vlanread.Close()
 
         End Select
 
@@ -287,7 +289,7 @@ Partial Module Modcon
         disp_vtpsum_sty = "VTP Version" & Space(21) & ": 2" & vbNewLine & "Configuration Revision" & Space(10) & ": " & conf_Rev & vbNewLine & "Maximum VLANs supported locally" & Space(1) & ": 1005" & vbNewLine & _
                           "Number of existing VLANs" & Space(8) & ": " & totalvlan & vbNewLine & "VTP Operating Mode" & Space(14) & ": " & vtpmode & vbNewLine & "VTP Domain Name" & Space(17) & ": " & vtpdom & vbNewLine & _
                           "VTP Pruning Mode" & Space(16) & ": " & vtpprun & vbNewLine & "VTP V2 Mode" & Space(21) & ": Disabled" & vbNewLine & "VTP Traps Generation" & Space(12) & ": Disabled" & vbNewLine & _
-                          "MD5 digest" & Space(22) & ": <removed>" & vbNewLine & "Configuration last modified by 0.0.0.0 at " & Date.Now.ToString("dd-MM-yy") & " " & Date.Now.ToString("hh:mm:ss")
+                          "MD5 digest" & Space(22) & ": <removed>" & vbNewLine & "Configuration last modified by 0.0.0.0 at " & Date.Now.ToString("dd-MM-yy") & " " & Date.Now.ToString("HH:mm:ss")
 
         buffer1 = disp_vtpsum_sty & vbNewLine
 
