@@ -24,6 +24,7 @@ Partial Module Modcon
             vlan_no = CType(DataReader(0), Integer)
             vlan_name = CType(DataReader(1), String)
             iter1 = 1
+            no_of_port = 0
 
             Do While iter1 <= 12
                 varnm = "FastEthernet0/" & iter1 & "_vlan"
@@ -216,6 +217,7 @@ Partial Module Modcon
             DataReader.Read()
             dev_ind = CType(DataReader(0), Integer)
         Else
+            DataReader.Close()
             cmd = New OleDbCommand("select * from device where Device_Name = ?", con)
             cmd.Parameters.AddWithValue("@Device_Name", If(deviceused, ""))
 

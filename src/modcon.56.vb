@@ -271,6 +271,7 @@ Partial Module Modcon
             datereader.Read()
             dev_ref = datereader(0)
         Else
+            datereader.Close()
             com = New OleDbCommand("select * from device where Device_Name = ?", con)
             com.Parameters.AddWithValue("?", If(deviceused, ""))
             datereader = com.ExecuteReader
