@@ -68,7 +68,7 @@ Partial Module Modcon
     End Sub
     Private Sub disp_routerospfinterface()
         Dim cmd As OleDb.OleDbCommand
-        Dim ipads, intpads As String
+        Dim ipads, intpads, rtid As String
         Dim row, row2 As OleDb.OleDbDataReader
         Dim areanum As Integer
         Dim buffer2 As String = ""
@@ -78,6 +78,9 @@ Partial Module Modcon
         'Serial0/0/1 is up, line protocol is up
         'Internet Address 10.1.1.1/30, Area 0
         'Process ID 1, Router Id 10.241.6.40, Network type POINT_TO_POINT, Cost 1562 
+        cmd = New OleDb.OleDbCommand("SELECT [" & osdevtble & "].[device_id] FROM " & osdevtble & " where [" & osdevtble & "].[dev_name] = ?", con)
+        cmd.Parameters.AddWithValue("?", If(deviceused, ""))
+        rtid = Convert.ToString(cmd.ExecuteScalar())
         cmd = New OleDb.OleDbCommand("SELECT * FROM int_device INNER JOIN int_det ON int_device.int_index = int_det.ref where int_device.dev_name = ?", con)
         cmd.Parameters.AddWithValue("?", If(deviceused, ""))
         row = cmd.ExecuteReader()
@@ -103,7 +106,7 @@ Partial Module Modcon
             row2.Close()
             ' Columns 3, 7 and 8 are positional in the int_device and int_det join.
             buffer2 = buffer2 & row(3) & " is " & row(7) & " , line protocol is " & row(8) & vbCrLf & "Internet address is " & _
-                    intpads & vbCrLf & "Area is " & areanum & vbCrLf & "Process ID is 1, Router Id is $device_id , Network type is POINT_TO_POINT, Cost:1562" & vbCrLf
+                    intpads & vbCrLf & "Area is " & areanum & vbCrLf & "Process ID is 1, Router Id is " & rtid & " , Network type is POINT_TO_POINT, Cost:1562" & vbCrLf
         End While
         row.Close()
         buffer1 = buffer2
@@ -122,12 +125,11 @@ Partial Module Modcon
         cmd.Parameters.AddWithValue("?", If(deviceused, ""))
         row = cmd.ExecuteReader()
         While row.Read
-            ' tempid1 and temp3 change only for rows with a usable next-hop address. Otherwise the
-            ' lookup below runs with the last values kept.
+            ' tempid1 and temp3 change only for rows with a usable next-hop address, and only
+            ' those rows run the lookup below.
             If row(2) <> "UA" And row(2) <> "" Then
                 tempid1 = row(0)
                 temp3 = row(1)
-            End If
             tempdownip = "SELECT [" & osdevtble & "].[device_id],[" & osiptbl & "].[ip],[" & osiptbl & "].[next_hop_intname] FROM " & osdevtble & _
                     " INNER JOIN " & osiptbl & " ON [" & osdevtble & "].[dev_no]=[" & osiptbl & "].[ref] where [" & osdevtble & "].[dev_name] = ?" & _
                     " and [" & osiptbl & "].[int_name] = ? and [" & osiptbl & "].[nw_protocol] = 'o'" & " and [" & osiptbl & "].[int_status] = " & "yes" & " "
@@ -142,6 +144,8 @@ Partial Module Modcon
                 If row2(1) <> "UA" And row2(1) <> "" Then
                     buffer2 = buffer2 & vbCrLf & row2(0) & Space(18 - Len(row2(0))) & "1      " & "FULL     " & "00:00:36     " & row2(1) & Space(18 - Len(row2(1))) & row2(2) & vbCrLf
                 End If
+            End If
+            row2.Close()
             End If
         End While
         row.Close()
@@ -182,6 +186,7 @@ Partial Module Modcon
                 buffer2 = buffer2 & vbCrLf & fetch_ospfinterfacedet(areanum, rtid)
                 buffer2 = buffer2 & vbCrLf & fetch_lsatypedet(areanum, rtid)
             End While
+            row.Close()
         End If
         buffer1 = buffer2 & vbCrLf
     End Sub
@@ -211,8 +216,8 @@ Partial Module Modcon
         While row0.Read
             w1 = row0(0)
             upintname = row0(1)
-            ' Next hops whose interface name contains "Ethernet" add no neighbour line.
-            If InStr(upintname, "Ethernet") = 0 Then
+            ' Only next hops whose interface name contains "Ethernet" add a neighbour line.
+            If InStr(upintname, "Ethernet") <> 0 Then
                 tempval = "SELECT [" & osdevtble & "].[device_id] FROM " & osdevtble & " INNER JOIN " & osiptbl & _
                           " ON [" & osdevtble & "].[dev_no]=[" & osiptbl & "].[ref] where [" & osdevtble & "].[dev_name]= ? and [" & osiptbl & _
                           "].[int_name] = ? and [" & osiptbl & _
@@ -243,11 +248,15 @@ Partial Module Modcon
                             m = m + 1
                         End If
                     End While
+                    row2.Close()
                     ' Router IDs must be at most 22 characters, or Space raises an error.
                     intrstr = intrstr & vbCrLf & nbr_id & Space(22 - Len(nbr_id)) & nbr_id & Space(22 - Len(nbr_id)) & "128   0x80000007    0XCEFF         " & m
+                Else
+                    row1.Close()
                 End If
             End If
         End While
+        row0.Close()
         Return (intrstr)
     End Function
     Private Function fetch_ospfinterfacedet(ByVal area_num As Integer, ByVal device_id As String) As String
@@ -304,7 +313,10 @@ Partial Module Modcon
                                 k = k + 1
                             End If
                         End While
+                        row1.Close()
                         lststr = lststr & vbCrLf & nbr_id & Space(22 - Len(nbr_id)) & nbr_id & Space(22 - Len(nbr_id)) & "128   0x80000007    0XCEFF         " & k
+                    Else
+                        row1.Close()
                     End If
                 End If
             End While

@@ -131,6 +131,12 @@ Namespace Global.System.Data.OleDb
             End Using
         End Function
 
+        Public Function ExecuteScalar() As Object
+            Using c = MakeSqliteCommand()
+                Return c.ExecuteScalar()
+            End Using
+        End Function
+
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
