@@ -116,6 +116,7 @@ Partial Module Modcon
             stipaddress = dr.Item(0)
             stnetmask = dr.Item(2)
         End If
+        dr.Close()
         ' UA, NA, an empty string and Unassigned in either case all mean no address. The default
         ' gateway takes precedence over the static route.
         If nxhopstaticroute <> "UA" And nxhopstaticroute <> "NA" And nxhopstaticroute <> "" And nxhopstaticroute <> "Unassigned" And nxhopstaticroute <> "unassigned" Then
@@ -238,11 +239,11 @@ Partial Module Modcon
                 checkipclass = ipaddresstmp(0)
                 ' checkipclass is a string, so these comparisons convert it to a number.
                 If checkipclass > 0 And checkipclass < 128 Then
-                    strowdisptmp = condfor_classAipadd(eigrpipnet, intnetmask, intname, nexthop, checkipclass, strtmp)
+                    strowdisptmp = strowdisptmp & vbCrLf & condfor_classAipadd(eigrpipnet, intnetmask, intname, nexthop, checkipclass, strtmp)
                 Else
                     If checkipclass > 127 And checkipclass < 192 Then
                         checkipclass = ipaddresstmp(0) & "." & ipaddresstmp(1)
-                        strowdisptmp = condfor_classBipadd(eigrpipnet, intnetmask, intname, nexthop, checkipclass, strtmp)
+                        strowdisptmp = strowdisptmp & vbCrLf & condfor_classBipadd(eigrpipnet, intnetmask, intname, nexthop, checkipclass, strtmp)
                     Else
                         If checkipclass > 191 And checkipclass < 224 Then
                             checkipclass = ipaddresstmp(0) & "." & ipaddresstmp(1) & "." & ipaddresstmp(2)
