@@ -18,7 +18,7 @@ Partial Module Modcon
         Dim srcip(), destip(), cdestip(), hstid, cnt As Integer
         Dim osdevicey, osinterfacey, osdevicey2, osinterfacey2 As String
         Dim data, observerd, iptostr(), srcbits(), destbits() As String
-        Dim ip As Integer, iplist(), ipcnt As String
+        Dim ip As Integer, iplist(), ipcnt, ipnet As String
         data = ""
         ipcnt = ""
         Dim addressnotexist(), autosummarz(), ripnotexist() As String
@@ -53,6 +53,7 @@ Partial Module Modcon
             ReDim Preserve ripnotexist(UBound(ripnotexist) + 1)
             ReDim Preserve autosummarz(UBound(autosummarz) + 1)
         Loop
+        osindr.Close()
 
         osinterfacecmd = New OleDbCommand("SELECT [" & osiptbl & "].[int_name],[" & osiptbl & "].[next_hop_devname],[" & osiptbl & "].[next_hop_intname],[" & osiptbl & "].[next_hopip] FROM " & osdevtble & " INNER JOIN " & osiptbl & " ON" & " " _
                                           & "[" & osdevtble & "].[dev_no]=[" & osiptbl & "].[ref]" & " " _
@@ -109,13 +110,13 @@ Partial Module Modcon
                 ' The first octet picks the address class: 1-127 is A, 128-191 is B, 192-223 is C;
                 ' 0 and 224 upward produce no output.
                 If ip > 0 And ip < 128 Then
-                    data = condfor_classAipadd(iplist, autosummarz, ripnotexist, addressnotexist, ip, strtmp)
+                    data = data & vbCrLf & condfor_classAipadd(iplist, autosummarz, ripnotexist, addressnotexist, ip, strtmp)
                 ElseIf ip > 127 And ip < 192 Then
-                    ip = iptostr(0) & "." & iptostr(1)
-                    data = condfor_classBipadd(iplist, autosummarz, ripnotexist, addressnotexist, ip, strtmp)
+                    ipnet = iptostr(0) & "." & iptostr(1)
+                    data = data & vbCrLf & condfor_classBipadd(iplist, autosummarz, ripnotexist, addressnotexist, ipnet, strtmp)
                 ElseIf ip > 191 And ip < 224 Then
-                    ip = iptostr(0) & "." & iptostr(1) & "." & iptostr(2)
-                    data = data & vbCrLf & condfor_classCipadd(iplist, autosummarz, ripnotexist, addressnotexist, ip, strtmp)
+                    ipnet = iptostr(0) & "." & iptostr(1) & "." & iptostr(2)
+                    data = data & vbCrLf & condfor_classCipadd(iplist, autosummarz, ripnotexist, addressnotexist, ipnet, strtmp)
                 End If
             End If
         Next

@@ -212,8 +212,8 @@ Partial Module Modcon
     ''' Same scheme as condfor_classCipadd, matched on the first two fields and closed with a ".0.0
     ''' is subnetted" line.
     ''' </summary>
-    Private Function condfor_classBipadd(subnet() As String, used_subnet() As String, out_interface() As String, via_ip() As String, first_octate As Integer, strtmp As String) As String
-        Dim classBsubnet As Integer
+    Private Function condfor_classBipadd(subnet() As String, used_subnet() As String, out_interface() As String, via_ip() As String, first_octate As String, strtmp As String) As String
+        Dim classBsubnet As String
         Dim subnet_split() As String
         Dim classB_full As String
         Dim found As Boolean
@@ -224,7 +224,7 @@ Partial Module Modcon
             If used_subnet(C) = "N" Then
                 subnet_split = Split(subnet(C), ".", -1)
                 classB_full = subnet_split(0) & "." & subnet_split(1)
-                classBsubnet = CInt(classB_full)
+                classBsubnet = classB_full
                 If first_octate = classBsubnet Then
                     found = False
                     For d = 0 To UBound(subnet)
