@@ -295,7 +295,7 @@ Partial Module Modcon
             redist_from_pro = dr.Item(5)
             nextromname = dr.Item(10)
             If redist_from_status Then
-                cmd = New OleDbCommand("select int_name,ip,mask,next_hop_devname,next_hop_intname,next_hopip,next_hopmask from " & riptbl & " where nw_protocol='r' and ip<>'UA' and ref=" & nextromname & " and next_hop_devname<>?", con)
+                cmd = New OleDbCommand("select int_name,ip,mask,next_hop_devname,next_hop_intname,next_hopip,next_hopmask from " & riptbl & " where nw_protocol='r' and ip<>'UA' and next_hopip<>'UA' and ref=" & nextromname & " and next_hop_devname<>?", con)
                 cmd.Parameters.AddWithValue("?", If(deviceused, ""))
                 dr1 = cmd.ExecuteReader
                 If dr1.HasRows = True Then
@@ -333,7 +333,7 @@ Partial Module Modcon
                 dr1.Close()
             Else
                 If redist_from_pro Then
-                    cmd = New OleDbCommand("select int_name,ip,mask,next_hop_devname,next_hop_intname,next_hopip,next_hopmask from " & osiptbl & " where nw_protocol='o' and ip<>'UA' and ref=" & nextromname & " and next_hop_devname<>?", con)
+                    cmd = New OleDbCommand("select int_name,ip,mask,next_hop_devname,next_hop_intname,next_hopip,next_hopmask from " & osiptbl & " where nw_protocol='o' and ip<>'UA' and next_hopip<>'UA' and ref=" & nextromname & " and next_hop_devname<>?", con)
                     cmd.Parameters.AddWithValue("?", If(deviceused, ""))
                     dr1 = cmd.ExecuteReader
                     If dr1.HasRows = True Then

@@ -167,7 +167,7 @@ Partial Module Modcon
 
             If redistifneeded = True Then
                 rricmd = New OleDbCommand("select int_name,ip,mask,next_hop_devname,next_hop_intname,next_hopip,next_hopmask from " & riptbl & " " _
-                                          & "where nw_protocol='r' and ip<>'UA' and ref=" & rdevno & " and next_hop_devname<>?", con)
+                                          & "where nw_protocol='r' and ip<>'UA' and next_hopip<>'UA' and ref=" & rdevno & " and next_hop_devname<>?", con)
                 rricmd.Parameters.AddWithValue("?", If(deviceused, ""))
                 rinr = rricmd.ExecuteReader()
                 ' Only the first matching RIP route is reported for each redistribution row.
@@ -205,7 +205,7 @@ Partial Module Modcon
                 rinr.Close()
             ElseIf redistelshort = True Then
                 rricmd = New OleDbCommand("select int_name,ip,mask,next_hop_devname,next_hop_intname,next_hopip,next_hopmask from " & eiiptbl & " " _
-                                          & "where nw_protocol='e' and ip<>'UA' and ref=" & rdevno & " and next_hop_devname<>?", con)
+                                          & "where nw_protocol='e' and ip<>'UA' and next_hopip<>'UA' and ref=" & rdevno & " and next_hop_devname<>?", con)
                 rricmd.Parameters.AddWithValue("?", If(deviceused, ""))
 
                 rinr = rricmd.ExecuteReader()

@@ -57,7 +57,7 @@ Partial Module Modcon
                 ReDim strtmp1(6)
                 strtmp1(0) = "select int_name,ip,mask,next_hop_devname,next_hop_intname,next_hopip,next_hopmask from "
                 strtmp1(1) = eiiptbl
-                strtmp1(2) = " where nw_protocol='e' and ip<>'UA' and ref="
+                strtmp1(2) = " where nw_protocol='e' and ip<>'UA' and next_hopip<>'UA' and ref="
                 strtmp1(3) = router_no
                 strtmp1(4) = " and next_hop_devname<>"
                 strtmp1(5) = "?"
@@ -109,7 +109,7 @@ Partial Module Modcon
                 ReDim strtmp1(6)
                 strtmp1(0) = "select int_name,ip,mask,next_hop_devname,next_hop_intname,next_hopip,next_hopmask from "
                 strtmp1(1) = osiptbl
-                strtmp1(2) = " where nw_protocol='o' and ip<>'UA' and ref="
+                strtmp1(2) = " where nw_protocol='o' and ip<>'UA' and next_hopip<>'UA' and ref="
                 strtmp1(3) = router_no
                 strtmp1(4) = " and next_hop_devname<>"
                 strtmp1(5) = "?"
@@ -146,7 +146,7 @@ Partial Module Modcon
                     ElseIf first_octate > 127 And first_octate < 192 Then
                         functo_retredistforrip = functo_retredistforrip + Space(6) & first_octate & "." & second_octate & ".0.0 is subnetted, 1 subnets " & vbCrLf & "R       " & strtmp & " [170/284160] via " & nxthopip & " " & ds4val
                     ElseIf first_octate > 191 And first_octate < 224 Then
-                        functo_retredistforrip = functo_retredistforrip + Space(6) & strtmp & " is subnetted, 1 subnets " & vbCrLf & "D EX      " & strtmp & " [170/284160] via " & nxthopip & " " & ds4val
+                        functo_retredistforrip = functo_retredistforrip + Space(6) & strtmp & " is subnetted, 1 subnets " & vbCrLf & "R       " & strtmp & " [170/284160] via " & nxthopip & " " & ds4val
                     End If
                 End If
                 dr1.Close()
@@ -354,6 +354,7 @@ Partial Module Modcon
                 ' check.
                 dr1.Read()
                 host_number = dr1(0)
+                dr1.Close()
                 tmpstrs = tmpstrs & vbCrLf & "P " & ipwithout_subnet & " " & strline & ", " & host_number & " successors, FD is - " & vbCrLf & "via " & nxthopip & ", " & tmpintname & vbCrLf
             End If
         End While
@@ -386,7 +387,7 @@ Partial Module Modcon
             If dr1.HasRows = True Then
                 dr1.Read()
                 If dr1(0) <> "UA" And dr1(0) <> "" Then
-                    tmpstrs = tmpstrs & vbCrLf & dr1(0) & Space(18 - Len(dr1(0))) & dr1(1) & Space(12 - Len(dr1(1))) & " -        " & " -        " & " -     " & " -    " & " -     " & " -    "
+                    tmpstrs = tmpstrs & vbCrLf & dr1(0) & Space(18 - Len(dr1(0))) & dr1(1) & Space(Max(0, 12 - Len(dr1(1)))) & " -        " & " -        " & " -     " & " -    " & " -     " & " -    "
                 End If
             End If
             dr1.Close()
