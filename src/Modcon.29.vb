@@ -31,6 +31,7 @@ Partial Module Modcon
                 ' Interface names must be 20 characters or fewer, because Space rejects a negative
                 ' count.
                 disp = ipadd2 + Space(20 - Len(ipadd2)) + " 2     2    trees "
+                ipospfprotdet = ipospfprotdet + vbNewLine + disp
             Loop
             nwrdr2.Close()
             ipospfprotdet = ipospfprotdet + vbNewLine + "Routing for Networks:" + vbNewLine
@@ -43,19 +44,19 @@ Partial Module Modcon
                 maskadd = nwrdr2.Item(1)
                 ipadd3 = Split(ipadd, ".")
                 maskadd3 = Split(maskadd, ".")
-                ' If an address does not split into four parts, maskadd2 keeps the previous row's
-                ' octets. On the first row those octets are Nothing.
-                If (UBound(ipadd3) = 3) Then
+                ' A network line is written only when the address and the mask both split into
+                ' four parts.
+                If (UBound(ipadd3) = 3 And UBound(maskadd3) = 3) Then
                     For i = 0 To UBound(ipadd3)
-                        ' The mask needs at least four dotted parts too, or the index here fails.
                         maskadd2(i) = CLng(ipadd3(i)) And CLng(maskadd3(i))
                     Next
+                    protrout = maskadd2(0) + "." + maskadd2(1) + "." + maskadd2(2) + "." + maskadd2(3)
+                    ipospfprotdet = ipospfprotdet + protrout + vbNewLine
                 End If
-                protrout = maskadd2(0) + "." + maskadd2(1) + "." + maskadd2(2) + "." + maskadd2(3)
-                ipospfprotdet = ipospfprotdet + protrout + vbNewLine
             Loop
             nwrdr2.Close()
         End If
+        nwrdr1.Close()
     End Function
     ''' <summary>
     ''' Builds the RIP part of the protocol report. The heading depends on versno: 2 gives "rip v2",
@@ -90,9 +91,9 @@ Partial Module Modcon
             nwrdr2 = cmd1.ExecuteReader
             Do While (nwrdr2.Read)
                 ipadd2 = nwrdr2.Item(0)
-                ' Interface names must be 11 characters or fewer, because Space rejects a negative
-                ' count.
-                disp = ipadd2 + Space(11 - Len(ipadd2)) + " 2     2    trees "
+                ' Names longer than 11 characters get no padding.
+                disp = ipadd2 + Space(Math.Max(0, 11 - Len(ipadd2))) + " 2     2    trees "
+                ipripprotdet = ipripprotdet + vbNewLine + disp
             Loop
             nwrdr2.Close()
             ipripprotdet = ipripprotdet + vbNewLine + "Routing for Networks:" + vbNewLine
@@ -104,15 +105,17 @@ Partial Module Modcon
                 maskadd = nwrdr2.Item(1)
                 ipadd3 = Split(ipadd, ".")
                 maskadd3 = Split(maskadd, ".")
-                If (UBound(ipadd3) = 3) Then
+                If (UBound(ipadd3) = 3 And UBound(maskadd3) = 3) Then
                     For i = 0 To UBound(ipadd3)
                         maskadd2(i) = CLng(ipadd3(i)) And CLng(maskadd3(i))
                     Next
+                    protrout = maskadd2(0) + "." + maskadd2(1) + "." + maskadd2(2) + "." + maskadd2(3)
+                    ipripprotdet = ipripprotdet + protrout + vbNewLine
                 End If
-                protrout = maskadd2(0) + "." + maskadd2(1) + "." + maskadd2(2) + "." + maskadd2(3)
-                ipripprotdet = ipripprotdet + protrout + vbNewLine
             Loop
+            nwrdr2.Close()
         End If
+        nwrdr1.Close()
 
 
     End Function
@@ -147,7 +150,8 @@ Partial Module Modcon
             nwrdr2 = cmd1.ExecuteReader
             Do While (nwrdr2.Read)
                 ipadd2 = nwrdr2.Item(0)
-                disp = ipadd2 + Space(11 - Len(ipadd2)) + " 2     2    trees "
+                disp = ipadd2 + Space(Math.Max(0, 11 - Len(ipadd2))) + " 2     2    trees "
+                ipeigrpprotdet = ipeigrpprotdet + disp + vbNewLine
             Loop
             nwrdr2.Close()
             ipeigrpprotdet = ipeigrpprotdet + vbNewLine + "Routing for Networks:" + vbNewLine
@@ -160,14 +164,15 @@ Partial Module Modcon
                 maskadd = nwrdr2.Item(1)
                 ipadd3 = Split(ipadd, ".")
                 maskadd3 = Split(maskadd, ".")
-                If (UBound(ipadd3) = 3) Then
+                If (UBound(ipadd3) = 3 And UBound(maskadd3) = 3) Then
                     For i = 0 To UBound(ipadd3)
                         maskadd2(i) = CLng(ipadd3(i)) And CLng(maskadd3(i))
                     Next
+                    protrout = maskadd2(0) + "." + maskadd2(1) + "." + maskadd2(2) + "." + maskadd2(3)
+                    ipeigrpprotdet = ipeigrpprotdet + protrout + vbNewLine
                 End If
-                protrout = maskadd2(0) + "." + maskadd2(1) + "." + maskadd2(2) + "." + maskadd2(3)
-                ipeigrpprotdet = ipeigrpprotdet + protrout + vbNewLine
             Loop
+            nwrdr2.Close()
         End If
         nwrdr1.Close()
     End Function
@@ -208,7 +213,7 @@ Partial Module Modcon
         ' asnum stays 0 when no row matched, and 0 is treated as "BGP not configured".
         If (asnum <> 0) Then
             hdr = "BGP currently operating :" + vbNewLine + "AS: " + CStr(asnum) + vbNewLine + "Router ID: " + ipadd
-            hdr = "Neighbor           V  AS      MsgRcvd  MsgSent  Up/Down  State/PfxRcd"
+            hdr = hdr + vbNewLine + "Neighbor           V  AS      MsgRcvd  MsgSent  Up/Down  State/PfxRcd"
             ' In Access SQL, "yes" is the Boolean true literal.
             cmd1 = New OleDbCommand("select ip_add from " + bgpdevtbl + " inner join " + bgpiptbl + " on " + bgpdevtbl + ".dev_no=" + bgpiptbl + ".ref where " + bgpdevtbl + ".dev_name=? and " + bgpiptbl + ".nw_protocol='b' and " + bgpiptbl + ".int_status=yes", con)
             cmd1.Parameters.AddWithValue("@dev_name", If(deviceused, ""))
@@ -239,6 +244,7 @@ Partial Module Modcon
                         hdr = hdr + vbNewLine + neghdr + Space(19 - Len(neghdr)) + "4  " + CStr(neg_asnum) + Space(8 - Len(CStr(neg_asnum))) + "-        -        never    estab"
                     End If
                 End If
+                rdr2.Close()
             Loop
             rdr1.Close()
         End If
@@ -279,9 +285,9 @@ Partial Module Modcon
             End If
             rdr2.Close()
             If (neg_conn = True And shutdown = False) Then
-                ' let1 is assigned here, not appended to, so buffer1 ends up holding only the last
-                ' qualifying neighbor.
-                let1 = "BGP neighbor " + neghdr + " using remote AS " + CStr(neg_asnum) + vbNewLine + "router ID: " + neghdr + " version: 4" + vbNewLine + "state: Active time: 23:37:29" + vbNewLine + "Update src: loopback 0" + vbNewLine + "hold time: 0 sec keepalive time: 0 sec" + vbNewLine + "configured hold time/keepalive time: 180/60 sec" + vbNewLine + "advertisement interval: 5 sec" + vbNewLine
+                ' let1 is appended to here, so buffer1 ends up holding every qualifying
+                ' neighbor.
+                let1 = let1 + If(let1 = "", "", vbNewLine) + "BGP neighbor " + neghdr + " using remote AS " + CStr(neg_asnum) + vbNewLine + "router ID: " + neghdr + " version: 4" + vbNewLine + "state: Active time: 23:37:29" + vbNewLine + "Update src: loopback 0" + vbNewLine + "hold time: 0 sec keepalive time: 0 sec" + vbNewLine + "configured hold time/keepalive time: 180/60 sec" + vbNewLine + "advertisement interval: 5 sec" + vbNewLine
                 let1 = let1 + vbNewLine + "[output omitted for brevity]"
             End If
         Loop
