@@ -32,7 +32,7 @@ Partial Module Modcon
                     incompcmd = True
                     tblind(1) = reader(0)
                     cmdfnd1 = "SELECT * From tblsublabcmds2 WHERE tblsublabcmds2.command like '" + endcmd + "' and ref in (SELECT tblsublabcmds1.tbl_index  From tblsublabcmds1 WHERE tblsublabcmds1.tbl_index like '" & tblind(1) & "' and ref in (select tblsublabcmds.tbl_index from tblsublabcmds where tblsublabcmds.command like '" + Replace(cmdtypedsplit(0), "'", "''") + "' and commandprompt = '" + prompt + "' and tblsublabcmds.ref = " & dev_used_ind & "))"
-                    output = scmds(0) + "" + scmds(1)
+                    output = scmds(0) + " " + scmds(1)
                     condtocheck_endcommand(cmdfnd1, prompttemp, output)
                     Exit While
                 ElseIf reader(7) = False And UBound(cmdtypedsplit) >= 2 Then
@@ -63,11 +63,13 @@ Partial Module Modcon
                     incompcmd = False
                     cmdfnd = True
                     'command is incomplete 
+                    tblind(1) = reader(0)
                     checkfor_incompcommand_inseclevel(strsql, prompttemp, strdocmd, docmdpmt)
                     Exit While
                 ElseIf reader(7) = True Then
                     tblind(1) = reader(0)
                     checkthecommand_inthirdlevel(cmdtypedsplit(2), prompttemp, strdocmd, docmdpmt)
+                    Exit While
                 End If
             End If
         End While
@@ -151,11 +153,13 @@ Partial Module Modcon
                     incompcmd = False
                     cmdfnd = True
                     'command is incomplete 
+                    tblind(2) = reader(0)
                     checkfor_incompcommand_inthirdlevel(strsql, prompttemp)
                     Exit While
                 ElseIf reader(7) = True Then
                     tblind(2) = reader(0)
                     checkthecommand_infourthlevel(cmdtypedsplit(3), prompttemp)
+                    Exit While
                 End If
             End If
         End While
@@ -178,8 +182,9 @@ Partial Module Modcon
         inc2 = 0
         cmdsql = New OleDbCommand(strsql, con)
         reader = cmdsql.ExecuteReader
-        ' The query must return at least one row, and only the first row is used.
-        reader.Read()
+        ' The row whose tbl_index the caller kept in tblind(1) is used.
+        While reader.Read() AndAlso reader(0) <> tblind(1)
+        End While
         num = reader(3)
         ' Column 3 gives the number of values. Zero yields an empty array and nothing is copied.
         ReDim rvbles(num - 1)
@@ -229,7 +234,8 @@ Partial Module Modcon
         inc2 = 0
         cmdsql = New OleDbCommand(strsql, con)
         reader = cmdsql.ExecuteReader
-        reader.Read()
+        While reader.Read() AndAlso reader(0) <> tblind(2)
+        End While
         num = reader(3)
         ReDim rvbles(num - 1)
         num1 = 4 'first column leave out commandprompt
