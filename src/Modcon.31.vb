@@ -45,6 +45,7 @@ Partial Module Modcon
         mycmd = New OleDbCommand("select ip_fulladd,subnet_mask,interface_id,link_localaddr,ipv6_enable from IPV_Info where int_name=? and ref=" & ref, con)
         mycmd.Parameters.AddWithValue("@int_name", If(interface_type, ""))
         ds = mycmd.ExecuteReader
+        Try
         If ds.HasRows = True Then
             ds.Read()
             a_rec = ds.Item(0)
@@ -55,9 +56,9 @@ Partial Module Modcon
                 tmp = "ipv6 is enabled"
                 a_rec = ds.Item(0)
                 If a_rec <> "UA" Then
-                    ' Turns the prefix length into a count of 16-bit groups, so 64 gives 4. CInt
-                    ' rounds halves to even, so 56 gives 4 and 40 gives 2.
-                    indn = CInt(ds.Item(1) / 16)
+                    ' Turns the prefix length into a count of 16-bit groups, so 64 gives 4. A
+                    ' partly used group counts as a whole one, so 56 gives 4 and 40 gives 3.
+                    indn = (CInt(ds.Item(1)) + 15) \ 16
                     prefix_parts = Split(a_rec, ":")
                     For bmsg = 0 To indn - 1
                         prefixl = prefixl & prefix_parts(bmsg) & ":"
@@ -80,7 +81,7 @@ Partial Module Modcon
                 ' Needs the stored link-local address written out in full with eight
                 ' colon-separated groups; it keeps group 0 and groups 4 to 7, so
                 ' fe80:0:0:0:a:b:c:d prints as fe80::a:b:c:d.
-                addr6 = values(0) & "::" & values(4) & ":" & values(5) & ":" & values(6) & ":" & values(7)
+                If addr6 <> "UA" Then addr6 = values(0) & "::" & values(4) & ":" & values(5) & ":" & values(6) & ":" & values(7)
 
                 int1 = "up"
                 values111 = interface_type & " is " & int1 & "," & " line protocol is " & int1 & Chr(13) & Chr(10) & tmp & "," & " link local address is " & addr6 & Chr(13) & Chr(10) & "Global unicast address(es): " & ds.Item(0) & "," _
@@ -94,7 +95,9 @@ Partial Module Modcon
 
             End If
         End If
-        ds.Close()
+        Finally
+            ds.Close()
+        End Try
         ' Always replaces buffer1, even with no interface row, in which case it holds only a line
         ' break.
         buffer1 = values111 & Chr(13) & Chr(10)
@@ -188,12 +191,15 @@ Partial Module Modcon
             ds1 = mycmd1.ExecuteReader
             If ds1.HasRows = True Then
                 ds1.Read()
-                ' If no int_det row is found, ifa keeps the previous row's line value.
+                ' If no int_det row is found, ifa is left empty for this row.
                 ifa = ds1.Item(0)
+            Else
+                ifa = ""
             End If
             ds1.Close()
-            ' rsq1 is reassigned on each row, so only the last map entry reaches buffer1.
-            rsq1 = ds.Item(1) & " " & "(" & ifa & ")" & " : ip " & ds.Item(2) & " " & "dlci " & ds.Item(3) & ", Dynamic,"
+            ' Each map entry is added to rsq1 on its own line.
+            If rsq1 <> "" Then rsq1 = rsq1 & Chr(13) & Chr(10)
+            rsq1 = rsq1 & ds.Item(1) & " " & "(" & ifa & ")" & " : ip " & ds.Item(2) & " " & "dlci " & ds.Item(3) & ", Dynamic,"
             If ds.Item(4) = True Then
                 rsq1 = rsq1 + " Broadcast,"
             End If
@@ -223,9 +229,9 @@ Partial Module Modcon
             inttyp = ds.Item(11)
             lmi_enbl = ds.Item(15)
             If inttyp = "framerelay" Then
-                ' strg1 is reassigned for each frame-relay interface, so only the last one is
-                ' shown.
-                strg1 = "LMI Statistics for interface " & ifacetype & " (Frame Relay DTE)" & " LMI TYPE= " & lmi_enbl _
+                ' Each frame-relay interface is added to strg1 on its own line.
+                If strg1 <> "" Then strg1 = strg1 & Chr(13) & Chr(10)
+                strg1 = strg1 & "LMI Statistics for interface " & ifacetype & " (Frame Relay DTE)" & " LMI TYPE= " & lmi_enbl _
                         & Chr(13) & Chr(10) & "Invalid Unnumbered info" _
                         & Space(1) & "0" & _
                         "     Invalid Prot Disc" & _
