@@ -145,9 +145,8 @@ Partial Module Modcon
             reader = command.ExecuteReader()
             If reader.HasRows Then
                 reader.Read()
-                ' Column 3 of the route whose next hop is deviceused is shown as the address. With
-                ' no matching route, outsideconvtbl keeps its earlier value, which for the second
-                ' and third rows is the address from the row before.
+                    ' Column 3 of the route whose next hop is deviceused is shown as the address. With
+                ' no matching route, the address is left blank.
                 outsideconvtbl = CStr(reader(3))
             End If
             reader.Close()
@@ -169,6 +168,7 @@ Partial Module Modcon
             ''find the outside global address
             command = New OleDbCommand("SELECT * from " & rdevtble & " where dev_name = ? ", con)
             command.Parameters.AddWithValue("@dev_name", TelnetHostList2)
+            outsideconvtbl = ""
             reader = command.ExecuteReader()
             reader.Read()
             routerindex = CInt(reader(0))
@@ -189,6 +189,7 @@ Partial Module Modcon
         And ((NatHostreplyoutside <> "") And (NatHostreplyoutside <> "nill")) Then
             command = New OleDbCommand("SELECT * from " & rdevtble & " where dev_name = ? ", con)
             command.Parameters.AddWithValue("@dev_name", TelnetHostList3)
+            outsideconvtbl = ""
             reader = command.ExecuteReader()
             reader.Read()
             routerindex = CInt(reader(0))
@@ -243,8 +244,9 @@ Partial Module Modcon
         command = New OleDbCommand("SELECT * from " & rdevtble & " where dev_name = ? ", con)
         command.Parameters.AddWithValue("@dev_name", If(prevdevused, ""))
         reader = command.ExecuteReader()
-        reader.Read()
-        routerindex = CInt(reader(0))
+        If reader.Read() Then
+            routerindex = CInt(reader(0))
+        End If
         reader.Close()
         ' buffer1 is written only when this device has a session id, so otherwise it keeps
         ' whatever an earlier routine left in it.
