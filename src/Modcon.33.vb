@@ -234,6 +234,7 @@ Partial Module Modcon
                 strarpaddr = arpreader.Item(1)
                 strhwaddr = arpreader.Item(2)
             End If
+            arpreader.Close()
 
             buffer5 = buffer5 & vbCrLf & "Internet   " & strarpaddr & Space(18 - Len(strarpaddr)) _
                                    & "120        " _
@@ -286,29 +287,34 @@ Partial Module Modcon
                 cmd.Parameters.AddWithValue("?", strtmpdevname)
                 reader1 = cmd.ExecuteReader
 
-                reader1.Read()
+                If reader1.Read() = False Then
+                    reader1.Close()
+                    Continue Do
+                End If
 
                 ' The first column of the neighbour's device row is used as its dev_no for the
                 ' interface lookup.
                 intint = (reader1.Item(0))
+                reader1.Close()
 
                 cmd = New OleDbCommand("select int_status from " & riptbl & " where int_name=? and ref=" & intint, con)
                 cmd.Parameters.AddWithValue("?", interface_type)
 
                 readere = cmd.ExecuteReader
 
-                readere.Read()
+                Dim hasintrow As Boolean = readere.Read()
 
 
                 ' The neighbour is listed only when its interface of the same name has a nonzero
                 ' int_status.
-                If readere.Item(0) <> 0 Then
+                If hasintrow AndAlso readere.Item(0) <> 0 Then
                     ' Column widths are 15, 22, 11 and 11. Capability is always "R", and the same
                     ' interface name fills both Local Intrfce and Port ID.
-                    strres = strres & vbCrLf & strtmpdevname & Space(15 - Len(strtmpdevname)) & interface_type & Space(22 - Len(interface_type)) _
+                    strres = strres & vbCrLf & strtmpdevname & Space(Math.Max(0, 15 - Len(strtmpdevname))) & interface_type & Space(22 - Len(interface_type)) _
                         & cdphtinter & Space(11 - Len(cdphtinter)) & "R             " _
                         & cdpplatfm & Space(11 - Len(cdpplatfm)) & interface_type
                 End If
+                readere.Close()
             End If
 
         Loop
