@@ -44,7 +44,7 @@ Partial Module Modcon
                 strp1 = Split(ospfwildstr, ".")
                 ' Only a four-part dotted address is converted; the mask needs four parts too,
                 ' since each octet is paired with the mask octet at the same index.
-                If UBound(strp) = 3 Then
+                If UBound(strp) = 3 And UBound(strp1) = 3 Then
                     For i = 0 To UBound(strp)
                         ospfipar(i) = strp(i) And strp1(i)
                     Next
@@ -58,7 +58,9 @@ Partial Module Modcon
                 ospfwildstr = ospfwildar(0) & "." & ospfwildar(1) & "." & ospfwildar(2) & "." & ospfwildar(3)
 
                 ' The third column supplies the OSPF area for each network line.
-                functoret_ospfprotdet = functoret_ospfprotdet & "network " & ospfipstr & " " & ospfwildstr & " area " & rst(2) & vbCrLf
+                If UBound(strp) = 3 And UBound(strp1) = 3 Then
+                    functoret_ospfprotdet = functoret_ospfprotdet & "network " & ospfipstr & " " & ospfwildstr & " area " & rst(2) & vbCrLf
+                End If
 
             Loop
             rst.Close()
@@ -195,6 +197,7 @@ Partial Module Modcon
                 ipint_add = "Not Set"
                 ipint_mask = "Not Set"
             End If
+            rd.Close()
             functoret_ipintdet = functoret_ipintdet & "interface " & interface_type & vbCrLf & "ip address " & int_ip_add & vbCrLf & "mask address " & int_netmask & vbCrLf & "ipv6 address " & ipint_add & vbCrLf & "ipv6 mask address " & ipint_mask & vbCrLf & "description " & int_desc & vbCrLf
 
         Loop
@@ -351,6 +354,7 @@ Partial Module Modcon
             itmp = itmp & vbCrLf & interface_type & Space(28 - Len(interface_type)) & int_ip_add & Space(15 - Len(int_ip_add)) & "YES   Manual     " & Int_status & Space(10 - Len(Int_status)) & Int_protocol
 
         Loop
+        rst.Close()
         ' The table text replaces anything already in buffer1.
         buffer1 = itmp & vbCrLf
     End Sub

@@ -334,13 +334,13 @@ Partial Module Modcon
                 'to convert the ip address field to a byte array
                 oct = Split(rip_ipadd, ".")
                 moct = Split(rip_maskadd, ".")
-                If UBound(oct) = 3 Then
+                If UBound(oct) = 3 And UBound(moct) = 3 Then
                     For i = 0 To UBound(oct)
                         networkstrarr(i) = oct(i) And moct(i)
                     Next
+                    netwaddwork = networkstrarr(0) + "." + networkstrarr(1) + "." + networkstrarr(2) + "." + networkstrarr(3)
+                    ripstr = ripstr + "network " + netwaddwork + vbCrLf
                 End If
-                netwaddwork = networkstrarr(0) + "." + networkstrarr(1) + "." + networkstrarr(2) + "." + networkstrarr(3)
-                ripstr = ripstr + "network " + netwaddwork + vbCrLf
             Loop
             rsipaddress.Close()
         End If
@@ -390,13 +390,13 @@ Partial Module Modcon
                 'to convert the ip address field to a byte array
                 oct = Split(eigrp_ipadd, ".")
                 moct = Split(eigrp_maskadd, ".")
-                If UBound(oct) = 3 Then
+                If UBound(oct) = 3 And UBound(moct) = 3 Then
                     For i = 0 To UBound(oct)
                         networkstrarr(i) = oct(i) And moct(i)
                     Next
+                    netwaddwork = networkstrarr(0) + "." + networkstrarr(1) + "." + networkstrarr(2) + "." + networkstrarr(3)
+                    ripstr = ripstr + "network " + netwaddwork + vbCrLf
                 End If
-                netwaddwork = networkstrarr(0) + "." + networkstrarr(1) + "." + networkstrarr(2) + "." + networkstrarr(3)
-                ripstr = ripstr + "network " + netwaddwork + vbCrLf
             Loop
             rsipaddress.Close()
         End If
