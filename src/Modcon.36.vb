@@ -44,7 +44,7 @@ Partial Module Modcon
         ' so each scan sees only its own setting.
         dt.Rows.Clear()
 
-        da = New OleDbDataAdapter("select * from " & rvblestble & " where Config_Variable= 'FastEthernet1_line ' ", con)
+        da = New OleDbDataAdapter("select * from " & rvblestble & " where Config_Variable= 'FastEthernet1_line' ", con)
         da.Fill(dt)
         For Each dr As DataRow In dt.Rows
             For Each dc As DataColumn In dt.Columns
@@ -56,7 +56,7 @@ Partial Module Modcon
         Next
         dt.Rows.Clear()
 
-        da = New OleDbDataAdapter("select * from " & rvblestble & " where Config_Variable= 'FastEthernet1_prot ' ", con)
+        da = New OleDbDataAdapter("select * from " & rvblestble & " where Config_Variable= 'FastEthernet1_prot' ", con)
         da.Fill(dt)
         For Each dr As DataRow In dt.Rows
             For Each dc As DataColumn In dt.Columns
