@@ -311,15 +311,16 @@ Partial Module Modcon
                     str = "Not Set"
                     struser = "Not Set"
                 End If
+                cmd2.Close()
                 strloginuser = fetchlineconsolpass()
                 strpass = fetchauxpass()
                 strvtystr = fetchvtypass()
                 ' "nill" is the sentinel for no password configured, which omits the Password and
                 ' login lines.
                 If Not strloginuser = "nill" Then
-                    strsql1 = strsql1 & vbCrLf & "line cons 0" & vbCrLf & "Password " & strloginuser & vbCrLf & "login"
+                    strsql1 = vbCrLf & "line cons 0" & vbCrLf & "Password " & strloginuser & vbCrLf & "login"
                 Else
-                    strsql1 = strsql1 & vbCrLf & "line cons 0"
+                    strsql1 = vbCrLf & "line cons 0"
                 End If
                 If Not strpass = "nill" Then
                     strsql1 = strsql1 & vbCrLf & "line aux 0" & vbCrLf & "Password " & strpass & vbCrLf & "login"
@@ -332,9 +333,11 @@ Partial Module Modcon
                     strsql1 = strsql1 & vbCrLf & "line vty 0 4"
                 End If
 
-                strbuffer = strbuffer & vbCrLf & "hostname " & device & vbCrLf & "interface " & interface_type & vbCrLf & "ip address " & strip & vbCrLf & "mask address " & strsubs & vbCrLf & "ipv6 address " & str & vbCrLf & "ipv6 mask address " & struser & vbCrLf & "description " & strtmpint
+                strbuffer = vbCrLf & "hostname " & device & vbCrLf & "interface " & interface_type & vbCrLf & "ip address " & strip & vbCrLf & "mask address " & strsubs & vbCrLf & "ipv6 address " & str & vbCrLf & "ipv6 mask address " & struser & vbCrLf & "description " & strtmpint
                 strrunconfig = strrunconfig & vbCrLf & strbuffer
             Loop
+            cmd1.Close()
+            strrunconfig = strrunconfig & strsql1
             ' Nothing is saved unless a 'startup-config' row exists and rvblestble has a column
             ' named deviceused, case-insensitively.
             da = New OleDbDataAdapter("SELECT * from " + rvblestble + " where Config_Variable = 'startup-config' ", con)
