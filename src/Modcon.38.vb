@@ -118,6 +118,7 @@ Partial Module Modcon
                         cmd = New OleDbCommand("select * from " & rvblestble & " where Config_Variable = 'telnetsession_id' or Config_Variable = 'hostname' ", con)
                         ' The query is run again and its first row is read, so deviceused becomes
                         ' the matching column's name and device becomes that column's value.
+                        reader_var.Close()
                         reader_var = cmd.ExecuteReader()
                         reader_var.Read()
                         deviceused = reader_var.GetName(indind)
@@ -155,6 +156,7 @@ Partial Module Modcon
                         End While
                         select_res.Close()
                         cmd = New OleDbCommand("select * from " & rvblestble & " where Config_Variable = 'telnetsession_id' or Config_Variable = 'hostname' ", con)
+                        reader_var.Close()
                         reader_var = cmd.ExecuteReader()
                         reader_var.Read()
                         deviceused = reader_var.GetName(indind)
@@ -226,6 +228,7 @@ Partial Module Modcon
         If dev_used_ind <> 1 Then
             match_pat = mast_rout_lookup()
             ' Entries start at index 1. A UBound of 0 means the lookup found nothing.
+            ping_success = False
             If UBound(match_pat) > 0 Then
                 For intctr = 1 To UBound(match_pat)
                     src_dev = match_pat(intctr)
@@ -393,6 +396,7 @@ Partial Module Modcon
             ' and checkforsubinterface alone then decides the result without trying routes.
             If ping_reader(1) = des_ip And ping_reader(0) = start_dev And ping_reader(1) <> "UA" And ping_reader(2) = True Then
                 route_ping = checkforsubinterface()
+                ping_reader.Close()
                 If route_ping = True Then
                     ' The callers in this module overwrite response once route_ping returns, so
                     ' their text with the typed address is what is shown.
@@ -517,6 +521,7 @@ Partial Module Modcon
                 Else
                     pingsame_device = False
                 End If
+                ping_reader.Close()
                 Exit Function
             End If
         End While
