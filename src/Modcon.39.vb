@@ -164,6 +164,7 @@ Partial Module Modcon
                 result = False
             End If
         End If
+        dr.Close()
         Return result
 
     End Function
@@ -311,6 +312,7 @@ Partial Module Modcon
                             src_dev = bb(t)
                             start_dev = bb(t)
 
+                            h = ds(1)
                             des_ip = h
                             b = mast_lookup(h)
 
@@ -497,6 +499,7 @@ Partial Module Modcon
                         src_dev = bb(t)
                         start_dev = bb(t)
 
+                        des_ip_addr = functo_ret_switchipaddress(host_name)
                         des_ip = des_ip_addr
                         b = mast_lookup(des_ip_addr)
 
@@ -625,6 +628,7 @@ Partial Module Modcon
                             src_dev = bb(t)
                             start_dev = bb(t)
 
+                            h = ds(1)
                             des_ip = h
                             b = mast_lookup(h)
 
