@@ -13,13 +13,14 @@ Partial Module Modcon
 
 
             ip_loopbk = mast_rout_lookup()
+            addedip_addr = ip_add
             If UBound(ip_loopbk) > 0 Then
                 For dev_cnt = 1 To UBound(ip_loopbk)
                     src_dev = ip_loopbk(dev_cnt)
                     start_dev = ip_loopbk(dev_cnt)
                     ' ip_add is overwritten by each candidate below, so the typed address is kept
-                    ' here for the reply text.
-                    addedip_addr = ip_add
+                    ' in addedip_addr for the reply text and restored here for each device.
+                    ip_add = addedip_addr
                     mastrip_lkup = mast_lookup(ip_add)
                     ' Candidates start at index 1. When mast_lookup gives only slot 0, the typed
                     ' address is traced as it is.
@@ -114,7 +115,7 @@ Partial Module Modcon
             routdbrdr = routdbcmd.ExecuteReader
             Dim count As Integer = 0
             While routdbrdr.Read
-                If routdbrdr.Item(0) = src_dev And (routdbrdr.Item(1) <> "UA" Or routdbrdr.Item(1) <> "") Then
+                If routdbrdr.Item(0) = src_dev And (routdbrdr.Item(1) <> "UA" And routdbrdr.Item(1) <> "") Then
                     count = count + 1
                 End If
             End While
@@ -126,7 +127,7 @@ Partial Module Modcon
             routdbcmd = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip],[" & riptbl & "].[int_status] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref]", con)
             routdbrdr = routdbcmd.ExecuteReader
             While routdbrdr.Read
-                If routdbrdr.Item(0) = src_dev And (routdbrdr.Item(1) <> "UA" Or routdbrdr.Item(1) <> "") Then
+                If routdbrdr.Item(0) = src_dev And (routdbrdr.Item(1) <> "UA" And routdbrdr.Item(1) <> "") Then
                     source_dev_int(count) = routdbrdr.Item(1)
                     count = count + 1
                 End If
@@ -313,6 +314,7 @@ Partial Module Modcon
                 Exit While
             End If
         End While
+        dbrdr_forip1.Close()
 
     End Function
 
@@ -341,11 +343,13 @@ Partial Module Modcon
 
                 response = vbNewLine & "Type escape sequence to abort." & vbNewLine & "Sending 5,100-byte ICMP Echos to  " & des_ip & " ," & vbNewLine & "Timeout is 2 seconds:" & vbNewLine & " !!!!! " & vbNewLine & "Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms"
                 checkforipv6_ping = True
+                dv_rdr.Close()
                 Exit Function
             ElseIf des_ip = "::1" Or des_ip = "0000:0000:0000:0000:0000:0000:0000:0001" Or des_ip = "0:0:0:0:0:0:0:1" Then
 
                 response = vbNewLine & "64 bytes from ::1 icmp_seq=1 tt1=64 time=0.026 ms"
                 checkforipv6_ping = True
+                dv_rdr.Close()
                 Exit Function
             End If
         End While
