@@ -29,6 +29,7 @@ Partial Module Modcon
                 r = True
                 t = True
                 If rs1.Item(1) = des_ip And routemode = "enable" And s = True And t = True And r = True Then
+                    rs1.Close()
                     calculatepath()
                     ' True is returned only when the destination is one of this device's
                     ' addresses. Otherwise the function returns the default, False.
@@ -57,6 +58,7 @@ Partial Module Modcon
                 l = l + 1
             End If
         Loop
+        rs1.Close()
         ' Only the query text is passed on, and the callee runs it again.
         condfor_pathfindforipv6_when_liszero(strsql, l, nexthop_ip, routemode, uip_index, uip_index1, used_ip, src_ipaddress, strSrcIFaceProt)
     End Function
@@ -75,6 +77,7 @@ Partial Module Modcon
         Dim eigrp_cond As Boolean
         cmd = New OleDbCommand(strsql, con)
         rs1 = cmd.ExecuteReader
+        rs1.Close()
         ' For l = 0 this gives ipaddress(-1), an empty array, which is valid in VB.NET. For l = 3
         ' it gives slots 0 to 2.
         ReDim Preserve ipaddress(l - 1)
@@ -106,6 +109,7 @@ Partial Module Modcon
             ' When there are no candidates, i = -1 skips the search loop, and path restarts as one
             ' blank slot.
             i = -1
+            rs1.Close()
             ReDim path(0)
             uip_index1 = 0
         End If
@@ -168,7 +172,6 @@ Partial Module Modcon
             ' k below zero means every candidate was already visited, so this level gives up.
             If k < 0 Then Exit Sub
             condforpathfind_for_nexthopip(ipaddr, routemode, src_ipaddress, strSrcIFaceProt, uip_index, uip_index1, used_ip, k, ipaddress)
-            ReDim ipaddress(0)
             uip_index = uip_index + 1
         Loop
     End Sub
@@ -261,7 +264,7 @@ Partial Module Modcon
         ElseIf nexthop_ip <> "UA" And nexthop_ip <> "" And nexthop_ip <> "NA" Then
             k = k - 1
             path_index = UBound(path) - 1
-            ReDim Preserve path(path_index)
+            If path_index < 0 Then ReDim path(0) Else ReDim Preserve path(path_index)
         End If
     End Sub
     Private Sub fetch_otheripsfor_nexthopdev1(ByVal nexthop_dev1 As String, ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByVal ipaddress() As String, ByVal routemode As String)
@@ -294,6 +297,7 @@ Partial Module Modcon
                 look_ipsfor_eigrp = True
             End If
             If (rs1.Item(1) = des_ip) And look_ipsfor_ospf = True And look_ipsfor_eigrp = True And look_ipsfor_rip = True Then
+                rs1.Close()
                 calculatepath()
                 Exit Sub
             End If
@@ -373,8 +377,12 @@ Partial Module Modcon
                 ip_index = ip_index - 1
                 For cnt3 = 0 To UBound(path)
                     If path(cnt3) = removed_ip Then
-                        ' When cnt3 is 0, this leaves path as an empty array.
-                        ReDim Preserve path(cnt3 - 1)
+                        ' When cnt3 is 0, path restarts as one blank slot.
+                        If cnt3 = 0 Then
+                            ReDim path(0)
+                        Else
+                            ReDim Preserve path(cnt3 - 1)
+                        End If
                         Exit For
                     End If
                 Next
