@@ -233,16 +233,15 @@ Partial Module Modcon
                 For intctr = 1 To UBound(match_pat)
                     src_dev = match_pat(intctr)
                     start_dev = match_pat(intctr)
-                    ' ip_add is overwritten with each candidate below, so rem_str keeps the
-                    ' address used in the success text.
+                    ' Each candidate is routed without changing ip_add, which the next router uses
+                    ' again.
                     rem_str = ip_add
                     des_ip1 = ip_add
                     patternstr = mast_lookup(ip_add)
                     ' With no alternative patterns, the address itself is routed.
                     If UBound(patternstr) > 0 Then
                         For intcount = 1 To UBound(patternstr)
-                            ip_add = patternstr(intcount)
-                            ping_success = route_ping(ip_add)
+                            ping_success = route_ping(patternstr(intcount))
                             If ping_success = True Then
                                 Exit For
                             End If
@@ -331,8 +330,7 @@ Partial Module Modcon
                         patternstr = mast_lookup(switchip)
                         If UBound(patternstr) > 0 Then
                             For intcount = 1 To UBound(patternstr)
-                                switchip = patternstr(intcount)
-                                ping_success = route_ping(switchip)
+                                ping_success = route_ping(patternstr(intcount))
                                 If ping_success = True Then
                                     Exit For
                                 End If

@@ -66,7 +66,9 @@ Partial Module Modcon
                 ' These lengths count four-digit groups joined by colons: 9 is two groups, 14 is
                 ' three, and so on up to 34 for seven. The filler brings the total to eight
                 ' groups. For example, 14 characters get five zero groups.
-                If Len(loca_des_add) = 9 Then
+                If Len(loca_des_add) = 4 Then
+                    extra_loca_add = ":0000:0000:0000:0000:0000:0000:0000:"
+                ElseIf Len(loca_des_add) = 9 Then
                     extra_loca_add = ":0000:0000:0000:0000:0000:0000:"
                 ElseIf Len(loca_des_add) = 14 Then
                     extra_loca_add = ":0000:0000:0000:0000:0000:"
@@ -134,10 +136,12 @@ Partial Module Modcon
             If dreader(1) = des_ip And dreader(0) = start_dev And dreader(1) <> "UA" And dev_used_ind1 = "enable" Then
                 response = vbCrLf & "Type escape sequence to abort." & vbCrLf & "Tracing route to  " & des_ip & " 1000 msec 8 msec 4 msec"
                 entry = True
+                dreader.Close()
                 Return entry
             ElseIf des_ip = "::1" Or des_ip = "0000:0000:0000:0000:0000:0000:0000:0001" Or des_ip = "0:0:0:0:0:0:0:1" Then
                 response = vbCrLf & "Type escape sequence to abort." & vbCrLf & "Tracing route to  " & des_ip & " 1000 msec 8 msec 4 msec"
                 entry = True
+                dreader.Close()
                 Return entry
             End If
         End While
@@ -359,9 +363,7 @@ Partial Module Modcon
                             If UBound(allipaddslist) > 0 Then
                                 For c = 1 To UBound(allipaddslist)
 
-                                    cur_ip = allipaddslist(c)
-
-                                    ping_success = route_telnet(cur_ip)
+                                    ping_success = route_telnet(allipaddslist(c))
                                     If ping_success = True Then Exit For
 
                                 Next
@@ -477,8 +479,7 @@ Partial Module Modcon
                         allipaddslist = mast_lookup(acti_ip)
                         If UBound(allipaddslist) > 0 Then
                             For c = 1 To UBound(allipaddslist)
-                                acti_ip = allipaddslist(c)
-                                ping_success = route_telnet(acti_ip)
+                                ping_success = route_telnet(allipaddslist(c))
                                 If ping_success = True Then Exit For
 
                             Next
@@ -634,6 +635,7 @@ Partial Module Modcon
         Dim allipaddslist(0) As String
         ' Modes other than 1 try every listed device as the source; mode 1 uses the router path.
         If dev_used_ind <> 1 Then
+            ping_success = False
             deviceslist = mast_rout_lookup()
             If UBound(deviceslist) > 0 Then
                 For j = 1 To UBound(deviceslist)
@@ -643,8 +645,7 @@ Partial Module Modcon
                     allipaddslist = mast_lookup(ip_add)
                     If UBound(allipaddslist) > 0 Then
                         For m = 1 To UBound(allipaddslist)
-                            ip_add = allipaddslist(m)
-                            ping_success = route_telnet(ip_add)
+                            ping_success = route_telnet(allipaddslist(m))
                             If ping_success = True Then Exit For
 
                         Next
@@ -654,6 +655,12 @@ Partial Module Modcon
                     If ping_success = True Then Exit For
                 Next
 
+            End If
+            If ping_success = False Then
+                response = "% Unrecognized host or address, or protocol not running."
+                If dev_used_ind = 3 Then
+                    prompt = ":"
+                End If
             End If
 
 
