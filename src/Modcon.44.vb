@@ -26,6 +26,7 @@ Partial Module Modcon
             ' interface status of true. In that case no path search is done.
             If dr(1) = des_ip And dr(0) = start_dev And dr(1) <> "UA" And dr(2) = True Then
                 route_telnet = True
+                dr.Close()
 
                 resolve_telneted_device()
 
@@ -42,7 +43,7 @@ Partial Module Modcon
         ' source_dev_int. Both passes must use the same filter or the index at 64 runs past the
         ' array. With no rows the array is not redimensioned and keeps its earlier contents.
         While dr.Read
-            If dr(0) = src_dev And (dr(1) <> "UA" Or dr(1) <> "") Then i = i + 1
+            If dr(0) = src_dev And (dr(1) <> "UA" And dr(1) <> "") Then i = i + 1
         End While
         dr.Close()
 
@@ -52,7 +53,7 @@ Partial Module Modcon
                            rdevtble & "].[dev_no]=[" & riptbl & "].[ref]", con)
         dr = cmd.ExecuteReader()
         While dr.Read
-            If dr(0) = src_dev And (dr(1) <> "UA" Or dr(1) <> "") Then
+            If dr(0) = src_dev And (dr(1) <> "UA" And dr(1) <> "") Then
                 source_dev_int(i) = dr(1)
                 i = i + 1
             End If
@@ -426,6 +427,7 @@ Partial Module Modcon
         dr = cmd.ExecuteReader()
         dr.Read()
         tdr = dr.Item(0)
+        dr.Close()
 
         If tdr <> 0 Then
             ' The new address takes the next index after the count of assigned ones. With 2
@@ -435,7 +437,7 @@ Partial Module Modcon
             tdr = tdr + 1
         End If
 
-        ipv6_ex_prart = "FE80:0000:0000:0000:0000:FEFF:FE00:000" & CStr(tdr)
+        ipv6_ex_prart = "FE80:0000:0000:0000:0000:FEFF:FE00:" & tdr.ToString("X4")
         ' Only the row for interface_type on this device is changed.
         cmd = New OleDbCommand("update IPV_Info set ipv6_enable=1 , link_localaddr=? where int_name=? and ref=?", con)
         cmd.Parameters.AddWithValue("?", ipv6_ex_prart)
