@@ -159,9 +159,9 @@ Partial Module Modcon
             ' Frame Relay maps are valid only on serial interfaces. Elsewhere cmdfnd is set to
             ' False and nothing is stored.
             cmdfnd = False
-        ElseIf ((scmds(0) = "no") And (scmds(1) = "frame") And (scmds(2) = "map")) And (UCase(int_type) = "SERIAL") Then
+        ElseIf ((scmds(0) = "no") And (scmds(1) = "frame-relay") And (scmds(2) = "map")) And (UCase(int_type) = "SERIAL") Then
             frame_map_remove(query_rec)
-        ElseIf ((scmds(0) = "no") And (scmds(1) = "frame") And (scmds(2) = "map")) And (UCase(int_type) <> "SERIAL") Then
+        ElseIf ((scmds(0) = "no") And (scmds(1) = "frame-relay") And (scmds(2) = "map")) And (UCase(int_type) <> "SERIAL") Then
             cmdfnd = False
         ElseIf ((scmds(0) = "no") And (scmds(1) = "ip") And (scmds(2) = "address")) And (prompt = "(config-subif)#") Then
             frame_subint_remove()
