@@ -61,12 +61,12 @@ Partial Module Modcon
                 If datar.HasRows Then
                     cmd = New OleDbCommand("update aaaservtbl set tacacshost=?,tacacskey=? where dev_no=" & found_dev_no, con)
                     cmd.Parameters.AddWithValue("@tacacshost", query(2))
-                    cmd.Parameters.AddWithValue("@tacacskey", query(4))
+                    cmd.Parameters.AddWithValue("@tacacskey", If(UBound(query) >= 4, CObj(query(4)), DBNull.Value))
                     cmd.ExecuteNonQuery()
                 Else
                     cmd = New OleDbCommand("insert into aaaservtbl(dev_no,tacacshost,tacacskey) values(" & found_dev_no & ",?,?)", con)
                     cmd.Parameters.AddWithValue("@tacacshost", query(2))
-                    cmd.Parameters.AddWithValue("@tacacskey", query(4))
+                    cmd.Parameters.AddWithValue("@tacacskey", If(UBound(query) >= 4, CObj(query(4)), DBNull.Value))
                     cmd.ExecuteNonQuery()
                 End If
                 datar.Close()
@@ -264,8 +264,9 @@ Partial Module Modcon
         cmd.Parameters.AddWithValue("@interface_name", If(strintname, ""))
         datar = cmd.ExecuteReader()
         If datar.HasRows Then
+            datar.Close()
             Return True
-        Else : Return False
+        Else : datar.Close() : Return False
 
         End If
 
@@ -274,8 +275,8 @@ Partial Module Modcon
 
     ''' <summary>
     ''' Stores a "route-map NAME ACTION SEQ" line. Any action other than "permit" is stored as
-    ''' False. For example, "route-map R permit 10" gives name R, seq "10" and permit True. Four
-    ''' words are needed.
+    ''' False. For example, "route-map R permit 10" gives name R, seq "10" and permit True. A
+    ''' missing action is taken as permit, and a missing sequence number is stored as null.
     ''' </summary>
     Private Sub procto_update_routmaptbl(ByVal qrec As String)
 
@@ -286,7 +287,7 @@ Partial Module Modcon
         query = Split(qrec, " ")
         If UBound(query) > 0 Then
             If query(0) = "route-map" Then
-                If query(2) = "permit" Then
+                If UBound(query) < 2 OrElse query(2) = "permit" Then
                     log_rout_map = True
                 Else
                     log_rout_map = False
@@ -297,7 +298,7 @@ Partial Module Modcon
                 ' than updating the first.
                 cmd = New OleDbCommand("insert into rout_map_tbl(routmap_name,seq_num,permit,ref) values(?,?," & log_rout_map & "," & refid & ")", con)
                 cmd.Parameters.AddWithValue("@routmap_name", query(1))
-                cmd.Parameters.AddWithValue("@seq_num", query(3))
+                cmd.Parameters.AddWithValue("@seq_num", If(UBound(query) >= 3, CObj(query(3)), DBNull.Value))
                 cmd.ExecuteNonQuery()
 
             End If
