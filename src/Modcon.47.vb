@@ -15,7 +15,7 @@ Partial Module Modcon
 		dev_num = findbgpnegdevid(deviceused)
 		' The local preference value is the fourth space-separated word of the command.
 		temparr = Split(qrec, " ")
-		If UBound(temparr) > 0 Then
+		If UBound(temparr) > 2 Then
 			query = "update " & bgpiptbl & " set local_pref=? where ref=" & dev_num & " and nw_protocol='b'"
 			Comm = New OleDbCommand(query, con)
 			Comm.Parameters.AddWithValue("?", temparr(3))
@@ -47,7 +47,7 @@ Partial Module Modcon
 		
 		myread.Close()
 		temparr = Split(qrec, " ")
-		If UBound(temparr) > 0 Then
+		If UBound(temparr) > 2 Then
 			' With no BGP row, as_num_fromsystble stays 0, so the reset goes ahead only when
 			' aut_sysnum is also 0.
 			If aut_sysnum = as_num_fromsystble Then
@@ -119,6 +119,7 @@ Partial Module Modcon
 				Else
 					response = "Peer group name doesn't exist"
 				End If
+				myread.Close()
 			End If
 		Else
 			
@@ -156,7 +157,8 @@ Partial Module Modcon
 					
 					' Each keyword reads its value from the fourth word. A keyword not listed here
 					' changes nothing.
-					If temparr(2) = "password" Then
+					If UBound(temparr) < 3 Then
+					ElseIf temparr(2) = "password" Then
 						' password and remote-as always insert a new row. An existing row for the
 						' same neighbour is left unchanged.
 						query = "insert into bgp_negtbl(neg_ip,neg_pass,ref) values(?,?," & dev_num & ")"
@@ -256,6 +258,7 @@ Partial Module Modcon
 				condtocheckremoteas = False
 			End If
 		Else
+			myread.Close()
 			
 		End If
 	End Function
@@ -328,17 +331,18 @@ Partial Module Modcon
 			myread.Read()
 			as_num2 = myread.GetValue(1)
 			' The device name is returned only when the neighbour's AS equals this router's AS.
-			' Otherwise the return value is a message text and response is set.
+			' Otherwise an empty string is returned and response is set.
 			If as_num2 = aut_sysnum Then
 				checkbgpnegipexists = myread.GetValue(0)
 			Else
-				checkbgpnegipexists = "Please check the AS number of this router"
+				checkbgpnegipexists = ""
 				response = "Please check the AS number of this router"
 			End If
 		Else
-			checkbgpnegipexists = "Please check the AS number of this router"
+			checkbgpnegipexists = ""
 			response = "Neighbor ip doesn't match"
 		End If
+		myread.Close()
 	End Function
 	
 	Private Sub procto_clear_clientadd(ByVal strquery As String)
@@ -362,13 +366,13 @@ Partial Module Modcon
 		comm = New OleDbCommand("select dhcp_type from dhcp_info_tbl where ref=" & dev_num, con)
 		myread = comm.ExecuteReader()
 		While (myread.Read() = True)
-			' test ends up holding the last dhcp_type on this device that is not UA. The clear
-			' runs only when that value is server.
-			If myread.GetValue(0) <> "UA" Then
-				test = myread.GetValue(0)
-			ElseIf myread.GetValue(0) = "server" Then
+			' test holds server if any row on this device is server, otherwise the last
+			' dhcp_type that is not UA. The clear runs only when that value is server.
+			If myread.GetValue(0) = "server" Then
 				test = myread.GetValue(0)
 				Exit While
+			ElseIf myread.GetValue(0) <> "UA" Then
+				test = myread.GetValue(0)
 			End If
 		End While
 		myread.Close()
@@ -420,6 +424,7 @@ Partial Module Modcon
 							comm.ExecuteNonQuery()
 						End While
 					End If
+					myread.Close()
 				End If
 			End If
 		End If
@@ -498,6 +503,7 @@ Partial Module Modcon
 		If myread.HasRows = True Then
 			response = "Address is already assigned to this interface,remove that address using no ip address command"
 		Else
+			myread.Close()
 			' Any name containing ETHERNET passes, and that already covers FastEthernet.
 			If InStr(UCase(interface_type), "ETHERNET") = 0 And InStr(UCase(interface_type), "FASTETHERNET") = 0 Then
 				response = "Only Ethernet interface is allowed to assign the IP address"
@@ -516,6 +522,7 @@ Partial Module Modcon
 					dnsipadd = myread.GetValue(3)
 					defaultguip = myread.GetValue(4)
 					domainname = myread.GetValue(5)
+					myread.Close()
 					If dnsipadd = "UA" Then
 						response = "IP address of a DNS server that is available to a DHCP client is not specified"
 						Return
@@ -552,6 +559,10 @@ Partial Module Modcon
 						macadd = temparr1(0) & "." & temparr1(1) & "." & temparr1(2) & "." & l
 						If checkiprepeatfun_fordhcp1(macadd) = False Then Exit For
 					Next l
+					If l > end1 Then
+						response = "There is no free address in the pool"
+						Return
+					End If
 					' The new address goes into the current last slot and the array then grows by
 					' one, so each allocation leaves an empty spare slot at the end. ipaddarr
 					' needs at least one element before the first call.
@@ -570,5 +581,6 @@ Partial Module Modcon
 				End If
 			End If
 		End If
+		myread.Close()
 	End Sub
 End Module
