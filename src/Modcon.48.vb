@@ -79,8 +79,8 @@ Partial Module Modcon
                 asciival = CDbl(clientipaddarr(0))
                 asciival1 = existeddevid(0)
                 For i = 1 To 3
-                    asciival = CDbl(asciival & clientipaddarr(i))
-                    asciival1 = asciival1 & existeddevid(i)
+                    asciival = asciival * 256 + CDbl(clientipaddarr(i))
+                    asciival1 = CStr(CDbl(asciival1) * 256 + CDbl(existeddevid(i)))
                 Next
                 If asciival < CDbl(asciival1) Then
                     ipaddres = rdr(0)
@@ -211,7 +211,7 @@ Partial Module Modcon
                     If UBound(recarr) > 1 Then
                         'command for entering the pool 
 
-                        If recarr(0) = "ip" And recarr(1) = "dhcp" And recarr(2) = "pool" Then
+                        If UBound(recarr) > 2 AndAlso recarr(0) = "ip" And recarr(1) = "dhcp" And recarr(2) = "pool" Then
                             com = New OleDbCommand("update dhcp_info_tbl set pool_name=? where ref=" & dev_num & " and next_hop_dev<>'UA'", con)
                             com.Parameters.AddWithValue("?", recarr(3))
                             com.ExecuteNonQuery()
@@ -376,7 +376,7 @@ Partial Module Modcon
 
             ' Interface form "ipv6 eigrp N": marks the interface protocol as 'e', then updates the
             ' interface's EIGRP row or inserts it if missing.
-            If recarr(1) = "eigrp" Then
+            If recarr(1) = "eigrp" AndAlso UBound(recarr) > 1 Then
                 eigrp_no = recarr(2)
                 com = New OleDbCommand("update IPV_info set nw_protocol ='e' where ref=" & dev_num & " and int_name=?", con)
                 com.Parameters.AddWithValue("?", If(interface_type, ""))
@@ -409,9 +409,17 @@ Partial Module Modcon
                     rdr = com.ExecuteReader
                     If rdr.HasRows Then
                         rdr.Read()
-                        com = New OleDbCommand("update IPV6_OSPF_Info set router_id='" & recarr(1) & "' where int_name='" & rdr(0) & "' and ref=" & rdr(1))
+                        Dim ospfint As Object = rdr(0)
+                        Dim ospfref As Object = rdr(1)
+                        rdr.Close()
+                        com = New OleDbCommand("update IPV6_OSPF_Info set router_id=? where int_name=? and ref=?", con)
+                        com.Parameters.AddWithValue("?", recarr(1))
+                        com.Parameters.AddWithValue("?", ospfint)
+                        com.Parameters.AddWithValue("?", ospfref)
+                        com.ExecuteNonQuery()
 
                     End If
+                    rdr.Close()
 
                 Else
                     If recarr(0) = "no" And recarr(1) = "shutdown" Then
@@ -507,7 +515,7 @@ Partial Module Modcon
         recarr = Split(queryrec, " ")
         If UBound(recarr) > 0 Then
             '' For selecting area number
-            If recarr(1) = "ospf" Then
+            If recarr(1) = "ospf" AndAlso UBound(recarr) > 3 Then
                 ' Interface form "ipv6 ospf P area A": the third word is the process id and the
                 ' fifth is the area.
                 pro_id = recarr(2)
@@ -523,7 +531,7 @@ Partial Module Modcon
             Else
 
                 'if entering the process id
-                If recarr(1) = "router" And recarr(2) = "ospf" Then
+                If recarr(1) = "router" AndAlso recarr(2) = "ospf" Then
 
                     pro_id = recarr(3)
                     ' Changes the process id on every OSPF row of the device.
