@@ -47,6 +47,7 @@ Partial Module Modcon
                     ipcmd.Parameters.AddWithValue("?", "" & ripname)
                     ipcmd.ExecuteNonQuery()
                 End If
+                resread.Close()
             ElseIf cmds(1) = "router" And cmds(2) = "rip" Then
                 ripname = cmds(3)
                 ' Each "ipv6 router rip NAME" adds a row, and no existing row is checked first.
@@ -92,6 +93,7 @@ Partial Module Modcon
         If resread.HasRows Then
             resread.Read()
             response = "Address is already assigned to this interface through DHCP server,first remove that address using no ip address dhcp command"
+            resread.Close()
             Exit Sub
         Else
             resread.Close()
@@ -115,8 +117,8 @@ Partial Module Modcon
                     intindex = intindex + 1
                 End If
                 ''Modifying the address to be stored in the table according to the syntax  
-                straddr = straddr + ":0000:FEFF:FE00:000" & intindex
-                tempaddr = "0000:FEFF:FE00:000" & intindex
+                straddr = straddr + ":0000:FEFF:FE00:" & intindex.ToString("X4")
+                tempaddr = "0000:FEFF:FE00:" & intindex.ToString("X4")
                 resread.Close()
                 ''Checking the syntax if the address is given by the user the same syntax as to be shown by the device
             ElseIf UBound(cmds) > 0 And UBound(cmds) = 7 Then
@@ -129,8 +131,10 @@ Partial Module Modcon
                 resread = ipcmd.ExecuteReader
                 If resread.HasRows Then
                     response = "This address is already assigned.Please choose another address"
+                    resread.Close()
                     Exit Sub
                 End If
+                resread.Close()
             End If
             ''Adding the address to the IPV Table 
             If tempaddr <> "" Then
