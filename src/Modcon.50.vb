@@ -112,6 +112,8 @@ Partial Module Modcon
 
                 End If
 
+                reader.Close()
+
                 If cmd_type = "inside" Then
 
                     cmd = New OleDbCommand("INSERT INTO " & tbl_nat_inout & " (inside_local,inside_global,ref) VALUES (?,?," & refnum & ")", con)
@@ -247,6 +249,8 @@ Partial Module Modcon
 
                 reader.Read()
 
+                reader.Close()
+
                 cmd = New OleDbCommand("INSERT INTO nat_pool(pool_name,accesslist_num,dev_ref) VALUES (?,?," & refnum & ")", con)
                 cmd.Parameters.AddWithValue("@pool_name", pool_name)
                 cmd.Parameters.AddWithValue("@accesslist_num", head(5))
@@ -254,6 +258,8 @@ Partial Module Modcon
                 cmd.ExecuteNonQuery()
 
             Else
+
+                reader.Close()
 
                 cmd = New OleDbCommand("UPDATE nat_pool SET accesslist_num  = ? where pool_name = ? and dev_ref = " & refnum, con)
                 cmd.Parameters.AddWithValue("@accesslist_num", head(5))
@@ -278,6 +284,8 @@ Partial Module Modcon
 
                 reader.Read()
 
+                reader.Close()
+
                 cmd = New OleDbCommand("INSERT INTO nat_pool(pool_name,beg_in_global,end_in_global,subnet_mask,dev_ref) VALUES (?,?,?,?," & refnum & ")", con)
                 cmd.Parameters.AddWithValue("@pool_name", pool_name)
                 cmd.Parameters.AddWithValue("@beg_in_global", head(4))
@@ -287,6 +295,8 @@ Partial Module Modcon
                 cmd.ExecuteNonQuery()
 
             Else
+
+                reader.Close()
 
                 cmd = New OleDbCommand("UPDATE nat_pool SET beg_in_global = ?, end_in_global = ? ,subnet_mask = ? where pool_name = ? and dev_ref = " & refnum, con)
                 cmd.Parameters.AddWithValue("@beg_in_global", head(4))
@@ -452,7 +462,11 @@ Partial Module Modcon
 
         ' The binding is cleared only when the stored number equals the one typed. All three
         ' interface tables then get -1, although only riptbl was checked.
-        If reader(0) = acc_num Then
+        Dim acl_match As Boolean = (reader(0) = acc_num)
+
+        reader.Close()
+
+        If acl_match Then
 
             If cmd_words(4) = "in" Then
 
