@@ -212,8 +212,24 @@ Partial Module Modcon
             dp_lwt = "255.255.255.255"
 
 
-            cmd1 = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,ref_device) values(" & accnum & "," & pmt & "," & dnd & ",?,?,?,?,?," & devno & ")", con)
-            AddParams(cmd1, ipsrc, sp_grt, sp_lwt, dp_grt, dp_lwt)
+            If UBound(str) > 6 Then
+                If str(6) = "eq" Or str(6) = "lt" Or str(6) = "gt" Or str(6) = "neq" Then
+                    dpeq = str(6)
+                End If
+                temp_pro = str(7)
+                cmd1 = New OleDbCommand("select Prot_num from Protocols where Prot_name = ?", con)
+                AddParams(cmd1, UCase(temp_pro))
+                dr1 = cmd1.ExecuteReader()
+                If dr1.HasRows Then
+                    dr1.Read()
+                    prot_num = dr1.Item(0)
+                Else
+                    prot_num = str(7)
+                End If
+                dr1.Close()
+            End If
+            cmd1 = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,doptr,dportno,ref_device) values(" & accnum & "," & pmt & "," & dnd & ",?,?,?,?,?,?," & prot_num & "," & devno & ")", con)
+            AddParams(cmd1, ipsrc, sp_grt, sp_lwt, dp_grt, dp_lwt, dpeq)
             cmd1.ExecuteNonQuery()
         ElseIf ((i_src > 0) And (str(5) = "any")) Then
             sp_grt = sp_grt
@@ -283,10 +299,10 @@ Partial Module Modcon
             cmd1.ExecuteNonQuery()
         ElseIf (str(4) = "host") And Not (str(6) = "any") Then
             sp_grt = str(5)
-            dp_grt = str(6)
+            dp_grt = If(str(6) = "host", str(7), str(6))
             sp_lwt = "0.0.0.0"
             dp_lwt = "0.0.0.0"
-            If UBound(str) > 6 Then
+            If UBound(str) > 6 And Not str(6) = "host" Then
                 If Not str(7) = "log" Then
                     dp_lwt = str(7)
                 End If
@@ -311,6 +327,7 @@ Partial Module Modcon
                     Else
                         prot_num = str(9)
                     End If
+                    dr1.Close()
                 End If
 
             End If
@@ -323,18 +340,20 @@ Partial Module Modcon
             sp_lwt = "255.255.255.255"
             dp_grt = str(6)
             dp_lwt = "0.0.0.0"
-            dpeq = str(7)
-            temp_pro = str(8)
-            cmd1 = New OleDbCommand("select Prot_num from Protocols where Prot_name = ?", con)
-            AddParams(cmd1, UCase(temp_pro))
-            dr1 = cmd1.ExecuteReader()
-            If dr1.HasRows Then
-                dr1.Read()
-                prot_num = dr1.Item(0)
-            Else
-                prot_num = str(8)
+            If UBound(str) > 7 Then
+                dpeq = str(7)
+                temp_pro = str(8)
+                cmd1 = New OleDbCommand("select Prot_num from Protocols where Prot_name = ?", con)
+                AddParams(cmd1, UCase(temp_pro))
+                dr1 = cmd1.ExecuteReader()
+                If dr1.HasRows Then
+                    dr1.Read()
+                    prot_num = dr1.Item(0)
+                Else
+                    prot_num = str(8)
+                End If
+                dr1.Close()
             End If
-            dr1.Close()
 
             cmd1 = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,doptr,dportno,ref_device)values(" & accnum & "," & pmt & "," & dnd & ",?,?,?,?,?,?," & prot_num & "," & devno & ")", con)
             AddParams(cmd1, ipsrc, sp_grt, sp_lwt, dp_grt, dp_lwt, dpeq)
@@ -389,6 +408,7 @@ Partial Module Modcon
                 Else
                     prot_num = str(8)
                 End If
+                dr1.Close()
             End If
 
             cmd1 = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,doptr,dportno,ref_device) values(" & accnum & "," & pmt & "," & dnd & ",?,?,?,?,?,?," & prot_num & "," & devno & ")", con)
@@ -400,6 +420,15 @@ Partial Module Modcon
             sp_lwt = str(5)
             dp_grt = str(7)
             dp_lwt = "0.0.0.0"
+            cmd1 = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,ref_device)values(" & accnum & "," & pmt & "," & dnd & ",?,?,?,?,?," & devno & ")", con)
+            AddParams(cmd1, ipsrc, sp_grt, sp_lwt, dp_grt, dp_lwt)
+            cmd1.ExecuteNonQuery()
+
+        ElseIf (str(4) = "any") And (InStr(str(5), ".") > 0) Then
+            sp_grt = "0.0.0.0"
+            sp_lwt = "255.255.255.255"
+            dp_grt = str(5)
+            dp_lwt = str(6)
             cmd1 = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,ref_device)values(" & accnum & "," & pmt & "," & dnd & ",?,?,?,?,?," & devno & ")", con)
             AddParams(cmd1, ipsrc, sp_grt, sp_lwt, dp_grt, dp_lwt)
             cmd1.ExecuteNonQuery()
