@@ -108,7 +108,7 @@ Partial Module Modcon
                 dccom.ExecuteNonQuery()
             ElseIf argcount = 6 Then
 
-                If scmds(5) = "broadcast" Then
+                If scmds(6) = "broadcast" Then
                     dccom = New OleDbCommand("delete * from " & frmaptble & " where subint_num = 'NA'and subint_ip = 'NA' and subint_mask = 'NA' and protocol_name = ? and dest_ipadd = ? and dlci_num = " & dlci & " and broadcast = 1 and frame_type = 'NA' and ref = " & ref & "", con)
                     dccom.Parameters.AddWithValue("?", token(3))
                     dccom.Parameters.AddWithValue("?", token(4))
@@ -166,9 +166,9 @@ Partial Module Modcon
         ckreference = interface_type & "." & subint_num
         dccom = New OleDbCommand("DELETE * from " & frmaptble & " where subint_num = ? and ref = " & derefnum, con)
         dccom.Parameters.AddWithValue("?", If(subint_num, ""))
-        dr = dccom.ExecuteReader()
-        ' Assigning -1 to the String stores "-1". Later calls see "-1", not an empty string.
-        subint_num = -1
+        dccom.ExecuteNonQuery()
+        ' Clearing the String makes later calls see an empty string, as if no subinterface is selected.
+        subint_num = ""
         ' The neighbour names in columns 5 and 6 must be read before the row is deleted, because
         ' nothing else records which remote interface pointed here.
         dccom = New OleDbCommand("SELECT * from " & riptbl & " where int_name = ? and ref = " & rdevref1, con)
@@ -195,8 +195,8 @@ Partial Module Modcon
             dccom = New OleDbCommand("SELECT * from " & rdevtble & " where dev_name = ? ", con)
             dccom.Parameters.AddWithValue("?", rdevname)
             dr = dccom.ExecuteReader
-            dr.Read()
-            rdevref = dr(0)
+            If dr.Read() Then rdevref = dr(0)
+            dr.Close()
             If Not rintname = "" And Not rintname = "UA" Then
                 dccom = New OleDbCommand("UPDATE " & riptbl & " SET  next_hop_devname = 'UA',next_hop_intname = 'UA', next_hopip  = 'UA' ,next_hopmask  = 'UA' where int_name = ? and ref = " & rdevref & "", con)
                 dccom.Parameters.AddWithValue("?", rintname)
@@ -254,7 +254,11 @@ Partial Module Modcon
         dr = dccom.ExecuteReader()
         ckdevrepeat = False
         While dr.Read
-            derouterfastint1 = dr(0)
+            ' Column 0 holds the variable name and each further column one device's value.
+            For k As Integer = 1 To dr.FieldCount - 1
+                derouterfastint1 = dr(k).ToString()
+                If derouterfastint1 = ip_address Then ckdevrepeat = True
+            Next
         End While
         dr.Close()
         dccom = New OleDbCommand("SELECT " & frdevtble & ".dev_name, " & friptble & ".int_name, " & frmaptble & ".subint_num," & frmaptble & ".subint_ip FROM (" & frdevtble & " INNER JOIN " & friptble & " ON " & frdevtble & ".dev_no = " & friptble & ".ref) INNER JOIN " & frmaptble & " ON " & friptble & ".int_index = " & frmaptble & ".ref where " & frmaptble & ".subint_ip = ? ", con)
@@ -271,7 +275,7 @@ Partial Module Modcon
         End While
         dr.Close()
         'if any repeat with respect to the current device return true
-        If matchcount = 1 Or checkequaldev = True Or ckdevrepeat = True Then
+        If matchcount >= 1 Or checkequaldev = True Or ckdevrepeat = True Then
             Return True
         Else
             Return False
