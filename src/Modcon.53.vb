@@ -63,8 +63,8 @@ Partial Module Modcon
                 num1 = device_idarr(0)
                 num2 = ipaddarr2(0)
                 For i = 1 To 3
-                    num1 = num1 & device_idarr(i)
-                    num2 = num2 & ipaddarr2(i)
+                    num1 = num1 & device_idarr(i).PadLeft(3, "0"c)
+                    num2 = num2 & ipaddarr2(i).PadLeft(3, "0"c)
                 Next
                 If num1 < num2 Then
                     device_id = rdr(0)
@@ -148,12 +148,12 @@ Partial Module Modcon
 
         ' Multiplication happens before Mod. CInt rounds the remainder, which is then added to the
         ' code of "a".
-        Return Chr(CInt(97 + Rnd() * 862150000 Mod 6))
+        Return Chr(CInt(97 + Int(Rnd() * 862150000 Mod 6)))
 
     End Function
     Function zerotoNine() As String
 
-        Return Chr(CInt(48 + Rnd() * 862150000 Mod 10))
+        Return Chr(CInt(48 + Int(Rnd() * 862150000 Mod 10)))
 
     End Function
     Function CreateMacAddr() As String
@@ -242,6 +242,7 @@ Partial Module Modcon
                     Exit Sub
                 End If
             End While
+            rdr.Close()
 
             If arr_ubound = 4 Then
                 cmd = New OleDb.OleDbCommand("INSERT INTO " + frmaptble + " (subint_num,subint_ip,subint_mask,protocol_name,dest_ipadd,dlci_num,broadcast,frame_type,ref) VALUES (-1,'NA','NA', ?, ?,'" & dlci & "',0,'NA','" & int_index & "')", con)
