@@ -327,8 +327,8 @@ Partial Module Modcon
         area_id = arr1(1)
 
         If scmds(2) = "virtual-link" Then
-            ' The router ID is also converted to Integer.
-            Dim router_id As Integer = arr1(3)
+            ' The router ID is a dotted address and stays a String.
+            Dim router_id As String = arr1(3)
             response = virtual_link_check(area_id, router_id)
 
         ElseIf scmds(2) = "stub" Then

@@ -20,8 +20,8 @@ Partial Module Modcon
         Dim x() As String
         Dim y() As String
         Dim tr As String
-        Dim g, d As Integer
-        Dim h As String
+        Dim g As Long, d As Integer
+        Dim h As Long
         Dim cmd As OleDbCommand
         Dim rd As OleDbDataReader
         Dim tr1 As String
@@ -43,9 +43,9 @@ Partial Module Modcon
                 'this part of code does not check for CAM bug
                 'restricted:all the areas with transit_area = true have no internal area or are transit areas
                 virtual_link_check = "Stub areas cannot act as transit areas"
-                ' The GoTo leaves only the read loop. The rest of the function still runs, and
-                ' this message stays as the return value.
-                GoTo p1
+                ' The reader is closed and this message is returned at once.
+                rd.Close()
+                Exit Function
             End If
 
         Loop
@@ -88,11 +88,11 @@ p1:
                 x = Split(device_id, ".")
                 y = Split(rd(1), ".")
                 If UBound(x, 1) = 3 And UBound(y, 1) = 3 Then
-                    g = CInt(x(0))
-                    h = y(0)
+                    g = CLng(x(0))
+                    h = CLng(y(0))
                     For c1 = 1 To 3
-                        g = CInt(CStr(g) & x(c1)) ' repeated 4 times to check the bigger ip and then breaks from for loop
-                        h = h & y(c1)
+                        g = g * 256 + CLng(x(c1)) ' repeated 4 times to check the bigger ip and then breaks from for loop
+                        h = h * 256 + CLng(y(c1))
                     Next
                     ' The pairing goes on only if device_id is not lower than any address on tr.
                     ' The first address of tr that compares higher stops the check.
@@ -170,7 +170,7 @@ p1:
                             If dev_id <> 0 And dev_id <> -1 Then
                                 cmd = New OleDbCommand("UPDATE " & osiptbl & " SET  con_to_backbone  = true where int_area_num = " & dev_id, con)
                                 cmd.ExecuteNonQuery()
-                                cmd = New OleDbCommand("UPDATE " & osiptbl & " SET  nxt_con_to_backbone  = true where nxt_int_area_type = " & CStr(dev_id) & "", con)
+                                cmd = New OleDbCommand("UPDATE " & osiptbl & " SET  nxt_con_to_backbone  = true where nxt_int_area_num = " & CStr(dev_id) & "", con)
                                 cmd.ExecuteNonQuery()
                             End If
                         End If
