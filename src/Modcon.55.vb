@@ -67,6 +67,7 @@ Partial Module Modcon
             datarx.Read()
             refno = datarx(0)
         End If
+        datarx.Close()
         Dim words() As String
         words = Split(qrec, " ")
         If UBound(words) > 0 Then
@@ -121,6 +122,7 @@ Partial Module Modcon
             refno = datarx(0)
 
         End If
+        datarx.Close()
         cmdx = New OleDbCommand("insert into eigrp_asnum(dev_no,As_Num) values (" & refno & ",?)", con)
         cmdx.Parameters.AddWithValue("?", words(2))
         cmdx.ExecuteNonQuery()
@@ -142,7 +144,7 @@ Partial Module Modcon
         ElseIf prot_used = "o" Then
             ' OSPF needs "network <addr> <wildcard> area <id>". The wildcard is the third word and
             ' the area is the fifth.
-            If UBound(words) <= 1 Then
+            If UBound(words) <= 3 Then
                 cmdfnd = False
                 Exit Sub
             Else
@@ -208,6 +210,7 @@ Partial Module Modcon
                 End If
             End If
         Loop
+        datarx.Close()
     End Sub
 
     ''' <summary>
@@ -350,6 +353,7 @@ Partial Module Modcon
             datarx.Read()
             ref_dev_no = datarx(0)
         Else
+            datarx.Close()
             cmdx = New OleDbCommand("select * from device where Device_Name = ?", con)
             cmdx.Parameters.AddWithValue("?", If(deviceused, ""))
             datarx = cmdx.ExecuteReader()
