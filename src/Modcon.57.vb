@@ -35,6 +35,7 @@ Partial Module Modcon
             ' An existing mapping with the same subint_num ends the sub here, so a repeated
             ' command adds no duplicate map or route rows.
             If rdr1.Item(3) = subint_num Then
+                rdr1.Close()
                 Exit Sub
             End If
         End While
@@ -60,6 +61,7 @@ Partial Module Modcon
             Dim nxtint As String
             nxtdev = rdr1.Item(5)
             nxtint = rdr1.Item(6)
+            rdr1.Close()
 
             cmd1 = New OleDbCommand("INSERT into " + riptbl + " (nwnum,int_name,next_hop_devname,next_hop_intname,int_status,ref) values('UA',?,?,?,Yes, " & (frdid) & ")  ", con)
             cmd1.Parameters.AddWithValue("@int_name", intnamervble)
@@ -119,6 +121,7 @@ Partial Module Modcon
                 Exit While
             End If
         End While
+        rdr.Close()
 
         If intipnotua Or subintpres = True Then
             Return True
@@ -219,6 +222,7 @@ Partial Module Modcon
             If rdr1.Item(1) = des_ip And rdr1.Item(0) = start_dev And rdr1.Item(1) <> "UA" And ipcheck Then
                 response = vbNewLine & "Sending 5, 100-byte MPLS Echos to " + des_ip + " ," + vbNewLine + "timeout is 2 seconds, send interval is 0 msec:" + vbNewLine + vbNewLine + "Codes '!' - success, 'Q' - request not sent, '.' - timeout," + vbNewLine + vbNewLine + "'L' - labeled output interface, 'B' - unlabeled output interface," + vbNewLine + "'D' - DS Map mismatch, 'F' - no FEC mapping, 'f' - FEC mismatch," + vbNewLine + "'M' - malformed request, 'm' - unsupported tlvs, 'N' - no label entry," + vbNewLine + "'P' - no rx intf label prot, 'p' - premature termination of LSP," + vbNewLine + "'R' - transit router, 'I' - unknown upstream index," + vbNewLine + "'X' - unknown return code, 'x' - return code 0" + vbNewLine + vbNewLine + "Type escape sequence to abort." + vbNewLine + "!!!!!!" + vbNewLine + "Success rate is 100 percent (5/5)"
                 checkforipv4_mplsping = True
+                rdr1.Close()
                 Exit Function
             End If
         End While
@@ -306,6 +310,7 @@ Partial Module Modcon
                     mplsenabled_forallpaths = True
                 Else
                     mplsenabled_forallpaths = False
+                    custrdr.Close()
                     Exit For
                 End If
             End If
@@ -387,6 +392,7 @@ Partial Module Modcon
                 ' for each source address.
                 ReDim Preserve path_list(tot_paths_ind)
                 ReDim path(ind_path)
+                samesubnet = False
                 For i = 0 To UBound(path_list)
                     ' A source address already in path_list is not searched a second time.
                     If (lkup_ip = path_list(i)) Then
