@@ -26,7 +26,7 @@ Partial Module Modcon
             End If
             datareader.Close()
         ElseIf dev_used_ind <> 1 Then
-            Dim cmd As New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[mask] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = ? ", con)
+            Dim cmd As New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[mask], [" & riptbl & "].[int_name] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = ? ", con)
             cmd.Parameters.AddWithValue("@ip", If(srcint_ip, ""))
             Dim datareader As OleDbDataReader = cmd.ExecuteReader()
             If datareader.HasRows = True Then
@@ -35,7 +35,7 @@ Partial Module Modcon
                 nexthop_ip = srcint_ip
                 nexthop_mask = datareader(1)
                 current_dev = datareader(0)
-                int_stat = datareader(4)
+                int_stat = datareader(2)
             End If
             datareader.Close()
         End If
@@ -129,8 +129,8 @@ Partial Module Modcon
                 If (datareader(1) <> "") And (datareader(1) <> "UA") Then
                     nextdev_int = datareader(1)
                     nextdev = datareader(2)
-                    Dim devnum As Integer = functoret_devnumfrom_routdevtable(datareader(2))
-                    nxt_mpls_enalbled = checkmplsenabled(nextdev, devnum, datareader(2))
+                    Dim devnum As Integer = functoret_devnumfrom_routdevtable(datareader(0))
+                    nxt_mpls_enalbled = checkmplsenabled(nextdev, devnum, datareader(0))
                     backint_nextipup_check = interfaceup_check(nextdev_int)
                 End If
                 ' "Unassigned" is matched case-insensitively.
@@ -243,18 +243,19 @@ sameredo1:
         For te = k To UBound(ipaddress)
             icounter1 = ipaddress(te)
             cmd1 = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = ?", con)
-            cmd1.Parameters.AddWithValue("@ip", If(nexthop_ips, ""))
+            cmd1.Parameters.AddWithValue("@ip", If(icounter1, ""))
             datareader2 = cmd1.ExecuteReader()
             If datareader2.HasRows = True Then
                 datareader2.Read()
                 If dev_name_here <> datareader2(0) Then
                     diff_dev = datareader2(0)
+                    datareader2.Close()
                     Exit For
                 End If
             End If
             datareader2.Close()
         Next
-        ibino = datareader2(0)
+        ibino = diff_dev
     End Sub
     ''' <summary>
     ''' Follows the next hop recorded for src1_ip. The hop is accepted only if it is not ip_current
@@ -376,10 +377,12 @@ sameredo1:
                 nextipup_check = interfaceup_check(nextdev_int)
             End If
             If (datareader(1) = des_ip) And (mpls_enabled = True) Then
+                datareader.Close()
                 calculatepath()
                 Exit Function
             End If
         End While
+        datareader.Close()
         ' The mpls_enabled passed here is the value from the last row scanned.
         Dim intervening_rk As Integer = condfor_l_check1_formpls(strquery, nexthop_ip1, used_ip, mpls_enabled)
         Dim gl As Boolean

@@ -264,15 +264,14 @@ Partial Module Modcon
                 reader8.Read()
                 If prev_dev <> reader8(0) Then
                     next_dev = reader8(0)
-                    ' Exit For leaves reader8 open on this row, and its device name is read again
-                    ' after the loop.
+                    reader8.Close()
                     Exit For
 
                 End If
             End If
             reader8.Close()
         Next
-        Dim next_ip As String = reader8(0)
+        Dim next_ip As String = next_dev
         check2 = condtocheck_defaultgateway1(used_ip, prev_dev, next_ip, next_dev, nexthop_dev)
         If check2 = True Then
             ping_success = False
