@@ -92,6 +92,7 @@ Partial Module Modcon
         reader.Read()
         If nexthop_dev <> reader(0) Then
           nexthop_dev1 = reader(0)
+          reader.Close()
           Exit For
         End If
       End If
@@ -152,6 +153,7 @@ Partial Module Modcon
         End If
       End If
     End While
+    reader1.Close()
   End Function
   ''' <summary>
   ''' Counts MPLS-enabled, non-loopback addresses on nexthop_dev other than the module-level
@@ -244,6 +246,7 @@ Partial Module Modcon
         intup = interfaceup_check(Int_Status)
       End If
       If reader(1) = des_ip And mple = True Then
+        reader.Close()
         calculatepath()
         fetch_otheripsformpls = True
         Exit Function
@@ -263,6 +266,7 @@ Partial Module Modcon
     Dim ipaddress(l - 1) As String
     Dim cnt As Integer = 0
     Dim k As Integer
+    reader1.Close()
     c1 = New OleDbCommand(strsql, con)
     reader1 = c1.ExecuteReader
     If l > 0 Then
@@ -287,6 +291,7 @@ Partial Module Modcon
       reader1.Close()
     Else
       k = -1
+      reader1.Close()
 
       ' With no candidates, path is reset to one empty slot and k is -1, so the walk below does
       ' nothing.
