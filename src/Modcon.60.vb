@@ -140,6 +140,7 @@ Partial Module Modcon
 
       ' This destination test runs on every row, whether or not the row passed the filter above.
       If recset(1) = des_ip And mplsout = True Then
+        recset.Close()
         calculatepath()
         Exit Function
       End If
@@ -300,8 +301,9 @@ Partial Module Modcon
       ' When the destination is an address of the start device and CEF is on, only the header is
       ' returned.
       If recset(1) = des_ip And recset(0) = start_dev And recset(1) <> "UA" And ip_cefenabled_forswitchdevice = True Then
-        response = vbCrLf & "Tracing MPLS Label Switched Path to " & des_ip & ", timeout is 2 seconds" & vbCrLf & "Codes: '!' - success, 'Q' - request not sent, '.' - timeout," & vbCrLf & "- labeled output interface, 'B' - unlabeled output interface," & vbCrLf & "'D' - DS Map mismatch, 'F' - no FEC mapping, 'f' - FEC mismatch," & vbCrLf & "'M' - malformed request, 'm' - unsupported tlvs, 'N' - no label entry," & vbCrLf & "'P' - no rx intf label prot, 'p' - premature termination of LSP," & vbCrLf & "'R' - transit router, 'I' - unknown upstream index," & vbCrLf & "'X' - unknown return code, 'x' - return code 0"
+        response = vbCrLf & "Tracing MPLS Label Switched Path to " & des_ip & ", timeout is 2 seconds" & vbCrLf & "Codes: '!' - success, 'Q' - request not sent, '.' - timeout," & vbCrLf & "'L' - labeled output interface, 'B' - unlabeled output interface," & vbCrLf & "'D' - DS Map mismatch, 'F' - no FEC mapping, 'f' - FEC mismatch," & vbCrLf & "'M' - malformed request, 'm' - unsupported tlvs, 'N' - no label entry," & vbCrLf & "'P' - no rx intf label prot, 'p' - premature termination of LSP," & vbCrLf & "'R' - transit router, 'I' - unknown upstream index," & vbCrLf & "'X' - unknown return code, 'x' - return code 0"
         str = True
+        recset.Close()
         Return str
       End If
     End While
@@ -314,7 +316,7 @@ Partial Module Modcon
     no_of_src_intf = 0
 
     While recset.Read()
-      If recset(0) = src_dev And (recset(1) <> "UA" Or recset(1) <> "") Then
+      If recset(0) = src_dev And (recset(1) <> "UA" And recset(1) <> "") Then
         no_of_src_intf = no_of_src_intf + 1
       End If
     End While
@@ -327,7 +329,7 @@ Partial Module Modcon
     cmd = New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip],[" & riptbl & "].[int_status] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref]", con)
     recset = cmd.ExecuteReader()
     While recset.Read()
-      If recset(0) = src_dev And (recset(1) <> "UA" Or recset(1) <> "") Then
+      If recset(0) = src_dev And (recset(1) <> "UA" And recset(1) <> "") Then
         source_dev_int(no_of_src_intf) = recset(1)
         no_of_src_intf = no_of_src_intf + 1
       End If
