@@ -167,9 +167,9 @@ Partial Module Modcon
             If res2(0) = "ppp" Then
                 checkencapexists = True
             End If
-            res2.Close()
 
         End If
+        res2.Close()
 
     End Function
     Private Function checkfordialermapexists() As Boolean
@@ -544,11 +544,12 @@ Partial Module Modcon
                 ' keyword's own row.
                 DBpath = "SELECT * From tblsublabcmds WHERE command = '" & strSym & "' and commandprompt = ? And ref = " & dev_used_ind & " "
                 cmd11 = New OleDbCommand(DBpath, con)
-                cmd11.Parameters.AddWithValue("?", If(prompt, ""))
+                cmd11.Parameters.AddWithValue("?", If(doprompt, ""))
                 res5 = cmd11.ExecuteReader
                 res5.Read()
                 scmds(0) = res5(3)
                 tblind(0) = res5(0)
+                res5.Close()
                 If checkind >= 0 Then
 
                     ' Passes the second word and the first-level row's pkid.
@@ -572,7 +573,9 @@ Partial Module Modcon
 
             ' Ordinal 13 must hold a Boolean; when it is False, words after the first are not
             ' checked.
-            If res3(13) = True And checkind >= 0 Then
+            Dim checknext As Boolean = res3(13)
+            res3.Close()
+            If checknext = True And checkind >= 0 Then
 
                 check_commandin_secondlevel(cmdtypedsplit(1), tblind(0), checkind)
 
