@@ -357,6 +357,11 @@ Partial Module Modcon
                 dbcom = New OleDb.OleDbCommand(scmd, con)
                 dbcom.Parameters.AddWithValue("?", interface_type)
                 dbcom.ExecuteNonQuery()
+                addru = {"UPDATE ", bgpiptbl, " SET int_status = 0  where int_name = ? and ref = ", dev_index, " "}
+                scmd = String.Concat(addru)
+                dbcom = New OleDb.OleDbCommand(scmd, con)
+                dbcom.Parameters.AddWithValue("?", interface_type)
+                dbcom.ExecuteNonQuery()
             End If
         End If
 
