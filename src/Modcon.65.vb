@@ -31,11 +31,13 @@ Partial Module Modcon
 
             If dtereadrout.HasRows Then
                 dtereadrout.Read()
+                dtereadrout.Close()
                 ' Leaving here means no routing, sw_riplist or int_det row is written for this
                 ' address.
                 response = "Address is already assigned to this interface through DHCP server,first remove that address using no ip address dhcp command"
                 Exit Sub
             End If
+            dtereadrout.Close()
             rout_ipadd(ip_add, mask_add, deviceused, interface_type)
 
         End If
@@ -161,6 +163,7 @@ Partial Module Modcon
             End If
 
             strnhdnm = dteread_ripjoin(0)
+            dteread_ripjoin.Close()
 
             ' dev_index now belongs to the next hop device, not to devmast. The "UA" and "NA"
             ' names are never treated as routers.
@@ -436,6 +439,8 @@ Partial Module Modcon
                             nextdeviceslist(UBound(nextdeviceslist)) = dteread(0)
                             ReDim Preserve nextdeviceslist(UBound(nextdeviceslist) + 1)
                         Loop
+                        dteread.Close()
+                        lpstr = UBound(nextdeviceslist)
                     End If
                 End If
                 lpstr = lpstr - 1
