@@ -248,7 +248,7 @@ Partial Module Modcon
                 Loop
                 dteread.Close()
 
-                If master_ip <> "UA" And master_mask <> "UA" Then
+                If master_ip <> "UA" And master_mask <> "UA" And master_ip <> "NA" And master_mask <> "NA" Then
                     maknetparts = Split(master_ip, ".")
                     sbknetparts = Split(master_mask, ".")
                     nxtmastip = CStr(CLng(maknetparts(0)) And CLng(sbknetparts(0)))
@@ -387,7 +387,7 @@ Partial Module Modcon
                             Loop
                             nextdteread.Close()
 
-                            If master_ip <> "UA" And master_mask <> "UA" Then
+                            If master_ip <> "UA" And master_mask <> "UA" And master_ip <> "NA" And master_mask <> "NA" Then
                                 maknetparts = Split(master_ip, ".")
                                 sbknetparts = Split(master_mask, ".")
                                 nxtmastip = CStr(CLng(maknetparts(0)) And CLng(sbknetparts(0)))

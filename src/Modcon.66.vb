@@ -41,7 +41,7 @@ Partial Module Modcon
         okipdupl_er = False
         ' With an unassigned master address or mask, no network address can be computed, so the
         ' whole check and insert are skipped.
-        If Not (master_ip = "UA") And Not (master_mask = "UA") Then
+        If Not (master_ip = "UA") And Not (master_mask = "UA") And Not (master_ip = "NA") And Not (master_mask = "NA") Then
             master_ipsplit = Split(master_ip, ".")
             mask_split = Split(master_mask, ".")
             master_netaddr = CLng(master_ipsplit(0)) And CLng(mask_split(0))
@@ -94,7 +94,7 @@ Partial Module Modcon
         Dim adapter As OleDbDataAdapter
         Dim dt As New DataTable
         Dim ip_address As String = ""
-        adapter = New OleDbDataAdapter("SELECT * from " & rvblestble & " where Config_Variable = 'FastEthernet1_ip_address' or Config_Variable = 'FastEthernet1_dec_mask' ", con)
+        adapter = New OleDbDataAdapter("SELECT * from " & rvblestble & " where Config_Variable = 'FastEthernet1_ip_address' ", con)
         adapter.Fill(dt)
         Dim row As DataRow
         Dim column As DataColumn
@@ -182,7 +182,7 @@ Partial Module Modcon
             End If
         End While
         reader.Close()
-        If ipcount = 1 Or ipfound_invbles Or ipfound_inframe Then
+        If ipcount >= 1 Or ipfound_invbles Or ipfound_inframe Then
             Return True
         Else
             Return False
