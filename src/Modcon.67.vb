@@ -126,7 +126,7 @@ Partial Module Modcon
             update_confvariablefor_noswitchportsecurity(routvbles)
         ElseIf StrComp(strCmdTyped, "no ip routing", vbTextCompare) = 0 Or _
             StrComp(strCmdTyped, "no ip domain-lookup", vbTextCompare) = 0 Or _
-            StrComp(strCmdTyped, "ipx routing", vbTextCompare) = 0 Or _
+            StrComp(strCmdTyped, "no ipx routing", vbTextCompare) = 0 Or _
             StrComp(strCmdTyped, "no cdp run", vbTextCompare) = 0 Or _
             StrComp(strCmdTyped, "no cdp run", vbTextCompare) = 0 And ifacetype = "loopback0" Then
             update_confvariable_noiproutingandothercommand(ts, routvbles)
@@ -256,6 +256,7 @@ Partial Module Modcon
                         mr.Read()
                         devnum = mr(0)
                     Else
+                        mr.Close()
                         m = New OleDbCommand("select * from device where Device_Name = ?", con)
                         m.Parameters.AddWithValue("?", If(deviceused, ""))
                         mr = m.ExecuteReader
@@ -276,6 +277,7 @@ Partial Module Modcon
                         mr.Read()
 
                         response = "This Vlan number doesn't exist,so you cant assign this no. to a port"
+                        mr.Close()
                         Exit Sub
                     End If
                     mr.Close()
@@ -323,7 +325,7 @@ Partial Module Modcon
             For Each dc In ds.Columns
                 ' Every column of the hostname row is compared, the device's own included. Typing
                 ' the device's current name again therefore also returns True.
-                ussed = dr(dc) = strmes
+                ussed = Not IsDBNull(dr(dc)) AndAlso dr(dc) = strmes
                 If ussed Then
                     update_hostname_configurevariable = True
                     GoTo 1

@@ -17,7 +17,7 @@ Partial Module Modcon
                 da.Fill(dt)
                 For Each drow As DataRow In dt.Rows
                     For Each dcol As DataColumn In dt.Columns
-                        If drow(dcol) = strmes1 Then
+                        If Not IsDBNull(drow(dcol)) AndAlso drow(dcol) = strmes1 Then
                             Dim sqlcmd As OleDbCommand
                             Dim colname As String
                             colname = dcol.ColumnName
