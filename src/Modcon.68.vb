@@ -59,9 +59,11 @@ Partial Module Modcon
             Next
         Next
 
-        ' This runs for every command routed here, not only "no ip address", so the device's
-        ' static routes are always cleared.
-        static_route_remove(deviceused)
+        ' "no ip route" and "no ip address" clear the device's static routes; "no banner motd"
+        ' leaves them.
+        If StrComp(strcmdtyped, "no banner motd", CompareMethod.Text) <> 0 Then
+            static_route_remove(deviceused)
+        End If
 
 
     End Sub
