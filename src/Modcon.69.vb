@@ -14,6 +14,7 @@ Partial Module Modcon
                 Dim da As OleDbDataAdapter
                 da = New OleDbDataAdapter(("SELECT * from " & rvblestble & " where Config_Variable = ? "), con)
                 da.SelectCommand.Parameters.AddWithValue("?", If(routvbles(d), ""))
+                dt.Clear()
                 da.Fill(dt)
                 For Each drow As DataRow In dt.Rows
                     For Each dcol As DataColumn In dt.Columns
@@ -67,6 +68,7 @@ Partial Module Modcon
             Dim reader As OleDbDataReader
             icmd = New OleDbCommand("select * from device where Device_Name = ?", con)
             icmd.Parameters.AddWithValue("?", ip)
+            pc_counter = 0
             reader = icmd.ExecuteReader()
             If reader.HasRows Then
                 reader.Read()
@@ -230,6 +232,9 @@ Partial Module Modcon
                         Do While rd2.Read()
                             pc_dev = rd2.Item(3)
                             deviceid = fetch_deviceid(pc_dev)
+                            If deviceid = 0 Then
+                                deviceid = 1
+                            End If
                             If Not deviceid = 1 Then
                                 ' The insert below runs only when this master device, master
                                 ' interface and sub device triple is not already listed, so
@@ -392,7 +397,7 @@ Partial Module Modcon
             End If
         ElseIf cmdcount = 1 Then
             cmd = New OleDbCommand("SELECT * From tblsublabcmds WHERE command like ? and commandprompt = ? and ref = " & dev_used_ind & " order by command ", con)
-            cmd.Parameters.AddWithValue("?", cmds(0))
+            cmd.Parameters.AddWithValue("?", cmditem)
             cmd.Parameters.AddWithValue("?", If(prompt, ""))
 
             rd = cmd.ExecuteReader()
