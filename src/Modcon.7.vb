@@ -105,9 +105,9 @@ Partial Module Modcon
                             End If
                             i = i + 1
                         Next
-                        ' These are the matched words of the earlier levels, joined with single
-                        ' spaces.
-                        rvble_str = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5) & " " & scmds(6) & " " & scmds(7) & " " & scmds(8)
+                        ' These are the matched words of the earlier levels and this level,
+                        ' joined with single spaces.
+                        rvble_str = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5) & " " & scmds(6) & " " & scmds(7) & " " & scmds(8) & " " & scmds(9)
 
                         ' In interface or subinterface mode the variables go to the interface,
                         ' except for device index 2; every other case configures the device
@@ -226,7 +226,7 @@ Partial Module Modcon
                             End If
                             i = i + 1
                         Next
-                        ' Unlike the tenth level, this string includes the word just matched at
+                        ' As at the tenth level, this string includes the word just matched at
                         ' this level.
                         rvble_str = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5) & " " & scmds(6) & " " & scmds(7)
 
@@ -311,8 +311,8 @@ Partial Module Modcon
                     i = i + 1
                 Next
 
-                ' Joins the matched words of levels 0 to 8 with single spaces.
-                rvble_str = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5) & " " & scmds(6) & " " & scmds(7) & " " & scmds(8)
+                ' Joins the matched words of levels 0 to 7 with single spaces.
+                rvble_str = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5) & " " & scmds(6) & " " & scmds(7)
 
                 If (prompt = "(config-if)#" Or prompt = "(config-subif)#") And dev_used_ind <> 2 Then
 
