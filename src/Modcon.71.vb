@@ -10,6 +10,7 @@ Partial Module Modcon
         If System.IO.File.Exists(fname) = True Then
             Dim objfs As New System.IO.FileStream(fname, IO.FileMode.Open, IO.FileAccess.Read)
             objread = New System.IO.StreamReader(objfs)
+            Try
             Do While objread.Peek <> -1
                 routerinfo = objread.ReadLine
                 routerinfo = Trim(routerinfo)
@@ -60,10 +61,12 @@ Partial Module Modcon
                 End If
 
             Loop
-            insertdatato_riptablefromfile(fname)
+            If routerinfo <> "<ospf information>" Then insertdatato_riptablefromfile(fname)
             insertdatato_ospftablefromfile(fname)
             insertdatato_eigrptablefromfile(fname)
+            Finally
             objread.Close()
+            End Try
         End If
     End Sub
 
