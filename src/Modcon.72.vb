@@ -238,6 +238,7 @@ Partial Module Modcon
 						cmd.Parameters.AddWithValue("dev_name", tmprdev)
 						cmd.Parameters.AddWithValue("int_name", tmprint)
 						ipreader = cmd.ExecuteReader
+						tmpdevref = 0
 						If ipreader.HasRows Then
 							ipreader.Read()
 							tmpdevref = ipreader(0)
