@@ -10,12 +10,13 @@ Partial Module Modcon
         Dim dev_found_not As Boolean
         Dim nexthop_dev_int As String = ""
         Dim int_stat As String = ""
+        nexthop_ip = ""
         If dev_used_ind = 1 Then
             Dim cmd As New OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip], [" & riptbl & "].[next_hopip],[" & riptbl & "].[next_hop_devname],[" & riptbl & "].[next_hop_intname],[" & riptbl & "].[int_status],[" & riptbl & "].[next_hopmask] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = ? ", con)
             cmd.Parameters.AddWithValue("@ip", If(srcint_ip, ""))
             Dim datareader As OleDbDataReader = cmd.ExecuteReader()
-            ' Only the first matching row is read. When no row matches, the module-level
-            ' nexthop_ip, nexthop_mask and current_dev keep their values from the previous call.
+            ' Only the first matching row is read. When no row matches, nexthop_ip stays empty and
+            ' the module-level nexthop_mask and current_dev keep their values from the previous call.
             If datareader.HasRows = True Then
                 datareader.Read()
                 nexthop_dev_int = datareader(3)

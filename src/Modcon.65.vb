@@ -106,10 +106,11 @@ Partial Module Modcon
             If dteread.HasRows Then
                 dteread.Read()
                 dev_index = dteread(0)
+            Else
+                dev_index = 0
             End If
             dteread.Close()
-            ' When a device name has no row in device, dev_index keeps the value from the previous
-            ' record, or 0 on the first.
+            ' When a device name has no row in device, dev_index is 0.
             If dev_index <> 1 Then
                 rip_values(0, i) = dteread_ripjoin(0)
                 rip_values(1, i) = dteread_ripjoin(1)
@@ -220,6 +221,8 @@ Partial Module Modcon
             If dteread.HasRows Then
                 dteread.Read()
                 dev_index = dteread(0)
+            Else
+                dev_index = 0
             End If
             dteread.Close()
 

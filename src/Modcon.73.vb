@@ -176,6 +176,8 @@ Partial Module Modcon
             If drdevcat.HasRows = True Then
                 drdevcat.Read()
                 dev_indx = drdevcat.Item(0)
+            Else
+                dev_indx = 0
             End If
 
             drdevcat.Close()
@@ -488,6 +490,7 @@ Partial Module Modcon
         Dim levnum As Integer
         Dim l3Protocol, curip As String
         l3Protocol = funct_toret_sourceprot1()
+        nexthop_ip = ""
 
 
         ' From a category 1 device, the next hop stored with the source interface is followed, and
