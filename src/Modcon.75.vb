@@ -145,9 +145,10 @@ Partial Module Modcon
             sql = "SELECT [" & eidevtble & "].[dev_name], [" & eiiptbl & "].[ip], [" & eiiptbl & "].[next_hopip],[" & eiiptbl & "].[next_hop_devname],[" & eiiptbl & "].[next_hop_intname],[" & eiiptbl & "].[int_status],[" & eiiptbl & "].[mask] FROM " & eidevtble & " INNER JOIN " & eiiptbl & " ON [" + eidevtble + "].[dev_no]=[" & eiiptbl & "].[ref] where [" & eidevtble & "].[dev_name] = '" & nexthop_dev1 & "' "
             cmd = New OleDb.OleDbCommand("SELECT [" & eidevtble & "].[dev_name], [" & eiiptbl & "].[ip], [" & eiiptbl & "].[next_hopip],[" & eiiptbl & "].[next_hop_devname],[" & eiiptbl & "].[next_hop_intname],[" & eiiptbl & "].[int_status],[" & eiiptbl & "].[mask] FROM " & eidevtble & " INNER JOIN " & eiiptbl & " ON [" + eidevtble + "].[dev_no]=[" & eiiptbl & "].[ref] where [" & eidevtble & "].[dev_name] = '" & nexthop_dev1 & "' ", con)
             rdr = cmd.ExecuteReader
-            rdr.Read()
             ip_asnum = fetchasnum(nexthop_dev1)
-            col_asnum = fetchasnum(rdr(0))
+            If rdr.Read() Then
+                col_asnum = fetchasnum(rdr(0))
+            End If
 
         Else
             sql = "SELECT [" & osdevtble & "].[dev_name], [" & osiptbl & "].[ip], [" & osiptbl & "].[next_hopip],[" & osiptbl & "].[next_hop_devname],[" & osiptbl & "].[next_hop_intname],[" & osiptbl & "].[int_status],[" & osiptbl & "].[int_area_num],[" & osiptbl & "].[int_area_type],[" & osiptbl & "].[con_to_backbone],[" & osiptbl & "].[mask],[" & osdevtble & "].[virtual_link] FROM " & osdevtble & " INNER JOIN " & osiptbl & " ON [" + osdevtble + "].[dev_no]=[" & osiptbl & "].[ref] where [" & osdevtble & "].[dev_name] = '" & nexthop_dev1 & "'  "
@@ -197,6 +198,7 @@ Partial Module Modcon
             If rdr(1) = des_ip Then
                 nexthop_int = functoret_destipintname(des_ip)
                 If InStr(UCase(nexthop_int), "LOOPBACK") > 0 Then
+                    rdr.Close()
                     calculatepath()
                     Exit Function
                 End If
@@ -204,6 +206,7 @@ Partial Module Modcon
 
 
             If (((rdr(1) = des_ip And dest_nat = False And src_nat = False) Or (dest_nat = True And nat_check = True)) Or (rdr(1) = des_ip And out_glob_des = True)) And routing_protocol_check = True And interfaceupcheck = True And l2_route = True And ((nexthop_ip1 <> rdr(1) And area_check = True) Or (nexthop_ip1 = rdr(1) And nxt_int_area_num = int_area_num)) And (in_check = True Or nexthop_ip1 = des_ip) And (in_check1 = True Or nexthop_ip1 = des_ip) And (incheckforname = True Or nexthop_ip1 = des_ip) And (ip_asnum = col_asnum) Then
+                rdr.Close()
                 calculatepath()
                 Exit Function
             End If
