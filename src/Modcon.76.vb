@@ -169,10 +169,10 @@ Partial Module Modcon
         Dim l As Integer
         Dim j As Integer
         Dim next_desip As String
-        Dim d As Integer
+        Dim d As String
 
-        ' ipaddress(k) must convert to Integer; CInt throws on anything else.
-        d = CInt(ipaddress(k))
+        ' d holds the address at ipaddress(k).
+        d = ipaddress(k)
 
         cmd = New OleDb.OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = '" & CStr(d) & "'", con)
         rea = cmd.ExecuteReader
@@ -191,7 +191,7 @@ Partial Module Modcon
             next_desip = ipaddress(l)
 
 
-            cmd = New OleDb.OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = '" & CStr(d) & "'", con)
+            cmd = New OleDb.OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = '" & next_desip & "'", con)
             rea = cmd.ExecuteReader
             If rea.HasRows Then
                 rea.Read()
@@ -201,6 +201,7 @@ Partial Module Modcon
                 If (present_dev <> rea(0)) Then
 
                     next_dev = rea(0)
+                    rea.Close()
                     Exit For
 
                 End If
@@ -453,6 +454,7 @@ Partial Module Modcon
                 End If
 
             End If
+            rea.Close()
 
         Else
 
@@ -581,6 +583,7 @@ Partial Module Modcon
             End If
 
         End While
+        rea.Close()
         ' i starts at 0, so a query with no qualifying rows returns 0.
         condfor_l_check1 = i
     End Function
@@ -641,6 +644,7 @@ Partial Module Modcon
                 End If
 
             End If
+            rea.Close()
 
         Else
 
