@@ -99,6 +99,7 @@ Partial Module Modcon
                     End If
                 End If
             End If
+            rd2.Close()
         ElseIf InStr(ints, "IsdnBri") Then
             l2_routechecking1 = False
             If isdn = True Then
@@ -135,6 +136,7 @@ Partial Module Modcon
             staticdest = rd1(0)
             staticmask = rd1(1)
             stnxthopip = rd1(2)
+            rd1.Close()
             For i = 0 To UBound(used_ip)
                 If stnxthopip = used_ip(i) Then
                     match_usedip = True
@@ -196,9 +198,8 @@ Partial Module Modcon
                 End If
             End While
             rd1.Close()
-            ' def_dev is module state set in condtocheck_defaultgateway, not here, so this test
-            ' sees the gateway device from the last gateway check.
-            If StrComp(stnxthopip, "UA", CompareMethod.Text) <> 0 And match_usedip = False And def_dev <> current_dev And _
+            ' sta_dev is the device that owns the static next hop address, read above.
+            If StrComp(stnxthopip, "UA", CompareMethod.Text) <> 0 And match_usedip = False And sta_dev <> current_dev And _
             match_cdevint = False And match_sdevint = False And staticdetip = True _
             And devsub = True Then
 
@@ -208,6 +209,7 @@ Partial Module Modcon
 
             End If
         End If
+        rd1.Close()
     End Function
     Function same_subnet_check1(ByVal dip As String, ByVal stdip As String, ByVal stdmask As String) As Boolean
         Dim destip(), staticdestip(), staticdestmask(), staticdest, dest As String
@@ -219,9 +221,9 @@ Partial Module Modcon
             staticdest = staticdest & "." & (staticdestip(i) And staticdestmask(i))
         Next 'get staticdest
         destip = Split(dip, ".")
-        ' The destination is masked with the module-level nexthop_mask, not with stdmask, so
-        ' nexthop_mask must already be set. Both masks need four dotted parts or the index throws.
-        staticdestmask = Split(nexthop_mask, ".")
+        ' The destination is masked with stdmask as well. The mask needs four dotted parts or
+        ' the index throws.
+        staticdestmask = Split(stdmask, ".")
 
         dest = destip(0) And staticdestmask(0)
         For i = 1 To 3
