@@ -229,6 +229,7 @@ Partial Module Modcon
                 int_name = functoret_destipintname(des_ip)
                 If InStr(UCase(int_name), "LOOPBACK") > 0 Then
 
+                    data.Close()
                     calculatepath()
                     return_value = True
                     Return return_value
@@ -242,6 +243,7 @@ Partial Module Modcon
             ' in_check flags and AS-number tests.
             If ((data.Item(1) = des_ip And dest_nat = False And src_nat = False) Or dest_nat = True And f1 = True Or (data.Item(1) = des_ip And out_glob_des = True)) And nexthoproute = True And nexthopup = True And areamatch_without_vl = True And in_check = True And in_check1 = True And incheckforname = True And tmpnxtdevasnum = nxtdevasnum Then
 
+                data.Close()
                 calculatepath()
 
                 return_value = True
