@@ -114,6 +114,7 @@ Partial Module Modcon
                         returnbool = True
                         Exit While
                     End If
+                    red2.Close()
                 End While
                 red1.Close()
                 ''any subIp matched, then no need to check the remaining sub ip's
