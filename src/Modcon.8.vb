@@ -218,9 +218,6 @@ Partial Module Modcon
                     End If
                     prompt = prompttemp
                     Exit While
-                ElseIf dr.Item(7) = True Then
-                    tblind(5) = dr.Item(0)
-                    checkthecommand_inseventhlevel(cmdtypedsplit(6), prompttemp)
                 End If
                 If dr.Item(2) = True And UBound(cmdtypedsplit) = 5 Then
                     incompcmd = False
