@@ -61,7 +61,7 @@ Partial Module Modcon
     End Function
     ''' <summary>
     ''' Returns True only when the first rout_tabl row for ipadd has nw_protocol equal to prot, and
-    ''' False otherwise. ipadd must have a row, because Item(0) is read after Read.
+    ''' False otherwise, including when ipadd has no row.
     ''' </summary>
     Public Function check_routing(ByVal prot As String, ByVal ipadd As String) As Boolean
         Dim selsql As String
@@ -71,8 +71,7 @@ Partial Module Modcon
         selcmd.Parameters.AddWithValue("?", ipadd)
         Dim selreader As OleDbDataReader
         selreader = selcmd.ExecuteReader()
-        selreader.Read()
-        If selreader.Item(0) = prot Then
+        If selreader.Read() AndAlso selreader.Item(0) = prot Then
             check_routing = True
         End If
         selreader.Close()
@@ -153,9 +152,9 @@ Partial Module Modcon
                             Next j
                             start_mp = start_ip
                             add1 = Split(contact_mip, ".")
-                            recd_ip_4 = add1(0)
+                            recd_ip_4 = add1(0).PadLeft(3, "0"c)
                             For k = 1 To 3
-                                recd_ip_4 = recd_ip_4 & add1(k)
+                                recd_ip_4 = recd_ip_4 & add1(k).PadLeft(3, "0"c)
                             Next k
 
                             dev_traversed = True
@@ -167,8 +166,11 @@ Partial Module Modcon
                                 If dev_traversed = False Then
                                     add1_mip = Split(start_mp, ".")
                                     If CDbl(add1_mip(3)) + 1 > 255 Then
+                                        add1_mip(3) = "0"
                                         If CDbl(add1_mip(2)) + 1 > 255 Then
+                                            add1_mip(2) = "0"
                                             If CDbl(add1_mip(1)) + 1 > 255 Then
+                                                add1_mip(1) = "0"
                                                 add1_mip(0) = CDbl(add1_mip(0)) + 1
                                             Else
                                                 add1_mip(1) = CDbl(add1_mip(1)) + 1
@@ -179,9 +181,9 @@ Partial Module Modcon
                                     Else
                                         add1_mip(3) = CDbl(add1_mip(3)) + 1
                                     End If
-                                    rec_ip = add1_mip(0)
+                                    rec_ip = add1_mip(0).PadLeft(3, "0"c)
                                     For m = 1 To 3
-                                        rec_ip = rec_ip & add1_mip(m)
+                                        rec_ip = rec_ip & add1_mip(m).PadLeft(3, "0"c)
                                     Next m
                                     If rec_ip > recd_ip_4 Then
                                         Exit Do
@@ -213,11 +215,12 @@ Partial Module Modcon
                                     ReDim Preserve have_device(UBound(have_device) + 1)
                                     Exit Do
                                 Else
-                                    ' This branch records the interface but does not leave the
-                                    ' loop, so the Do goes on to the end address.
+                                    ' This branch records the interface once and leaves the
+                                    ' loop, since its condition does not depend on the address.
                                     If selreader2(2) = dest_end_ip And dest_end_ip <> "d" Then
                                         have_device(UBound(have_device)) = devip2
                                         ReDim Preserve have_device(UBound(have_device) + 1)
+                                        Exit Do
                                     End If
                                 End If
 
@@ -361,6 +364,7 @@ Partial Module Modcon
             If selreader2.HasRows = True Then
                 selreader2.Read()
                 mvnxt_cnd_satsfy = True
+                selreader2.Close()
                 Exit While
             End If
             selreader2.Close()
@@ -417,7 +421,9 @@ Partial Module Modcon
                 End While
                 selreader5.Close()
             End If
+            selreader4.Close()
         End While
+        selreader3.Close()
         Return source_dev_int1
     End Function
 End Module
