@@ -11,7 +11,7 @@ Partial Module Modcon
     ''' repeats the search through the device's default gateway. A match on des_ip sets ping_success
     ''' and ends the loop.
     ''' </summary>
-    Private Function default_gateway(ByVal ipaddress1() As String, ByVal current_dev_int1() As String, ByVal ip_add1 As String, ByVal uip_index As Integer, ByVal uip_index1 As Integer, ByVal used_ip() As String, ByVal path() As String, ByVal def_dev1 As String, ByVal current_dev As String, ByVal k As Integer)
+    Private Function default_gateway(ByRef ipaddress1() As String, ByVal current_dev_int1() As String, ByVal ip_add1 As String, ByVal uip_index As Integer, ByRef uip_index1 As Integer, ByVal used_ip() As String, ByRef path() As String, ByVal def_dev1 As String, ByVal current_dev As String, ByRef k As Integer)
 
         Dim ip As String = ""
         Dim interface_rout As Boolean
@@ -115,6 +115,7 @@ Partial Module Modcon
                     End If
                 End If
                 If reader.Item(1) = des_ip And interface_rout And found = True Then
+                    reader.Close()
                     ping_success = True
                     calculatepath()
                     Exit Do
@@ -162,6 +163,7 @@ Partial Module Modcon
                     cou = cou + 1
                 End If
             Loop
+            reader.Close()
             Dim def_stat As Boolean
             ' The gateway check runs before the count is tested, but its result is used only when
             ' no next hop qualified.
@@ -224,11 +226,12 @@ Partial Module Modcon
 
                 Exit Do
             Else
-                ' No direct next hop, but the gateway is usable: the loop runs again with def_dev
-                ' reset to current_dev.
+                ' No direct next hop, but the gateway is usable: the loop runs again from the
+                ' gateway address and its device, with def_dev set to the device just left.
                 If def_stat = True Then
-                    def_dev = current_dev
-                    ip_add1 = ip
+                    def_dev = def_dev1
+                    ip_add1 = defgateip_add
+                    def_dev1 = gateway_owner_dev(defgateip_add, def_dev1)
                 Else
 
                     ' No next hop and no usable gateway: -1 marks an empty result, and path is cut
@@ -344,5 +347,17 @@ Partial Module Modcon
             Exit For
         Next
 
+    End Function
+
+    ''' <summary>
+    ''' Returns the device that owns gate_ip, or dev_name when no device owns it.
+    ''' </summary>
+    Private Function gateway_owner_dev(ByVal gate_ip As String, ByVal dev_name As String) As String
+        Dim cmd As New OleDbCommand("SELECT [" & rdevtble & "].[dev_name] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = ? ", con)
+        cmd.Parameters.AddWithValue("?", If(gate_ip, ""))
+        Dim reader As OleDbDataReader = cmd.ExecuteReader()
+        gateway_owner_dev = dev_name
+        If reader.Read() Then gateway_owner_dev = CStr(reader.Item(0))
+        reader.Close()
     End Function
 End Module
