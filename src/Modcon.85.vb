@@ -428,6 +428,7 @@ Partial Module Modcon
 
                 recset.Close()
             Else
+                recset.Close()
                 tmpipconfigall = dispdefipv4prop(readmacaddstr, readconnnotusedns1)
             End If
             Return tmpipconfigall
@@ -545,6 +546,7 @@ Partial Module Modcon
             recset.Read()
             returntotdevtypeid = recset(0)
         End If
+        recset.Close()
         Return returntotdevtypeid
 
     End Function
