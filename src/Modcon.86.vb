@@ -198,7 +198,7 @@ Partial Module Modcon
             sql_creader.Close()
             dummyvar1 = retipaddofthedevice(ind)
             dummyvar1 = dummyvar1 & ":" & remport
-            sumvar2 = sumvar2 + "TCP    " + strmesg + Space(22 - Len(strmesg)) + dummyvar1 + Space(22 - Len(dummyvar1)) & "Established"
+            sumvar2 = sumvar2 + "TCP    " + strmesg + Space(22 - Len(strmesg)) + dummyvar1 + Space(22 - Len(dummyvar1)) & "Established" & vbNewLine
         End If
 
         If vthost3 <> "nill" And vthost3 <> "" Then
@@ -211,7 +211,7 @@ Partial Module Modcon
             sql_creader.Close()
             dummyvar1 = retipaddofthedevice(ind)
             dummyvar1 = dummyvar1 & ":" & remport
-            sumvar2 = sumvar2 + "TCP    " + strmesg + Space(22 - Len(strmesg)) + dummyvar1 + Space(22 - Len(dummyvar1)) & "Established"
+            sumvar2 = sumvar2 + "TCP    " + strmesg + Space(22 - Len(strmesg)) + dummyvar1 + Space(22 - Len(dummyvar1)) & "Established" & vbNewLine
         End If
         Return sumvar2
     End Function
