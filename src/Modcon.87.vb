@@ -22,7 +22,7 @@ Partial Module Modcon
 
         If File.Exists(fname) Then
             Dim MyFile As New FileStream(fname, FileMode.Open, FileAccess.Read)
-            Dim SR As New StreamReader(MyFile)
+            Using SR As New StreamReader(MyFile)
             Do Until SR.Peek = -1
                 strr = SR.ReadLine
                 strr = Trim(strr)
@@ -67,12 +67,12 @@ Partial Module Modcon
                             command = New OleDb.OleDbCommand("insert into " & bgpiptbl & "(" & col_name & ") values(" & colstr & ")", con)
                             command.ExecuteNonQuery()
                             i = 0
-                            devno = Mid(str, 2, 1) & ","
+                            devno = CStr(Val(Mid(str, 2))) & ","
                             devnum = devno
                             devnum = Microsoft.VisualBasic.Left(devnum, Len(devnum) - 1)
                             colstr = ""
                         Else
-                            devno = Mid(str, 2, 1) & ","
+                            devno = CStr(Val(Mid(str, 2))) & ","
                             devnum = devno
                             devnum = Microsoft.VisualBasic.Left(devnum, Len(devnum) - 1)
                         End If
@@ -99,7 +99,7 @@ Partial Module Modcon
 
                 End If
             Loop
-            SR.Close()
+            End Using
         End If
         procto_addnexthopdet()
 

@@ -308,13 +308,13 @@ Public Class ccnasecurity
                             comm = New OleDbCommand("insert into " & bgpiptbl & "(" & rcol2 & ") values(" & rcol1 & ")", con)
                             comm.ExecuteNonQuery()
                             index = 0
-                            devname = Mid(strline, 2, 1) + ","
+                            devname = CStr(Val(Mid(strline, 2))) + ","
 
                             devno = devname
                             devno = Strings.Left(devno, Len(devno) - 1)
                             rcol1 = ""
                         Else
-                            devname = Mid(strline, 2, 1) + ","
+                            devname = CStr(Val(Mid(strline, 2))) + ","
                             devno = devname
                             devno = Strings.Left(devno, Len(devno) - 1)
                         End If

@@ -17,4 +17,18 @@ Public Class LabLoadingTests
         mainform.Close()
     End Sub
 
+    <Fact>
+    Public Sub ALabWithoutRoutingSectionLoadsItsOspfRowsAndTwoDigitBgpDevices()
+        Dim mainform As frmciscoasdm = StartMainWindow()
+        Dim lab As String = Path.Combine(gstrpath, "defaultr.exp")
+        Dim text As String = File.ReadAllText(lab)
+        Dim routing As Integer = text.IndexOf("<routing information>")
+        File.WriteAllText(lab, text.Remove(routing, text.IndexOf("<ospf information>") - routing) & "<bgp information>" & vbLf & "<12>" & vbLf & "<R12>" & vbLf)
+        mainform.ctlccnasecurity.initialize_controls()
+        Assert.Equal(0, QueryLab("select * from " & riptbl).Rows.Count)
+        Assert.Equal(5, QueryLab("select * from " & osiptbl).Rows.Count)
+        Assert.Equal("12|R12", String.Join("|", QueryLab("select dev_no, dev_name from " & bgpdevtbl).Rows(0).ItemArray))
+        mainform.Close()
+    End Sub
+
 End Class
