@@ -281,6 +281,7 @@ Partial Module Modcon
                 Next
             End If
         End If
+        dra.Close()
     End Sub
 
 End Module
