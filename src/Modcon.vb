@@ -291,10 +291,9 @@ Partial Module Modcon
         tempo = InStr(query_rec, " ")
         If tempo = 0 Then
             'This check the command with parameter 
-            query_rec = Replace(query_rec, "'", "''")
-            query_rec = Replace(query_rec, "[", "''")
+            query_rec = Replace(query_rec, "[", "[[]")
             ' The trailing % makes the LIKE a prefix match, so an abbreviation such as "conf"
-            ' finds every command that starts with it. The quote and bracket replacement runs
+            ' finds every command that starts with it. The bracket replacement runs
             ' first, so the wildcard is not altered.
             query_rec = query_rec & "%"
             'to check the multiple possibilities of a command
@@ -317,6 +316,7 @@ Partial Module Modcon
                     cmdfnd = True
                 End If
             Else
+                rstemp.Close()
                 cmdfnd = False
                 Exit Sub
             End If
@@ -368,6 +368,7 @@ Partial Module Modcon
                 incompcmd = True
                 tempind = rs2(0)
                 cmdstatus = True
+                rs2.Close()
                 checkcondfor_incompcommand(last_cmd, tempind)
                 Exit Sub
             End If
@@ -517,8 +518,6 @@ Partial Module Modcon
         temp4 = InStr(query_rec, " ")
         last_cmd = "end_cmd"
         str = "#"
-        query_rec = Replace(query_rec, "'", "''")
-        query_rec = Replace(query_rec, "[", "''")
         query_rec = query_rec & "%"
         temp1 = 0
         ' The lookup always uses the "#" prompt, whatever the current prompt is, so commands
@@ -552,7 +551,7 @@ Partial Module Modcon
             If rs9(13) Then
                 incompcmd = True
                 tblind(0) = rs9(0)
-                com7 = createquerycommand("SELECT * From tblsublabcmds1 WHERE tblsublabcmds1.command like ? and ref in(select tblsublabcmds.tbl_index from tblsublabcmds where tblsublabcmds.int_index like ? and tblsublabcmds.ref = ?) ", last_cmd, CStr(tblind(0)), dev_used_ind)
+                com7 = createquerycommand("SELECT * From tblsublabcmds1 WHERE tblsublabcmds1.command like ? and ref in(select tblsublabcmds.tbl_index from tblsublabcmds where tblsublabcmds.tbl_index like ? and tblsublabcmds.ref = ?) ", last_cmd, CStr(tblind(0)), dev_used_ind)
                 rs2 = com7.ExecuteReader
                 If rs2.HasRows Then
                     rs2.Read()
@@ -585,6 +584,7 @@ Partial Module Modcon
                     End If
                 End If
                 rs2.Close()
+                rs9.Close()
                 Exit Sub
             End If
             If rs9(5) Then
@@ -624,6 +624,7 @@ Partial Module Modcon
                 rs9.Close()
             Else
                 'Don't find
+                rs9.Close()
             End If
         Else
         End If
@@ -649,8 +650,7 @@ Partial Module Modcon
             tblind(count) = 0
         Next
         ambcmd = False
-        query_rec = Replace(query_rec, "'", "''")
-        query_rec = Replace(query_rec, "[", "''")
+        query_rec = Replace(query_rec, "[", "[[]")
         ' Saved so the prompt can be put back after a "do" command, since the lookup may change
         ' it.
         prevp = prompt
@@ -685,6 +685,9 @@ Partial Module Modcon
         ' level.
         If tempi = 0 Then
             condtocheck_docommandinfirstlevel()
+            If docmd = "do" Then
+                prompt = prevp
+            End If
         Else
             command = cmdtypedsplit(0)
             checkthecommand_infirstlevel(command, site, docmd)
