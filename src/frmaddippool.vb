@@ -77,7 +77,7 @@ Public Class frmaddippool
 
                     ' OleDb binds "?" by position, not by name, so the AddWithValue calls must
                     ' keep this column order.
-                    Dim addupdate As String = "update Add_Addresspools set poolname=?,staddress=?,endaddress=?,subnetmask=? where qid=" & gcurqid
+                    Dim addupdate As String = "update Add_Addresspools set poolname=?,staddress=?,endaddress=?,subnetmask=? where qid=" & gcurqid & " and userstatus=yes and AnsCor=No"
                     cmd = New OleDbCommand(addupdate, con)
                     cmd.Parameters.AddWithValue("@poolname", txtpoolname.Text)
                     cmd.Parameters.AddWithValue("@staddress", txtstartingaddress.Text)

@@ -18,6 +18,7 @@ Public Class AddressPoolTests
         pool.butok.PerformClick()
         RaiseActivated(list)
         Assert.Equal({"Pool1", "192.168.1.10", "192.168.1.20", "255.255.255.0"}, list.dgremotevpnconf.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)).ToArray())
+        QueryLab("insert into Add_Addresspools values('Key', '10.0.0.1', '10.0.0.9', '255.0.0.0', 1, 0, 1)")
         list.dgremotevpnconf.Rows(0).Selected = True
         list.butedit.PerformClick()
         pool = Application.OpenForms.OfType(Of frmaddippool).Single()
@@ -27,6 +28,7 @@ Public Class AddressPoolTests
         RaiseActivated(list)
         Assert.Equal(1, list.dgremotevpnconf.Rows.Count)
         Assert.Equal("192.168.1.30", list.dgremotevpnconf.Rows(0).Cells(2).Value)
+        Assert.Equal("Key|10.0.0.9", String.Join("|", QueryLab("select poolname, endaddress from Add_Addresspools where AnsCor=1").Rows(0).ItemArray))
         list.Close()
         mainform.Close()
     End Sub
