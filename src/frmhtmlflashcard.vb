@@ -40,7 +40,7 @@ Public Class frmhtmlflashcard
             Dim dr As OleDbDataReader = cmd1.ExecuteReader
             If dr.HasRows Then
                 dr.Read()
-                strexpln = dr.Item(0)
+                strexpln = dr.Item(0).ToString()
             End If
             dr.Close()
 
@@ -58,6 +58,10 @@ Public Class frmhtmlflashcard
             WebBrowser1.Refresh()
             WebBrowser1.Navigate(gstrpath1 & "\testexpln.html")
         End If
+        AddHandler WebBrowser1.DocumentCompleted, AddressOf WebBrowser1_documentcompleted
+    End Sub
+    Private Sub WebBrowser1_documentcompleted(ByVal sender As Object, ByVal e As WebBrowserDocumentCompletedEventArgs)
+        RemoveHandler WebBrowser1.Document.Click, AddressOf WebBrowser1_click
         AddHandler WebBrowser1.Document.Click, AddressOf WebBrowser1_click
     End Sub
     Private Sub DisplayHtml(ByVal strhtml As String)
@@ -154,7 +158,7 @@ Public Class frmhtmlflashcard
     ''' This change is not written at once. It is stored when the user closes the form.
     ''' </summary>
     Private Sub mnuremovehighlights_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuremovehighlights.Click
-        Dim highlightcolor As String = "#00ffffff"
+        Dim highlightcolor As String = "transparent"
         WebBrowser1.Document.ExecCommand("BackColor", False, highlightcolor)
         WebBrowser1.Document.ExecCommand("Unselect", False, "null")
     End Sub

@@ -30,4 +30,15 @@ Public Class CorrectAnswerAndFlashcardTests
         mainform.Close()
     End Sub
 
+    <Fact>
+    Public Sub FlashcardOpensForAQuestionWithNoExplanation()
+        Dim mainform As frmciscoasdm = StartMainWindow()
+        QueryLab("update Questions set Expln=NULL where QId=1")
+        mainform.mnuflashcard.PerformClick()
+        Dim card As frmhtmlflashcard = Application.OpenForms.OfType(Of frmhtmlflashcard).Single()
+        Assert.Contains("<body></body>", card.WebBrowser1.Text)
+        card.Close()
+        mainform.Close()
+    End Sub
+
 End Class

@@ -1,8 +1,8 @@
 ' Stand-in for the WebBrowser control's HTML engine for Mono, whose WebBrowser has none (its Document
 ' stays Nothing). These source types shadow the framework's and carry only the members the flash card
-' calls. The page is not rendered: its markup is shown as plain text, a mouse click raises
-' Document.Click, and ExecCommand works on that markup: BackColor wraps the selection in a span of
-' that background colour, Unselect clears the selection.
+' calls. The page is not rendered: its markup is shown as plain text, DocumentCompleted follows
+' Navigate, a mouse click raises Document.Click, and ExecCommand works on that markup: BackColor
+' wraps the selection in a span of that background colour, Unselect clears the selection.
 Namespace Global.System.Windows.Forms
 
     Public Class WebBrowser
@@ -10,6 +10,7 @@ Namespace Global.System.Windows.Forms
 
         Public Property IsWebBrowserContextMenuEnabled As Boolean
         Public Property Document As HtmlDocument
+        Public Event DocumentCompleted(ByVal sender As Object, ByVal e As WebBrowserDocumentCompletedEventArgs)
 
         Public Sub New()
             Multiline = True
@@ -21,6 +22,8 @@ Namespace Global.System.Windows.Forms
         Public Sub Navigate(ByVal urlString As String)
             Text = IO.File.ReadAllText(urlString)
             Document = New HtmlDocument With {.Browser = Me}
+            ' Like the browser's, the event comes after Navigate has returned.
+            BeginInvoke(New MethodInvoker(Sub() RaiseEvent DocumentCompleted(Me, New WebBrowserDocumentCompletedEventArgs(New Uri(urlString)))))
         End Sub
 
         Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
