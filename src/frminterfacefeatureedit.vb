@@ -82,6 +82,7 @@ Public Class frminterfacefeatureedit
         If ubounvalue = 3 Then
             For i = 0 To ubounvalue
                 validateipaddandmask = False
+                If parts(i) = "" Then Exit Function
                 If Not parts(i) = "" Then
                     ' The parts are strings compared with numbers, so they are converted at run
                     ' time. The character check above leaves only digits here.
@@ -163,7 +164,7 @@ Public Class frminterfacefeatureedit
         rd.Close()
         ' The address counts as taken if another device holds it, another device's column holds
         ' it, or a subint_ip entry matches it.
-        If (ipduplicatecount = 1) Or countloop = True Or ipmanualcount = True Then
+        If (ipduplicatecount >= 1) Or countloop = True Or ipmanualcount = True Then
             Return True
         Else
             Return False

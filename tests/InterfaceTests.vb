@@ -51,10 +51,13 @@ Public Class InterfaceTests
     <Fact>
     Public Sub AnAddressInUseOrAKeepaliveOver3600IsRefused()
         Dim mainform As frmciscoasdm = StartMainWindow()
+        QueryLab("insert into route_ip(ip, int_name, ref) values('209.165.200.225', 'Ethernet1', 3)")
         Dim list As frminterfaceandconnections = Nothing
         Dim edit As frminterfacefeatureedit = EditEthernet02(list)
-        edit.txtipadd1.Text = "209" : edit.txtipadd2.Text = "165" : edit.txtipadd3.Text = "200" : edit.txtipadd4.Text = "225"
+        edit.txtipadd1.Text = "209" : edit.txtipadd2.Text = "" : edit.txtipadd3.Text = "200" : edit.txtipadd4.Text = "225"
         edit.txtsubnetmask1.Text = "255" : edit.txtsubnetmask2.Text = "255" : edit.txtsubnetmask3.Text = "255" : edit.txtsubnetmask4.Text = "248"
+        Assert.Contains("Enter valid IP address and subnet mask", AnswerMessageBox(Sub() edit.butok.PerformClick()))
+        edit.txtipadd2.Text = "165"
         Assert.Contains("This address is already assigned", AnswerMessageBox(Sub() edit.butok.PerformClick()))
         edit.txtipadd4.Text = "230"
         edit.txtkeepalives.Text = "3601"
