@@ -396,6 +396,7 @@ Public Class frmnetworkdgm
                 ' Keeps the full interface name for the DHCP lookups, because strintnt is
                 ' shortened below.
                 strsubmask = reader(0)
+                armctr = ""
                 t_no = InStr(strintnt, ".", CompareMethod.Binary)
                 If (t_no = 0) Then
                     ' Shortens the interface name. "FastEthernet0/10" gives the prefix "F0" and
@@ -435,7 +436,7 @@ Public Class frmnetworkdgm
                     Else
                         strofip = reader(1)
                     End If
-                    If InStr(UCase(strintnt), "ETHERNET") > 0 Then
+                    If InStr(UCase(strsubmask), "ETHERNET") > 0 Then
                         If strofip = "Unassigned" Then
                             strofip = fnd_dhcp_add(strsubmask, dev_sel)
                         End If
@@ -451,7 +452,7 @@ Public Class frmnetworkdgm
                     Else
                         strfnmask = reader(2)
                     End If
-                    If InStr(UCase(strintnt), "ETHERNET") > 0 Then
+                    If InStr(UCase(strsubmask), "ETHERNET") > 0 Then
                         If strfnmask = "Unassigned" Then
                             strfnmask = fnd_dhcp_maskadd(strsubmask, dev_sel)
                         End If
@@ -601,6 +602,7 @@ Public Class frmnetworkdgm
         While (reader.Read())
             strintnt = reader(0)
             stripdev = reader(0)
+            armctr = ""
             t_no = InStr(strintnt, ".", CompareMethod.Binary)
             If (t_no = 0) Then
                 arstddtg = Split(strintnt, "/")
@@ -710,6 +712,7 @@ Public Class frmnetworkdgm
         While (reader.Read())
             strintnt = reader(0)
             t_no = InStr(strintnt, ".", CompareMethod.Binary)
+            strarmctr = ""
             If (t_no > 0) Then
                 arstddtg = Split(strintnt, "/")
                 If (UBound(arstddtg) > 0) Then
@@ -845,7 +848,7 @@ Public Class frmnetworkdgm
                 End If
             Next
         Else
-            For incr = 2 To dev_top Step 2
+            For incr = 2 To dev_top - 1 Step 2
                 If reader1.Item(incr) = dev_sel Then
                     dev_sel = reader1.GetName(incr)
                     Exit For
@@ -885,7 +888,7 @@ Public Class frmnetworkdgm
                 End If
             Next
         Else
-            For incr = 2 To dev_top Step 2
+            For incr = 2 To dev_top - 1 Step 2
                 If reader1.Item(incr) = dev_sel Then
                     dev_sel = reader1.GetName(incr)
                     Exit For
@@ -926,6 +929,7 @@ Public Class frmnetworkdgm
         If File.Exists(strDetval) Then
             readstr = New FileStream(strDetval, FileMode.Open, FileAccess.Read)
             finreader = New StreamReader(readstr)
+            Try
 
             ' Moves the reader past the header. If the marker is missing, the reader is at end of
             ' file, so nothing is inserted, but the table is still emptied below.
@@ -952,6 +956,7 @@ Public Class frmnetworkdgm
                 dtType(gp) = reader.GetFieldType(gp).ToString
                 fldType(gp) = reader.GetFieldType(gp)
             Next
+            reader.Close()
 
             'concats all the field names into one string
 
@@ -1005,7 +1010,9 @@ Public Class frmnetworkdgm
                 End If
 
             End While
-            finreader.Close()
+            Finally
+                finreader.Close()
+            End Try
         End If
     End Sub
 End Class
