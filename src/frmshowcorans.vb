@@ -38,6 +38,7 @@ Public Class frmshowcorans
         Dim myreader As OleDbDataReader
 
         myreader = mycmd1.ExecuteReader
+        Try
 
         ' The file name is column 4 of select *, so the table's column order must stay fixed. With
         ' no row the picture stays empty.
@@ -57,7 +58,9 @@ Public Class frmshowcorans
 
         End If
 
-        myreader.Close()
+        Finally
+            myreader.Close()
+        End Try
     End Sub
     Private Sub frmshowcorans_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
