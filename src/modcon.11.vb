@@ -128,6 +128,7 @@ Partial Module Modcon
 			' "0/1.5".
 			chassi_slot = scmds(1) + ch_det1(0)
 			If scmds(0) = "show" Then
+                chassi_slot = scmds(2) + ch_det1(0)
                 int_port = scmds(2) + ch_det1(1)
             Else
                 int_port = scmds(1) + ch_det1(1)
@@ -153,6 +154,7 @@ Partial Module Modcon
 					Exit Do
 				End If
 			Loop 
+			dreader3.Close()
 			
 		End If
 		
@@ -230,13 +232,13 @@ Partial Module Modcon
 		Dim sim_pofn As Boolean = False
 		Dim chk_status As Boolean = False
 		
-		Dim len_phonenum, num_phonenum As Integer
+		Dim len_phonenum As Integer, num_phonenum As Long
         Dim chrval As Integer
 		
 		len_phonenum = Len(cmndvalue)
-		' The value must convert with CInt, so text beyond the Integer range throws before any
+		' The value must convert with CLng, so text beyond the Long range throws before any
 		' length check.
-		num_phonenum = CInt(cmndvalue)
+		num_phonenum = CLng(cmndvalue)
 		
 		For i = 1 To Len(cmndvalue)
 			pofn = Left(CStr(num_phonenum), 1)
@@ -247,7 +249,7 @@ Partial Module Modcon
 				sim_pofn = False
 				Exit For
 			End If
-			num_phonenum = Right(CStr(num_phonenum), Len(num_phonenum) - 1)
+			If Len(CStr(num_phonenum)) > 1 Then num_phonenum = Right(CStr(num_phonenum), Len(CStr(num_phonenum)) - 1)
 		Next 
 		
 		' The limit counts the typed text, leading zeros included, so at most 10 characters pass.
@@ -313,6 +315,7 @@ Partial Module Modcon
 					Exit Do
 				End If
 			Loop 
+			dreader3.Close()
 			
 		End If
 		
@@ -543,8 +546,8 @@ Partial Module Modcon
 				ch_ltr = macch_det(ch_index)
 				If Len(ch_ltr) = 4 Then
 					' Like uses binary comparison here, so case matters. Each character must be
-					' a-e, a space or 0-9.
-					If Not ch_ltr Like "[a-e 0-9][a-e 0-9][a-e 0-9][a-e 0-9]" Then
+					' 0-9, a-f or A-F.
+					If Not ch_ltr Like "[0-9a-fA-F][0-9a-fA-F][0-9a-fA-F][0-9a-fA-F]" Then
 						macch_status = False
 						Exit For
 					End If
@@ -579,18 +582,18 @@ Partial Module Modcon
 		If UBound(chkarr) = 2 Then
 			' Only the first character of each field is tested as a digit. This rejects a leading
 			' sign or space before CDbl runs.
-			ch_asc = Asc(chkarr(0))
+			ch_asc = If(chkarr(0) = "", 0, Asc(chkarr(0)))
 			If ch_asc >= 48 And ch_asc <= 57 Then
 				If CDbl(chkarr(0)) >= 0 And CDbl(chkarr(0)) <= 23 Then chk_hours = True
 			End If
 			chk_min = False
-			ch_asc = Asc(chkarr(1))
+			ch_asc = If(chkarr(1) = "", 0, Asc(chkarr(1)))
 			
 			If ch_asc >= 48 And ch_asc <= 57 Then
 				If CDbl(chkarr(1)) >= 0 And CDbl(chkarr(1)) <= 59 Then chk_min = True
 			End If
 			chk_sec = False
-			ch_asc = Asc(chkarr(2))
+			ch_asc = If(chkarr(2) = "", 0, Asc(chkarr(2)))
 			If ch_asc >= 48 And ch_asc <= 57 Then
 				If CDbl(chkarr(2)) >= 0 And CDbl(chkarr(2)) <= 59 Then chk_sec = True
 			End If
@@ -628,9 +631,9 @@ Partial Module Modcon
 		chkarr = Split(cmndvalue, "/")
 		
 		If UBound(chkarr) = 1 Then
-			ch_asc = Asc(chkarr(0))
+			ch_asc = If(chkarr(0) = "", 0, Asc(chkarr(0)))
 			If ch_asc >= 48 And ch_asc <= 57 Then
-				ch_asc = Asc(chkarr(1))
+				ch_asc = If(chkarr(1) = "", 0, Asc(chkarr(1)))
 				If ch_asc >= 48 And ch_asc <= 57 Then
 					' Only "0/n" with n in 1..12 passes, e.g. "0/12" becomes scmds(1) & "0/12".
 					If CDbl(chkarr(0)) = 0 And CDbl(chkarr(1)) >= 1 And CDbl(chkarr(1)) <= 12 Then
