@@ -56,6 +56,7 @@ Partial Module Modcon
             myread.Read()
             devind = myread(0)
         Else
+            myread.Close()
             mycommand = New OleDbCommand("select * from device where Device_Name = ?", con)
             mycommand.Parameters.AddWithValue("?", If(deviceused, ""))
             myread = mycommand.ExecuteReader
@@ -132,9 +133,8 @@ Partial Module Modcon
                     strport = strdesports(i)
                     intRPpriority = functo_retportpriority(strrootswitch, strport)
                     tmpp = intRPpriority
-                    ' Len on an Integer returns its storage size, 4, so the padding is always
-                    ' Space(6), whatever digits the priority has.
-                    tmpp = Len(tmpp)
+                    ' tmpp is the digit count of the priority, which sets the padding after it.
+                    tmpp = Len(CStr(tmpp))
                     tmpcontent = strport & Space(2) & "Desg    FWD   19    " & intRPpriority & Space(10 - tmpp) & "P2p"
                     buffer1 = buffer1 & vbCrLf & tmpcontent & vbCrLf
 
@@ -203,12 +203,12 @@ Partial Module Modcon
             End If
             myread1.Close()
             pricval = intportpriority
-            pricval = Len(pricval)
-            ret = prt & Space(2) & "Desg    FWD   19    " & intportpriority & Space(10 - pricval) & "P2p"
+            pricval = Len(CStr(pricval))
+            ret = ret & vbCrLf & prt & Space(2) & "Desg    FWD   19    " & intportpriority & Space(10 - pricval) & "P2p"
 
         Loop
         myread.Close()
-        ' The ordering by int_name fixes which port's line ends up in ret.
+        ' The ordering by int_name fixes the order of the ports' lines in ret.
         mycommand = New OleDbCommand("select int_name from temptbl where ref=" & tmpdevind & " order by int_name", con)
         myread = mycommand.ExecuteReader
         ReDim strdesports(0)
@@ -230,14 +230,14 @@ Partial Module Modcon
             End If
             myread.Close()
             pricval = intportpriority
-            pricval = Len(pricval)
+            pricval = Len(CStr(pricval))
             mycommand = New OleDbCommand("select ports from tempstp where devname=? and ports=?", con)
             mycommand.Parameters.AddWithValue("?", If(deviceused, ""))
             mycommand.Parameters.AddWithValue("?", strdesports(tt))
             myread = mycommand.ExecuteReader
             If Not myread.HasRows Then
                 myread.Read()
-                ret = strdesports(tt) & Space(2) & "NDP     BLK   19    " & intportpriority & Space(10 - pricval) & "P2p"
+                ret = ret & vbCrLf & strdesports(tt) & Space(2) & "NDP     BLK   19    " & intportpriority & Space(10 - pricval) & "P2p"
 
             End If
             myread.Close()
@@ -266,8 +266,9 @@ Partial Module Modcon
             Else
                 intportpriority = 128
             End If
+            myread1.Close()
             pricval = intportpriority
-            pricval = Len(pricval)
+            pricval = Len(CStr(pricval))
             ret = ret & vbCrLf & prt & Space(2) & "RP      FWD   19    " & intportpriority & Space(10 - pricval) & "P2p"
 
         Loop
@@ -378,9 +379,11 @@ Partial Module Modcon
         If myread.HasRows Then
             myread.Read()
             intportpriority = myread(0)
+            myread.Close()
             Return intportpriority
         Else
             intportpriority = 128
+            myread.Close()
             Return intportpriority
         End If
     End Function
@@ -441,6 +444,7 @@ Partial Module Modcon
                 secc = 15
                 swpriority = 32768
             End If
+            myread1.Close()
         End If
         myread.Close()
         Return strrootswitch & "#" & pric & "#" & secc & "#" & prt & "#" & swpriority
