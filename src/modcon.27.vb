@@ -121,10 +121,10 @@ Partial Module Modcon
                 ' 224 or above produce no statement. Classes B and C pass a two- or three-octet
                 ' prefix, for example 172.16 or 192.168.10.
                 If (test2 > 0 And test2 < 128) Then 'class a
-                    nullinfor = condfor_classAipadd(netip, intstat, intname, netmask, test2, strtmp)
+                    nullinfor = nullinfor & vbCrLf & condfor_classAipadd(netip, intstat, intname, netmask, test2, strtmp)
                 ElseIf (test2 > 127 And test2 < 192) Then  'class b
                     test2 = test1(0) & "." & test1(1)
-                    nullinfor = condfor_classBipadd(netip, intstat, intname, netmask, test2, strtmp)
+                    nullinfor = nullinfor & vbCrLf & condfor_classBipadd(netip, intstat, intname, netmask, test2, strtmp)
                 ElseIf (test2 > 191 And test2 < 224) Then 'class c
                     test2 = test1(0) & "." & test1(1) & "." & test1(2)
                     nullinfor = nullinfor & vbCrLf & condfor_classCipadd(netip, intstat, intname, netmask, test2, strtmp)
@@ -249,10 +249,10 @@ Partial Module Modcon
                 ipadd2 = Split(networkadd(i), ".")
                 classetest = ipadd2(0)
                 If (classetest > 0 And classetest < 128) Then 'class a
-                    nullinfor = condfor_classAipadd(networkadd, intstat, intname, maskadd, classetest, strtmp)
+                    nullinfor = nullinfor & vbCrLf & condfor_classAipadd(networkadd, intstat, intname, maskadd, classetest, strtmp)
                 ElseIf (classetest > 127 And classetest < 192) Then  'class b
-                    classetest = ipadd2(0) & "." & ipadd2(1)
-                    nullinfor = condfor_classBipadd(networkadd, intstat, intname, maskadd, classetest, strtmp)
+                    ipadd1 = ipadd2(0) & "." & ipadd2(1)
+                    nullinfor = nullinfor & vbCrLf & condfor_classBipadd(networkadd, intstat, intname, maskadd, ipadd1, strtmp)
                 ElseIf (classetest > 191 And classetest < 224) Then 'class c
                     ipadd1 = ipadd2(0) & "." & ipadd2(1) & "." & ipadd2(2)
                     nullinfor = nullinfor & vbCrLf & condfor_classCipadd(networkadd, intstat, intname, maskadd, ipadd1, strtmp)
