@@ -99,16 +99,18 @@ Partial Module Modcon
                     cmdfnd = True
                 End If
                 ' This test follows the chain above, so a row flagged in column 2 with exactly
-                ' five words arrives here. strsql is passed on, so the same rows are queried
-                ' again.
+                ' five words arrives here. strsql is passed on with this row's tbl_index in
+                ' tblind(4).
                 If dr.Item(2) = True And UBound(cmdtypedsplit) = 4 Then
                     incompcmd = False
                     cmdfnd = True
+                    tblind(4) = dr.Item(0)
                     checkfor_incompcommand_infifthlevel(strsql, prompttemp)
                     Exit While
                 ElseIf dr.Item(7) = True Then
                     tblind(4) = dr.Item(0)
                     checkthecommand_insixthlevel(cmdtypedsplit(5), prompttemp)
+                    Exit While
                 End If
             End If
         End While
@@ -222,11 +224,13 @@ Partial Module Modcon
                 If dr.Item(2) = True And UBound(cmdtypedsplit) = 5 Then
                     incompcmd = False
                     cmdfnd = True
+                    tblind(5) = dr.Item(0)
                     checkfor_incompcommand_insixthlevel(strsql, prompttemp)
                     Exit While
                 ElseIf dr.Item(7) = True Then
                     tblind(5) = dr.Item(0)
                     checkthecommand_inseventhlevel(cmdtypedsplit(6), prompttemp)
+                    Exit While
                 End If
             End If
         End While
@@ -307,11 +311,13 @@ Partial Module Modcon
                 If dr.Item(2) = True And UBound(cmdtypedsplit) = 6 Then
                     incompcmd = False
                     cmdfnd = True
+                    tblind(6) = dr.Item(0)
                     checkfor_incompcommand_inseventhlevel(strsql, prompttemp)
                     Exit While
                 ElseIf dr.Item(7) = True Then
                     tblind(6) = dr.Item(0)
                     checkthecommand_ineighthlevel(cmdtypedsplit(7), prompttemp)
+                    Exit While
                 End If
             End If
         End While

@@ -88,16 +88,18 @@ Partial Module Modcon
                 If dra(2) = True And UBound(cmdtypedsplit) = 7 Then
                     incompcmd = False
                     cmdfnd = True
+                    tblind(7) = dra(0)
                     checkfor_incompcommand_ineigththlevel(strsql, prompttemp)
                     Exit While
                 End If
 
                 ' Only reached when more words follow, because the case with no further word exits
-                ' above, so cmdtypedsplit(8) exists. The loop continues after the deeper call
-                ' returns, so later matching rows can also be tried.
+                ' above, so cmdtypedsplit(8) exists. The loop ends after the deeper call
+                ' returns.
                 If dra(7) = True Then 'executes for the completed command ""
                     tblind(7) = dra(0)
                     checkthecommand_inninethlevel(cmdtypedsplit(8), prompttemp)
+                    Exit While
                 End If
             End If
         End While
@@ -170,12 +172,14 @@ Partial Module Modcon
                 If dra(2) = True And UBound(cmdtypedsplit) = 8 Then
                     incompcmd = False
                     cmdfnd = True
+                    tblind(8) = dra(0)
                     checkfor_incompcommand_inninethlevel(strsql, prompttemp)
                     Exit While
                 End If
                 If dra(7) = True Then 'executes for the completed command ""
                     tblind(8) = dra(0)
                     checkthecommand_intenthlevel(cmdtypedsplit(9), prompttemp)
+                    Exit While
                 End If
             End If
         End While
@@ -221,6 +225,7 @@ Partial Module Modcon
                 If dra(2) = True And UBound(cmdtypedsplit) = 9 Then
                     incompcmd = False
                     cmdfnd = True
+                    tblind(9) = dra(0)
                     checkfor_incompcommand_intenthlevel(strsql, prompttemp)
                     Exit While
                 End If

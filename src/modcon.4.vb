@@ -65,6 +65,7 @@ Partial Module Modcon
                 If dtrd(2) = True And UBound(cmdtypedsplit) = 3 Then
                     incompcmd = False
                     cmdfnd = True
+                    tblind(3) = dtrd(0)
                     checkfor_incompcommand_infourthlevel(strsql, prompttemp)
                     Exit While
                 End If
@@ -74,6 +75,7 @@ Partial Module Modcon
                 If dtrd(7) = True Then
                     tblind(3) = dtrd(0)
                     checkthecommand_infifthlevel(cmdtypedsplit(4), prompttemp)
+                    Exit While
                 End If
             End If
         End While
@@ -81,7 +83,7 @@ Partial Module Modcon
         dtrd.Close()
     End Sub
     ''' <summary>
-    ''' Collects the value columns of the first row from strsql into rvbles and applies the joined
+    ''' Collects the value columns of the strsql row kept in tblind(3) into rvbles and applies the joined
     ''' command text. The fifth- to tenth-level versions repeat these steps and differ at most in
     ''' the words joined.
     ''' </summary>
@@ -99,9 +101,9 @@ Partial Module Modcon
         a = 0
         cmd = New OleDbCommand(strsql, con)
         dtrd = cmd.ExecuteReader
-        ' Only the first row is used. The query must return a row, since reading column 3 with no
-        ' current row throws.
-        dtrd.Read()
+        ' The row whose tbl_index the caller kept in tblind(3) is used.
+        While dtrd.Read() AndAlso dtrd(0) <> tblind(3)
+        End While
         cnt = dtrd(3)
 
         ' Column 3 says how many values to collect. Columns 4, 5 and 6 fill the first three slots,
@@ -150,7 +152,8 @@ Partial Module Modcon
         a = 0
         cmd = New OleDbCommand(strsql, con)
         dtrd = cmd.ExecuteReader
-        dtrd.Read()
+        While dtrd.Read() AndAlso dtrd(0) <> tblind(4)
+        End While
         cnt = dtrd(3)
 
         ReDim rvbles(cnt - 1)
@@ -193,7 +196,8 @@ Partial Module Modcon
         a = 0
         cmd = New OleDbCommand(strsql, con)
         dtrd = cmd.ExecuteReader
-        dtrd.Read()
+        While dtrd.Read() AndAlso dtrd(0) <> tblind(5)
+        End While
         cnt = dtrd(3)
 
         ReDim rvbles(cnt - 1)
@@ -209,7 +213,7 @@ Partial Module Modcon
                 a = a + 1
             End If
         Next
-        strcnt = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4)
+        strcnt = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5)
         If (prompt = "(config-if)#" Or prompt = "(config-subif)#") And (dev_used_ind <> 2) Then
             add_int_details(rvbles, strcnt)
         Else
@@ -236,7 +240,8 @@ Partial Module Modcon
         a = 0
         cmd = New OleDbCommand(strsql, con)
         dtrd = cmd.ExecuteReader
-        dtrd.Read()
+        While dtrd.Read() AndAlso dtrd(0) <> tblind(6)
+        End While
         cnt = dtrd(3)
 
         ReDim rvbles(cnt - 1)
@@ -279,7 +284,8 @@ Partial Module Modcon
         a = 0
         cmd = New OleDbCommand(strsql, con)
         dtrd = cmd.ExecuteReader
-        dtrd.Read()
+        While dtrd.Read() AndAlso dtrd(0) <> tblind(7)
+        End While
         cnt = dtrd(3)
 
         ReDim rvbles(cnt - 1)
@@ -322,7 +328,8 @@ Partial Module Modcon
         a = 0
         cmd = New OleDbCommand(strsql, con)
         dtrd = cmd.ExecuteReader
-        dtrd.Read()
+        While dtrd.Read() AndAlso dtrd(0) <> tblind(8)
+        End While
         cnt = dtrd(3)
 
         ReDim rvbles(cnt - 1)
@@ -367,7 +374,8 @@ Partial Module Modcon
         a = 0
         cmd = New OleDbCommand(strsql, con)
         dtrd = cmd.ExecuteReader
-        dtrd.Read()
+        While dtrd.Read() AndAlso dtrd(0) <> tblind(9)
+        End While
         cnt = dtrd(3)
 
         ReDim rvbles(cnt - 1)
@@ -383,7 +391,7 @@ Partial Module Modcon
                 a = a + 1
             End If
         Next
-        strcnt = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5) & " " & scmds(6) & " " & scmds(7) & " " & scmds(8)
+        strcnt = scmds(0) & " " & scmds(1) & " " & scmds(2) & " " & scmds(3) & " " & scmds(4) & " " & scmds(5) & " " & scmds(6) & " " & scmds(7) & " " & scmds(8) & " " & scmds(9)
         If (prompt = "(config-if)#" Or prompt = "(config-subif)#") And (dev_used_ind <> 2) Then
             add_int_details(rvbles, strcnt)
         Else
