@@ -28,14 +28,14 @@ Partial Module Modcon
         path_exists = False
         For k = 0 To UBound(all_paths)
             If current_path_node = all_paths(k) Then
-                ' Changing the For counter inside the loop is allowed in VB. It walks along
-                ' all_paths while temp_path is matched entry by entry, so path_exists ends True
-                ' only when every entry after temp_path(0) follows in order.
-                k = k + 1
+                ' A separate index walks along all_paths from the entry after k while temp_path
+                ' is matched entry by entry, so path_exists ends True only when every entry after
+                ' temp_path(0) follows in order.
+                Dim match_index As Integer = k + 1
                 For t = 1 To UBound(temp_path)
-                    If temp_path(t) = all_paths(k) Then
+                    If match_index <= UBound(all_paths) AndAlso temp_path(t) = all_paths(match_index) Then
                         path_exists = True
-                        k = k + 1
+                        match_index = match_index + 1
                     Else
                         path_exists = False
                         Exit For
@@ -97,10 +97,8 @@ Partial Module Modcon
         command = New OleDbCommand("select nw_protocol,ref from IPV_Info where ip_fulladd=?", con)
         command.Parameters.AddWithValue("@ip_fulladd", strIp)
         reader = command.ExecuteReader()
-        ' Read runs without a HasRows check. If strIp has no IPV_Info row, reader(0) throws
-        ' instead of the function returning False.
-        reader.Read()
-        If reader(0) = "r" Then
+        ' If strIp has no IPV_Info row, Read returns False and so does the function.
+        If reader.Read() AndAlso reader(0) = "r" Then
             ck = True
             current_ref = reader(1)
         End If
@@ -112,8 +110,7 @@ Partial Module Modcon
         command = New OleDbCommand("select nw_protocol,ref from IPV_Info where ip_fulladd=?", con)
         command.Parameters.AddWithValue("@ip_fulladd", strNxtHopIP)
         reader = command.ExecuteReader()
-        reader.Read()
-        If reader(0) = "r" Then
+        If reader.Read() AndAlso reader(0) = "r" Then
             ck = True
             nxt_ref = reader(1)
         End If
@@ -199,8 +196,7 @@ Partial Module Modcon
         command = New OleDbCommand("select nw_protocol,ref from IPV_Info where ip_fulladd=?", con)
         command.Parameters.AddWithValue("@ip_fulladd", strIp)
         reader = command.ExecuteReader()
-        reader.Read()
-        If reader(0) = "e" Then
+        If reader.Read() AndAlso reader(0) = "e" Then
             ck = True
             current_ref = reader(1)
         End If
@@ -212,8 +208,7 @@ Partial Module Modcon
         command = New OleDbCommand("select nw_protocol,ref from IPV_Info where ip_fulladd=?", con)
         command.Parameters.AddWithValue("@ip_fulladd", strNxtHopIP)
         reader = command.ExecuteReader()
-        reader.Read()
-        If reader(0) = "e" Then
+        If reader.Read() AndAlso reader(0) = "e" Then
             ck = True
             nxt_ref = reader(1)
         End If
@@ -312,8 +307,7 @@ Partial Module Modcon
         command = New OleDbCommand("select nw_protocol,ref from IPV_Info where ip_fulladd=?", con)
         command.Parameters.AddWithValue("@ip_fulladd", strIp)
         reader = command.ExecuteReader()
-        reader.Read()
-        If reader(0) = "o" Then
+        If reader.Read() AndAlso reader(0) = "o" Then
             ck = True
             current_ref = reader(1)
         End If
@@ -325,8 +319,7 @@ Partial Module Modcon
         command = New OleDbCommand("select nw_protocol,ref from IPV_Info where ip_fulladd=?", con)
         command.Parameters.AddWithValue("@ip_fulladd", strNxtHopIP)
         reader = command.ExecuteReader()
-        reader.Read()
-        If reader(0) = "o" Then
+        If reader.Read() AndAlso reader(0) = "o" Then
             ck = True
             nxt_ref = reader(1)
         End If
