@@ -145,7 +145,7 @@ Partial Module Modcon
             reader = command.ExecuteReader()
             If reader.HasRows Then
                 reader.Read()
-                    ' Column 3 of the route whose next hop is deviceused is shown as the address. With
+                ' Column 3 of the route whose next hop is deviceused is shown as the address. With
                 ' no matching route, the address is left blank.
                 outsideconvtbl = CStr(reader(3))
             End If

@@ -82,7 +82,6 @@ Public Class frminterfacefeatureedit
         If ubounvalue = 3 Then
             For i = 0 To ubounvalue
                 validateipaddandmask = False
-                If parts(i) = "" Then Exit Function
                 If Not parts(i) = "" Then
                     ' The parts are strings compared with numbers, so they are converted at run
                     ' time. The character check above leaves only digits here.
@@ -92,6 +91,8 @@ Public Class frminterfacefeatureedit
                         validateipaddandmask = False
                         Exit Function
                     End If
+                Else
+                    Exit Function
                 End If
             Next
         End If
