@@ -150,7 +150,9 @@ Partial Module Modcon
         End If
 
 
-        condfor_l_check2 = CStr(k) & "#" & CStr(ipaddress(k))
+        ' k is -1 when default_gateway1 dropped the only queued address. The result then stays
+        ' empty, so the caller's next pass steps past that address.
+        If k >= 0 Then condfor_l_check2 = CStr(k) & "#" & CStr(ipaddress(k))
 
     End Function
 

@@ -8,7 +8,7 @@ Partial Module Modcon
     ''' usable next interfaces are appended to ipaddress1, or when no default gateway can carry the
     ''' walk on.
     ''' </summary>
-    Private Function default_gateway1(ByVal ipaddress1() As String, ByVal current_dev_int1() As String, ByVal ip_add1 As String, ByVal uip_index As Integer, ByVal used_ip() As String, ByVal path() As String, ByVal def_dev1 As String, ByVal current_dev1 As String, ByVal k As Integer)
+    Private Function default_gateway1(ByRef ipaddress1() As String, ByVal current_dev_int1() As String, ByVal ip_add1 As String, ByVal uip_index As Integer, ByVal used_ip() As String, ByRef path() As String, ByVal def_dev1 As String, ByVal current_dev1 As String, ByRef k As Integer)
         Dim def_ip As String = ""
         Dim down_int As String
         Dim intname As String
@@ -108,6 +108,7 @@ Partial Module Modcon
                 ' The destination counts only if it also passes the routing, interface-up and area
                 ' checks.
                 If rdr1(1) = des_ip And cond1 And intfceup And ban_pass_area Then
+                    rdr1.Close()
                     ping_success = True
                     calculatepath()
                     Exit Do
@@ -211,14 +212,21 @@ Partial Module Modcon
                 Exit Do
             End If
 
-            ' A usable default gateway keeps the loop going from the device that
-            ' condfor_defgatewayaddress1 stored in current_dev.
+            ' A usable default gateway keeps the loop going from the gateway's address and device;
+            ' curr_dev takes the device that condfor_defgatewayaddress1 stored in current_dev.
             If ip_calling = True Then
                 curr_dev = current_dev
+                Dim gw_table As New DataTable()
+                Dim gw_adapt As New OleDbDataAdapter(" SELECT * from " & rvblestble & " where Config_Variable = 'default_gateway' ", con)
+                gw_adapt.Fill(gw_table)
+                For Each gw_row As DataRow In gw_table.Rows
+                    def_ip = gw_row(def_dev1)
+                Next
+                def_dev1 = gateway_owner_dev(def_ip, def_dev1)
                 ip_add1 = def_ip
             Else
                 ' When the walk came from all_int_down, the last queued address is dropped and
-                ' path is cut just before that address. A match at index 0 leaves path empty.
+                ' path is cut just before that address. A match at index 0 leaves one blank slot.
                 If def_called_from = "all_int_down" Then
                     Dim temp_var As String
                     temp_var = ipaddress1(k)
@@ -226,7 +234,7 @@ Partial Module Modcon
                     Dim ik As Integer
                     For ik = 0 To UBound(path)
                         If path(ik) = temp_var Then
-                            ReDim Preserve path(ik - 1)
+                            If ik = 0 Then ReDim path(0) Else ReDim Preserve path(ik - 1)
                             GoTo nextline
                         End If
                     Next
