@@ -68,7 +68,7 @@ Partial Module Modcon
             datareader = cmd.ExecuteReader
             fnd = False
             While datareader.Read()
-                If (vlan_num = datareader(0)) Then
+                If (vlan_num = datareader(0)) And (devid = datareader(2)) Then
                     fnd = True
                     Exit While
                 End If
@@ -76,7 +76,7 @@ Partial Module Modcon
             datareader.Close()
 
             If fnd = True Then
-                cmd = New OleDb.OleDbCommand("DELETE * from vlan_info where vlan_num = " & vlan_num, con)
+                cmd = New OleDb.OleDbCommand("DELETE * from vlan_info where vlan_num = " & vlan_num & " and ref_dev = " & devid, con)
                 cmd.ExecuteNonQuery()
             End If
 
@@ -159,8 +159,8 @@ Partial Module Modcon
                 protocol_disable()
             End If
         ElseIf prot_used = "o" Then
-            ' OSPF needs the wildcard mask and area, so three words or fewer are rejected.
-            If UBound(cmdtypedsplit) <= 2 Then
+            ' OSPF needs the wildcard mask and area, so fewer than six words are rejected.
+            If UBound(cmdtypedsplit) < 5 Then
                 cmdfnd = False
                 Exit Sub
             Else
@@ -321,7 +321,7 @@ Partial Module Modcon
                 If stpcmdsplit(0) = "no" And stpcmdsplit(1) = "spanning-tree" And stpcmdsplit(2) = "vlan" Then
                     vlanid = CInt(stpcmdsplit(3))
                     If vlanid = 1 Then
-                        com = New OleDbCommand("delete from stp_info where devnum=" & dev_ref, con)
+                        com = New OleDbCommand("update stp_info set sp_endis=false where devnum=" & dev_ref, con)
                         com.ExecuteNonQuery()
                     Else
                         response = "Vlan number 1 only allowed"
