@@ -171,8 +171,9 @@ nextim:
                     For k = 0 To UBound(path, 1)
                         If path(k) = src1_ip Then
                             ' Cuts path just before the first occurrence. For example, path
-                            ' {a,b,c,d} with src1_ip = c becomes {a,b}.
-                            ReDim Preserve path(k - 1)
+                            ' {a,b,c,d} with src1_ip = c becomes {a,b}. A match at slot 0 leaves
+                            ' one blank slot.
+                            If k = 0 Then ReDim path(0) Else ReDim Preserve path(k - 1)
                             GoTo ogoto
                         End If
                     Next

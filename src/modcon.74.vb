@@ -179,8 +179,8 @@ Partial Module Modcon
                     For i1 = 0 To UBound(path, 1)
                         If path(i1) = nxt_ip_add Then
                             ' Drops the repeated address and everything after it, so path ends
-                            ' just before the loop.
-                            ReDim Preserve path(i1 - 1)
+                            ' just before the loop. A match at slot 0 leaves one blank slot.
+                            If i1 = 0 Then ReDim path(0) Else ReDim Preserve path(i1 - 1)
                             Exit For
                         End If
                     Next
