@@ -216,17 +216,7 @@ Partial Module Modcon
                 If str(6) = "eq" Or str(6) = "lt" Or str(6) = "gt" Or str(6) = "neq" Then
                     dpeq = str(6)
                 End If
-                temp_pro = str(7)
-                cmd1 = New OleDbCommand("select Prot_num from Protocols where Prot_name = ?", con)
-                AddParams(cmd1, UCase(temp_pro))
-                dr1 = cmd1.ExecuteReader()
-                If dr1.HasRows Then
-                    dr1.Read()
-                    prot_num = dr1.Item(0)
-                Else
-                    prot_num = str(7)
-                End If
-                dr1.Close()
+                prot_num = acl_portnumber(str(7))
             End If
             cmd1 = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,doptr,dportno,ref_device) values(" & accnum & "," & pmt & "," & dnd & ",?,?,?,?,?,?," & prot_num & "," & devno & ")", con)
             AddParams(cmd1, ipsrc, sp_grt, sp_lwt, dp_grt, dp_lwt, dpeq)
@@ -247,23 +237,8 @@ Partial Module Modcon
                 End If
             End If
             If UBound(str) > 6 Then
-                If Not Trim(str(7)) = "" Then
-                    temp_pro = str(7)
-                End If
-                ' A port name found in Protocols is stored as its number; otherwise the token
-                ' itself must convert to Integer.
-                cmd1 = New OleDbCommand("select Prot_num from Protocols where Prot_name = ?", con)
-                AddParams(cmd1, UCase(temp_pro))
-                dr1 = cmd1.ExecuteReader()
-                If dr1.HasRows Then
-                    dr1.Read()
-                    prot_num = dr1.Item(0)
-                Else
-                    prot_num = str(7)
-                End If
-
+                prot_num = acl_portnumber(str(7))
             End If
-            dr1.Close()
             cmd1 = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,doptr,dportno,ref_device) values(" & accnum & "," & pmt & "," & dnd & ",?,?,?,?,?,?," & prot_num & "," & devno & ")", con)
             AddParams(cmd1, ipsrc, sp_grt, sp_lwt, dp_grt, dp_lwt, dpeq)
             cmd1.ExecuteNonQuery()
@@ -280,20 +255,8 @@ Partial Module Modcon
                         dpeq = str(7)
                     End If
                 End If
-                If Not Trim(str(8)) = "" Then
-                    temp_pro = str(8)
-                End If
-                cmd1 = New OleDbCommand("select Prot_num from Protocols where Prot_name = ?", con)
-                AddParams(cmd1, UCase(temp_pro))
-                dr1 = cmd1.ExecuteReader()
-                If dr1.HasRows Then
-                    dr1.Read()
-                    prot_num = dr1.Item(0)
-                Else
-                    prot_num = str(8)
-                End If
+                prot_num = acl_portnumber(str(8))
             End If
-            dr1.Close()
             cmd1 = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,doptr,dportno,ref_device) values (" & accnum & "," & pmt & "," & dnd & ",?,?,?,?,?,?," & prot_num & "," & devno & ")", con)
             AddParams(cmd1, ipsrc, sp_grt, sp_lwt, dp_grt, dp_lwt, dpeq)
             cmd1.ExecuteNonQuery()
@@ -317,17 +280,7 @@ Partial Module Modcon
             End If
             If UBound(str) > 8 Then
                 If Not Trim(str(9)) = "" Then
-                    temp_pro = str(9)
-                    cmd1 = New OleDbCommand("select Prot_num from Protocols where Prot_name = ?", con)
-                    AddParams(cmd1, UCase(temp_pro))
-                    dr1 = cmd1.ExecuteReader()
-                    If dr1.HasRows Then
-                        dr1.Read()
-                        prot_num = dr1.Item(0)
-                    Else
-                        prot_num = str(9)
-                    End If
-                    dr1.Close()
+                    prot_num = acl_portnumber(str(9))
                 End If
 
             End If
@@ -342,17 +295,7 @@ Partial Module Modcon
             dp_lwt = "0.0.0.0"
             If UBound(str) > 7 Then
                 dpeq = str(7)
-                temp_pro = str(8)
-                cmd1 = New OleDbCommand("select Prot_num from Protocols where Prot_name = ?", con)
-                AddParams(cmd1, UCase(temp_pro))
-                dr1 = cmd1.ExecuteReader()
-                If dr1.HasRows Then
-                    dr1.Read()
-                    prot_num = dr1.Item(0)
-                Else
-                    prot_num = str(8)
-                End If
-                dr1.Close()
+                prot_num = acl_portnumber(str(8))
             End If
 
             cmd1 = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,doptr,dportno,ref_device)values(" & accnum & "," & pmt & "," & dnd & ",?,?,?,?,?,?," & prot_num & "," & devno & ")", con)
@@ -398,17 +341,7 @@ Partial Module Modcon
             dp_lwt = "255.255.255.255"
             If UBound(str) > 7 Then
                 dpeq = str(7)
-                temp_pro = str(8)
-                cmd1 = New OleDbCommand("select Prot_num from Protocols where Prot_name = ?", con)
-                AddParams(cmd1, UCase(temp_pro))
-                dr1 = cmd1.ExecuteReader()
-                If dr1.HasRows Then
-                    dr1.Read()
-                    prot_num = dr1.Item(0)
-                Else
-                    prot_num = str(8)
-                End If
-                dr1.Close()
+                prot_num = acl_portnumber(str(8))
             End If
 
             cmd1 = New OleDbCommand("insert into Ext_Aclist(acl_num,acl_pmt,acl_deny,prot_type,saddr,swcmask,daddr,dwcmask,doptr,dportno,ref_device) values(" & accnum & "," & pmt & "," & dnd & ",?,?,?,?,?,?," & prot_num & "," & devno & ")", con)
@@ -435,6 +368,23 @@ Partial Module Modcon
 
         End If
     End Sub
+
+    ''' <summary>
+    ''' A port name found in Protocols gives its number; any other word must itself convert to
+    ''' Integer.
+    ''' </summary>
+    Private Function acl_portnumber(ByVal portword As String) As Integer
+        Dim cmd1 As New OleDbCommand("select Prot_num from Protocols where Prot_name = ?", con)
+        AddParams(cmd1, UCase(portword))
+        Dim dr1 As OleDbDataReader = cmd1.ExecuteReader()
+        If dr1.HasRows Then
+            dr1.Read()
+            acl_portnumber = dr1.Item(0)
+        Else
+            acl_portnumber = portword
+        End If
+        dr1.Close()
+    End Function
 
     Private Sub AddParams(ByVal cmd As OleDbCommand, ByVal ParamArray values() As String)
         For Each value As String In values
