@@ -1,4 +1,3 @@
-Imports System.Data.OleDb
 ''' <summary>
 ''' Controls and layout are declared in this class's Designer partial. Each pair of mode radio
 ''' buttons sits in its own panel there, so one accounting and one reactivation mode are chosen.

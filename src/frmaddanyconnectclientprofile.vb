@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-
 ''' <summary>
 ''' Dialog for one AnyConnect client profile of the current exercise ("a" adds, "e" edits). The
 ''' row of clientprofile is profname, profusage, gpname, proflocation, qid, userstatus, AnsCor.

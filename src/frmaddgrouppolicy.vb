@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-
 ''' <summary>
 ''' Dialog for one group policy of the current exercise ("a" adds, "e" edits). The row of
 ''' group_policy is gpname, gptype, tunnelprot, dnsservers, winsservers, domainname, qid,

@@ -1,4 +1,3 @@
-Imports System.Data.OleDb
 ''' <summary>
 ''' Lists the networks of the device's interfaces; OK gives the chosen one back to the opener.
 ''' </summary>

@@ -1,4 +1,3 @@
-Imports System.Data.OleDb
 Public Partial Class frmdashboardinfo
 
     ''' <summary>

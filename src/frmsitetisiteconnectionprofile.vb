@@ -1,4 +1,3 @@
-Imports System.Data.OleDb
 ''' <summary>
 ''' Display only: the grid is read-only and users cannot add or delete rows.
 ''' </summary>

@@ -1,4 +1,3 @@
-Imports System.Data.OleDb
 ''' <summary>
 ''' Site-to-site VPN wizard page: the traffic to protect.
 ''' </summary>

@@ -1,4 +1,3 @@
-Imports System.Data.OleDb
 ''' <summary>
 ''' Site-to-site VPN wizard page: the NAT exemption, before the summary.
 ''' </summary>

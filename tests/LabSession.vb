@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Test helpers: a fresh copy of the built data folder opened as the host opens it, a form's
 ''' activation, and the answer to a message box that a form shows.

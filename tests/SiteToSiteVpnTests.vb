@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class SiteToSiteVpnTests
 
     Private Shared Function Page(Of T As Form)() As T

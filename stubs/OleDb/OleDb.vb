@@ -3,7 +3,6 @@
 ' framework's and carry only the members the library calls. The Jet database named in the
 ' connection string's Data Source is opened as a SQLite file; provider and password parts are ignored.
 ' Parameters bind by position (`?`), whatever their names; Jet SQL is rewritten by JetSql.
-Imports System.Collections.Generic
 Imports System.Data.Common
 Imports Mono.Data.Sqlite
 
