@@ -161,11 +161,13 @@ Partial Module Modcon
                     tetrad = int_masklen / 16
                     delimit = Split(int_fulladd, ":")
                     For index As Integer = 0 To tetrad - 1
+                        ' A compressed address ends its prefix at the "::".
+                        If delimit(index) = "" Then Exit For
                         stropt = stropt & delimit(index) & ":"
                     Next
                     ' This drops the trailing colon. For 2001:DB8:ACAD:1::1 with /64, stropt
-                    ' becomes "2001:DB8:ACAD:1". If tetrad is 0, stropt is empty and Left receives
-                    ' -1, which throws.
+                    ' becomes "2001:DB8:ACAD:1". If tetrad is 0 or the address starts with "::",
+                    ' stropt is empty and Left receives -1, which throws.
                     stropt = Left(stropt, Len(stropt) - 1)
 
                     output = output & vbCrLf & "C    " & stropt & "::/" & int_masklen & " [0/0]" & vbCrLf & Space(6) & "via ::, " & int_name & vbCrLf & "L    " & int_fulladd & "/128 [0/0]" & vbCrLf & Space(6) & "via ::, " & int_name
@@ -232,6 +234,7 @@ Partial Module Modcon
         dtrd.Read()
         If dtrd(0) <> 0 Then
             ospf_intarea = dtrd(0)
+            dtrd.Close()
             output = output & vbCrLf & "Number of areas in this router is " & ospf_intarea & ". 1 normal 0 stub 0 nssa"
             cmd = New OleDbCommand("select int_area_num from IPV6_OSPF_Info where ref=" & ref, con)
             dtrd = cmd.ExecuteReader()
@@ -240,6 +243,8 @@ Partial Module Modcon
                 output = output & vbCrLf & "   " & "Area is " & int_area_num & vbCrLf
             Loop
             output = output & vbCrLf & " -- output omitted for brevity --" & vbCrLf
+            dtrd.Close()
+        Else
             dtrd.Close()
         End If
         buffer1 = output
@@ -313,6 +318,7 @@ Partial Module Modcon
                     retstr = retstr & vbCrLf & Space(5) & dtrd(0)
                 End If
             Loop
+            dtrd.Close()
             ' The trailer is added only when something was produced.
             If retstr <> "" Then
                 retstr = retstr & vbCrLf & "-- output omitted for brevity --"

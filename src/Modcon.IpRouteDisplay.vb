@@ -109,8 +109,8 @@ Partial Module Modcon
         dr.Close()
         cmd = New OleDbCommand("SELECT * from staticroutedet where refdev =" & refdev, con)
         dr = cmd.ExecuteReader()
-        ' Only the first static-route row is used. Column 0 holds the address and column 2 the
-        ' mask.
+        ' Only the first static-route row is used. Column 0 holds the destination and column 2
+        ' the next-hop address, which is shown as the gateway.
         If dr.HasRows = True Then
             dr.Read()
             stipaddress = dr.Item(0)

@@ -130,12 +130,14 @@ Partial Module Modcon
         cmd = New OleDbCommand("select * from staticroutedet where refdev = " & nexthop_devno, con)
         rd1 = cmd.ExecuteReader
         If rd1.HasRows Then
-            ' Only the first static route row of the device is read. Columns 0 to 2 are taken as
-            ' destination, mask and next hop.
-            rd1.Read()
-            staticdest = rd1(0)
-            staticmask = rd1(1)
-            stnxthopip = rd1(2)
+            ' The first static route row whose network holds des_ip is used, else the last one.
+            ' Columns 0 to 2 are taken as destination, mask and next hop.
+            Do While rd1.Read()
+                staticdest = rd1(0)
+                staticmask = rd1(1)
+                stnxthopip = rd1(2)
+                If same_subnet_check1(des_ip, staticdest, staticmask) Then Exit Do
+            Loop
             rd1.Close()
             For i = 0 To UBound(used_ip)
                 If stnxthopip = used_ip(i) Then

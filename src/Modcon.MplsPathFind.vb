@@ -265,7 +265,7 @@ sameredo1:
     ''' and MPLS checks. An accepted hop is appended and tracing continues from its device. Returns
     ''' "" on rejection or when no row matches.
     ''' </summary>
-    Private Function fetch_therecords_forsrc1_ip_formpls(ByVal src1_ip As String, ByVal used_ip() As String, ByVal uip_index As Integer, ByVal k As Integer, ByVal ipaddress() As String) As String
+    Private Function fetch_therecords_forsrc1_ip_formpls(ByVal src1_ip As String, ByVal used_ip() As String, ByVal uip_index As Integer, ByVal k As Integer, ByRef ipaddress() As String) As String
         Dim given_instr As Integer
         Dim c As Integer
         Dim dev_cctype As String
@@ -355,7 +355,7 @@ sameredo1:
     ''' calculatepath runs and the function exits returning Nothing.
     ''' </summary>
     Private Function fetch_therecords_for_otherip_formpls(ByVal nexthop_ip1 As String, ByVal nexthop_dev1 As String, ByVal l2_route As Boolean, _
-    ByVal used_ip() As String, ByVal ipaddress() As String, ByVal k As Integer, ByVal nexthop_mask1 As String, ByVal uip_index As Integer) As String
+    ByVal used_ip() As String, ByRef ipaddress() As String, ByVal k As Integer, ByVal nexthop_mask1 As String, ByVal uip_index As Integer) As String
         Dim mpls_enabled, nextipup_check As Boolean
         Dim cmd As OleDbCommand
         Dim dev_num As Integer

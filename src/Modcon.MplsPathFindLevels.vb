@@ -2,7 +2,7 @@ Imports System.Data.OleDb
 
 Partial Module Modcon
 
-  Private Function condfor_l_check2_formpls(ByVal l As Integer, ByVal strsql As String, ByVal ipaddress() As String, _
+  Private Function condfor_l_check2_formpls(ByVal l As Integer, ByVal strsql As String, ByRef ipaddress() As String, _
     ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByVal k As Integer, ByVal nexthop_dev1 As String, _
     ByVal nexthop_mask1 As String, ByVal def_gate As Boolean, ByVal uip_index As Integer, ByVal blnmplsen As Boolean) As String
 
@@ -19,8 +19,7 @@ Partial Module Modcon
       ' 3, slots 3 to 5 are added and filling starts at 3.
       cnt2 = l + UBound(ipaddress)
       cnt1 = UBound(ipaddress) + 1
-      ' ipaddress is ByVal, so this ReDim gives the local name a new array and the caller's
-      ' variable keeps the old one.
+      ' ipaddress is ByRef, so the caller's array grows with it.
       ReDim Preserve ipaddress(cnt2)
       While reader.Read
         intup = False

@@ -19,7 +19,7 @@ Partial Module Modcon
   ''' Follows the next hop of src1_ip one step. It returns k, the top index of the IpAddress stack,
   ''' and returns it lowered by one when the hop is rejected.
   ''' </summary>
-  Private Function condforpathfind_for_nexthopip_formpls(ByVal src1_ip As String, ByVal src_ipaddress() As String, ByVal uip_index As Integer, ByVal uip_index1 As Integer, ByVal used_ip() As String, ByVal k As Integer, ByVal IpAddress() As String) As Integer
+  Private Function condforpathfind_for_nexthopip_formpls(ByVal src1_ip As String, ByVal src_ipaddress() As String, ByVal uip_index As Integer, ByVal uip_index1 As Integer, ByVal used_ip() As String, ByVal k As Integer, ByRef IpAddress() As String) As Integer
 
     Dim cmd As OleDbCommand
     Dim recset As OleDbDataReader
@@ -109,7 +109,7 @@ Partial Module Modcon
   ''' Reads the same device rows three times: first to catch des_ip, then to count the unvisited
   ''' addresses, then to append them to IpAddress.
   ''' </summary>
-  Private Function fetch_otheripsfor_nexthopdev1_formpls(ByVal nexthop_dev1 As String, ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByVal IpAddress() As String, ByVal k As Integer) As Object
+  Private Function fetch_otheripsfor_nexthopdev1_formpls(ByVal nexthop_dev1 As String, ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByRef IpAddress() As String, ByVal k As Integer) As Object
 
     Dim cmd As OleDbCommand
     Dim recset As OleDbDataReader

@@ -97,11 +97,12 @@ Partial Module Modcon
                 row2.Read()
                 ' Indices 2, 10 and 22 count columns of SELECT * across both joined tables. Adding
                 ' or reordering columns in either table shifts them. When no row matches, ipads,
-                ' intpads and areanum keep the previous interface's values, or empty and 0 on the
-                ' first.
+                ' intpads and areanum are empty and 0.
                 ipads = row2(2)
                 intpads = row2(10)
                 areanum = row2(22)
+            Else
+                ipads = "" : intpads = "" : areanum = 0
             End If
             row2.Close()
             ' Columns 3, 7 and 8 are positional in the int_device and int_det join.

@@ -5,7 +5,7 @@ Imports System.IO
 Partial Module Modcon
 
     'This segment checks for the condition under l and does the neccessary processing
-    Private Function condfor_l_check2(ByVal l As Integer, ByVal strsql As String, ByVal ipaddress() As String, ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByVal k As Integer, ByVal nexthop_dev1 As String, ByVal nexthop_mask1 As String, ByVal def_gate As Boolean, ByVal uip_index As Integer, ByVal protocol As String) As String
+    Private Function condfor_l_check2(ByVal l As Integer, ByVal strsql As String, ByRef ipaddress() As String, ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByVal k As Integer, ByVal nexthop_dev1 As String, ByVal nexthop_mask1 As String, ByVal def_gate As Boolean, ByVal uip_index As Integer, ByVal protocol As String) As String
 
         If (l > 0) Then
             Dim cmd As OleDbCommand
@@ -227,7 +227,8 @@ Partial Module Modcon
             End If
         Next
 
-        cmd = New OleDb.OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = '" & CStr(d) & "'", con)
+        ' afdev is the device of the candidate now at k, or present_dev again when none is left.
+        cmd = New OleDb.OleDbCommand("SELECT [" & rdevtble & "].[dev_name], [" & riptbl & "].[ip] FROM " & rdevtble & " INNER JOIN " & riptbl & " ON [" & rdevtble & "].[dev_no]=[" & riptbl & "].[ref] where [" & riptbl & "].[ip] = '" & CStr(If(k >= 0, ipaddress(k), d)) & "'", con)
         rea = cmd.ExecuteReader
 
         If rea.HasRows Then

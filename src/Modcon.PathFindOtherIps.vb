@@ -176,7 +176,7 @@ Partial Module Modcon
         Loop
     End Sub
 
-    Private Sub condforpathfind_for_nexthopip(ByVal src1_ip As String, ByVal routemode As String, ByVal src_ipaddress() As String, ByVal strSrcIFaceProt As String, ByVal uip_index As Integer, ByVal uip_index1 As Integer, ByVal used_ip() As String, ByVal k As Integer, ByVal ipaddress() As String)
+    Private Sub condforpathfind_for_nexthopip(ByVal src1_ip As String, ByVal routemode As String, ByVal src_ipaddress() As String, ByVal strSrcIFaceProt As String, ByVal uip_index As Integer, ByVal uip_index1 As Integer, ByVal used_ip() As String, ByVal k As Integer, ByRef ipaddress() As String)
         Dim strsql As String
         Dim rs1 As System.Data.OleDb.OleDbDataReader
         Dim cmd As OleDbCommand
@@ -267,7 +267,7 @@ Partial Module Modcon
             If path_index < 0 Then ReDim path(0) Else ReDim Preserve path(path_index)
         End If
     End Sub
-    Private Sub fetch_otheripsfor_nexthopdev1(ByVal nexthop_dev1 As String, ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByVal ipaddress() As String, ByVal routemode As String)
+    Private Sub fetch_otheripsfor_nexthopdev1(ByVal nexthop_dev1 As String, ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByRef ipaddress() As String, ByVal routemode As String)
         Dim rs1 As System.Data.OleDb.OleDbDataReader
         Dim cmd As OleDbCommand
         Dim flag As Boolean

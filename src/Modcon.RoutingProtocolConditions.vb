@@ -405,6 +405,10 @@ Partial Module Modcon
         Dim converted_value As String
         Dim current_Char_value As String
         Ipsplit = Split(ipadd, ":")
+        ' A valid address is first written out as eight four-digit groups, so "::" and short
+        ' groups such as "DB8" give all 128 bits.
+        Dim parsed As Net.IPAddress = Nothing
+        If UBound(Ipsplit) > 0 AndAlso Net.IPAddress.TryParse(ipadd, parsed) Then Ipsplit = Enumerable.Range(0, 8).Select(Function(g) BitConverter.ToString(parsed.GetAddressBytes(), 2 * g, 2).Replace("-", "")).ToArray()
         If UBound(Ipsplit) > 0 Then
             For i = 0 To UBound(Ipsplit)
                 pointedip = Ipsplit(i)
@@ -461,9 +465,8 @@ Partial Module Modcon
                         biniary_add = biniary_add + converted_value
                     End If
                     ' Each group needs at least four characters. Once pointedip is empty, Right
-                    ' gets a length of -1 and throws, so addresses must be fully expanded, with no
-                    ' "::" and no short groups. Characters after the fourth in a group are
-                    ' ignored.
+                    ' gets a length of -1 and throws, which only input that is no valid address
+                    ' can reach. Characters after the fourth in a group are ignored.
                     pointedip = Right(pointedip, Len(pointedip) - 1)
                 Next
             Next

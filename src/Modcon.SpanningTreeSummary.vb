@@ -564,9 +564,9 @@ Partial Module Modcon
                 ' Altn BLK otherwise. Cost is always printed as 19.
                 If pvstdr.HasRows Then
                     pvstdr.Read()
-                    str = strdes & Space(2) & "Desg    FWD   19    " & intpriority & Space(10 - cnt) & "P2p"
+                    str = str & If(str = "", "", vbCrLf) & strdes & Space(2) & "Desg    FWD   19    " & intpriority & Space(10 - cnt) & "P2p"
                 Else
-                    str = strdes & Space(2) & "Altn    BLK   19    " & intpriority & Space(10 - cnt) & "P2p"
+                    str = str & If(str = "", "", vbCrLf) & strdes & Space(2) & "Altn    BLK   19    " & intpriority & Space(10 - cnt) & "P2p"
                 End If
                 pvstdr.Close()
             End If
