@@ -232,9 +232,9 @@ Partial Module Modcon
         dtrd = cmd.ExecuteReader()
         ' COUNT always returns exactly one row, so Read needs no HasRows check here.
         dtrd.Read()
-        If dtrd(0) <> 0 Then
-            ospf_intarea = dtrd(0)
-            dtrd.Close()
+        ospf_intarea = dtrd(0)
+        dtrd.Close()
+        If ospf_intarea <> 0 Then
             output = output & vbCrLf & "Number of areas in this router is " & ospf_intarea & ". 1 normal 0 stub 0 nssa"
             cmd = New OleDbCommand("select int_area_num from IPV6_OSPF_Info where ref=" & ref, con)
             dtrd = cmd.ExecuteReader()
@@ -243,8 +243,6 @@ Partial Module Modcon
                 output = output & vbCrLf & "   " & "Area is " & int_area_num & vbCrLf
             Loop
             output = output & vbCrLf & " -- output omitted for brevity --" & vbCrLf
-            dtrd.Close()
-        Else
             dtrd.Close()
         End If
         buffer1 = output
